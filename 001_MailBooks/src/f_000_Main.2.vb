@@ -19,7 +19,7 @@ Partial Public Class f_000_Main
     Private DelBooksRight2 As Boolean
     Private FirstOpening As Boolean
 
-    Private Sub f_000_Main_Load(sender As System.Object, e As System.EventArgs)
+    Private Sub f_000_Main_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         On Error GoTo Out
         UncPath = My.Application.Info.DirectoryPath
         Limilabs.FTP.Licensing.LicenseHelper.UseMachineKeyStore(True)
@@ -86,7 +86,7 @@ Partial Public Class f_000_Main
         If Not OpenDataBase(FCX, FCY) Then GoTo Out
         '=====================================================================
         If Not LogUser() Then GoTo Out
-        sTmp = "DT_UserRought" & UserID.ToString
+        sTmp = "DT_UserRought " & UserID.ToString
         If Not OpenTable(DT_UserRights, sTmp, 1, FCX, FCY, Nothing) Then GoTo Out
         '----------------------------------------------------------------------
         SetPrimaryKeyAndSort _
@@ -284,7 +284,7 @@ NoModerator:
                 AppPathMP = ""
             End If
         End If
-        sTmp = "DT_UserData" & UserID.ToString
+        sTmp = "DT_UserData " & UserID.ToString
         If Not OpenTable(dtUsers, sTmp, 1, FCX, FCY, Nothing) Then GoTo Out
         If dtUsers.Rows.Count = 0 Then
             GoTo Out
@@ -442,7 +442,7 @@ Out:
         Dim BasePath As String = Path.GetFullPath(StartPath)
         Return Path.GetFullPath(FullName).StartsWith(BasePath, StringComparison.OrdinalIgnoreCase)
     End Function
-    Private Sub f_000_Main_Shown(sender As System.Object, e As System.EventArgs)
+    Private Sub f_000_Main_Shown(sender As System.Object, e As System.EventArgs) Handles Me.Shown
         On Error Resume Next
         Application.DoEvents()
         If GetSetting(gsAppName, gsDesktopRegSec, "01", "") = "1" Then

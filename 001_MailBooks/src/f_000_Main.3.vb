@@ -83,7 +83,7 @@ Partial Public Class f_000_Main
         If e.Control Then ba = True
     End Sub
 
-    Private Sub ᜅᜓ(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub ᜅᜓ(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
         ba = False
         If e.KeyCode = Keys.F1 Then
             ShowHelp(FCX, FCY)
@@ -92,7 +92,7 @@ Partial Public Class f_000_Main
         End If
     End Sub
 
-    Private Sub ᜆᜓ(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub ᜆᜓ(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         On Error Resume Next
         If bb Then bp()
         ' Only a logged-in user with an ID above 0 is written to the database on close.
@@ -132,7 +132,7 @@ Partial Public Class f_000_Main
 #End Region
 
 #Region "Methods"
-    Private Sub ᜉᜓ()
+    Private Sub CreateColumnLog()
         TBL_AddColumnRepo(DT, ᜁ.ពᜇ, ᜁ.កᜇ, e_ColTypes.DateTime_, 20, 150, "", e_Align.Center, True, True, 0, 0, Nothing, False, False, False)
         TBL_AddColumnRepo(DT, ᜁ.រᜇ, ᜁ.វᜇ, e_ColTypes.String_, 50, 150, "", e_Align.Left, True, True, 0, 0, Nothing, False, False, False)
         TBL_AddColumnRepo(DT, ᜁ.ឞᜇ, ᜁ.ហᜇ, e_ColTypes.String_, 150, 300, "", e_Align.Left, True, True, 0, 0, Nothing, False, False, False)
@@ -495,11 +495,11 @@ Herr:
         If Not bClose Then tmrIP.Start()
     End Sub
 
-    Private Sub bi(ByVal loadWhat As eLoad)
+    Private Sub LoadTables(ByVal loadWhat As enmStepsTable)
         On Error GoTo Herr
         If DB.State <= ConnectionState.Open AndAlso Not OpenDataBase(FCX, FCY) Then GoTo Herr
 
-        If loadWhat = eLoad.Main OrElse loadWhat = eLoad.Both Then
+        If loadWhat = enmStepsTable.Main OrElse loadWhat = enmStepsTable.Both Then
             sTmp = ᜁ.ayu
             CloseTable(DT_Main)
             ' A failed load leaves DT_Main closed and skips the full list.
@@ -514,7 +514,7 @@ Herr:
             End With
         End If
 
-        If loadWhat = eLoad.Full OrElse loadWhat = eLoad.Both Then
+        If loadWhat = enmStepsTable.Full OrElse loadWhat = enmStepsTable.Both Then
             sTmp = ᜁ.aza
             CloseTable(DT_Full)
             ' A failed full-list load does not stop the method. The table is closed and the

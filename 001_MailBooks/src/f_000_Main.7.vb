@@ -150,7 +150,7 @@ ExitProc:
         dgvBooks.Focus()
     End Sub
 
-    Private Sub btnExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExit.Click
 
         ' The user must confirm only when My list is selected. Disabling the form blocks further
         ' clicks while it closes.

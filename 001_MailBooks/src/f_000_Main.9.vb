@@ -6,21 +6,21 @@ Partial Public Class f_000_Main
 
 #Region "Const"
 
-    Private Enum enmShowList As Byte
+    Private Enum enmRefreshType As Byte
         None = 0
         MainList = 1
         FullList = 2
         MyList = 3
     End Enum
 
-    Private Enum enmOwnerOrUser As Byte
+    Private Enum enmMainView As Byte
         None = 0
         MainList = 1
         UserList = 2
         OwnerList = 3
     End Enum
 
-    Private Enum enmSteps As Byte
+    Private Enum enmChangeLevels As Byte
         None = 0
         FirstLevel = 1
         PrevLevel = 2
@@ -28,10 +28,104 @@ Partial Public Class f_000_Main
         Save = 4
     End Enum
 
-    Private Enum e_GetBooks As Byte
+    Private Enum enmStepsTable As Byte
         Main = 1
         Full = 2
         Both = 3
+    End Enum
+
+    ' The lists, views and level steps under the names the other pieces of the form use.
+    Private Enum eWhich As Byte
+        None = 0
+        MainList = 1
+        FullList = 2
+        MyList = 3
+    End Enum
+
+    Private Enum enmListSource As Byte
+        None = 0
+        MainList = 1
+        FullList = 2
+        MyList = 3
+    End Enum
+
+    Private Enum eListType As Byte
+        None = 0
+        MainList = 1
+        FullList = 2
+        MyList = 3
+    End Enum
+
+    Private Enum enmListType As Byte
+        None = 0
+        MainList = 1
+        FullList = 2
+        MyList = 3
+    End Enum
+
+    Private Enum eTypeList As Byte
+        None = 0
+        MainList = 1
+        FullList = 2
+        MyList = 3
+    End Enum
+
+    Private Enum enmDG_Lists As Byte
+        None = 0
+        MainList = 1
+        FullList = 2
+        MyList = 3
+    End Enum
+
+    Private Enum eTypeNewList As Byte
+        None = 0
+        MainList = 1
+        UserList = 2
+        OwnerList = 3
+    End Enum
+
+    Private Enum eTypeBookList As Byte
+        None = 0
+        FirstLevel = 1
+        PrevLevel = 2
+        LastLevel = 3
+        Save = 4
+    End Enum
+
+    ' Hide disables the buttons while the list is busy, Show enables them, Both also shows the
+    ' button bar of the chosen list.
+    Private Enum enmShowHide As Byte
+        Hide = 0
+        Show = 1
+        Both = 2
+    End Enum
+
+    ' None clears the search boxes before the list is shown, Find keeps them.
+    Private Enum enmListFilters As Byte
+        None = 0
+        Find = 1
+    End Enum
+
+    ' None keeps the order the list has.
+    Private Enum eSortBy As Byte
+        None = 0
+    End Enum
+
+    Private Enum eSortDir As Byte
+        None = 0
+    End Enum
+
+    ' SaveLog's pointer for a downloaded book.
+    Private Enum enm_Log As Byte
+        BookDOWNLOAD = 3
+    End Enum
+
+    Private Enum CustomerView As Byte
+        None = 0
+    End Enum
+
+    Private Enum ArticleView As Byte
+        None = 0
     End Enum
 
 #End Region

@@ -14,8 +14,8 @@ Partial Public Class f_000_Main
 	Protected Overrides Sub Dispose(ByVal disposing As Boolean)
 		' When disposing is False the call comes from the finalizer, so the managed components
 		' must not be touched then.
-		If disposing AndAlso (Not Me.components Is Nothing) Then
-			Me.components.Dispose()
+		If disposing AndAlso (Not Me.CMD Is Nothing) Then
+			Me.CMD.Dispose()
 		End If
 		' Base cleanup runs last, after this form's own components have been released.
 		MyBase.Dispose(disposing)
@@ -27,7 +27,7 @@ Partial Public Class f_000_Main
 	''' <summary>
 	''' Dispose releases everything the designer added to this container.
 	''' </summary>
-	Private components As System.ComponentModel.IContainer
+	Private CMD As System.ComponentModel.IContainer
 
 	Private WithEvents GFrame1 As MailBooks.GFrame
 	Private WithEvents Btn1 As MailBooks.BtnEx

@@ -1,5 +1,8 @@
 Public Class f_999_StopWork
     Public MsgTxt As String = ""
+    ' Texts that are only shown: each holds its own name.
+    Private Const c_Msg_Commerciale_EC As String = "c_Msg_Commerciale_EC"
+    Private Const c_Info_IsOver As String = "c_Info_IsOver"
 #If EvalVersion = 0 Then
     Private ChangeTime As Short = 89
 #End If
