@@ -4,7 +4,7 @@ Imports System.ComponentModel
 ''' Thin etched separator line. It paints itself from a cached bitmap, and its designer hides most
 ''' inherited properties from the property grid.
 ''' </summary>
-<Designer(GetType(Line3D_Designer))> _
+<Designer(GetType(Line3D.Line3D_Designer))> _
 Public Class Line3D
     Public Enum enmOrientation As Byte
         Horizontal

@@ -1,5 +1,4 @@
 Imports System.Windows.Forms.VisualStyles
-Imports System.Windows.Forms.VisualStyles.VisualStyleElement
 
 ''' <summary>
 ''' Adds nothing to Textbox; the type stays so existing forms still work.
