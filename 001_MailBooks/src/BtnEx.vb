@@ -115,6 +115,39 @@ Public Class BtnEx
 
 #End Region
 
+    ''' <summary>
+    ''' Sets every default the DefaultValue attributes below state; the designer writes only values
+    ''' that differ from them.
+    ''' </summary>
+    Public Sub New()
+        MyBase.New()
+        _foreColor = Color.Black
+        _backColor = Color.FromArgb(128, 127, 131)
+        _backColorHover = Color.Orange
+        _backColorFocus = Color.FromArgb(151, 168, 255)
+        _backColorDisabled = Color.FromArgb(224, 223, 227)
+        _textAlign = HorizontalAlignment.Center
+        _textImageRelation = Windows.Forms.TextImageRelation.Overlay
+        _textPosition = New Point(-1, -1)
+        _textShadow = True
+        _textShadowColor = Color.White
+        _imageAlign = ContentAlignment.MiddleCenter
+        _imagePosition = New Point(-1, -1)
+        _redraw = True
+        _dialogResult = Windows.Forms.DialogResult.None
+        _disableView = e_DisableView.GrayedView
+        _showFocusRect = True
+        _arrows = e_Arrows.None
+        _maskColorLinked = True
+        _maskColorTopLeft = Color.FromArgb(224, 223, 227)
+        _maskColorTopRight = _maskColorTopLeft
+        _maskColorBottomLeft = _maskColorTopLeft
+        _maskColorBottomRight = _maskColorTopLeft
+        InitializeComponent()
+        MyBase.Font = New Font("Verdana", 9.75!)
+        Me.TabStop = False
+    End Sub
+
 #Region "Kernfunktionen"
 
     ''' <summary>

@@ -26,6 +26,9 @@ Partial Public Class CboEx
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container
+        Me.TimerDD = New System.Windows.Forms.Timer(Me.components)
+        Me.TimerCombo = New System.Windows.Forms.Timer(Me.components)
+        Me.TimerFocus = New System.Windows.Forms.Timer(Me.components)
         Me.CB = New System.Windows.Forms.ComboBox
         Me.TB = New System.Windows.Forms.TextBox
         Me.SuspendLayout()

@@ -23,6 +23,7 @@ Partial Class DGVEx
     Private Sub InitializeComponent()
         'Required by the Windows Form Designer
         components = New System.ComponentModel.Container
+        tmrClick = New System.Windows.Forms.Timer(components)
 
         SuspendLayout()
 

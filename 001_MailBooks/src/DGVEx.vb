@@ -14,13 +14,13 @@ Public Class DGVEx
     ''' </summary>
     Private mLineWth As Integer = 1
     ' Culoarea de fundal a celulae
-    Private mBackColr As Color
-    Private mGridClr As Color
-    Private mColHeadHght As Integer
+    Private mBackColr As Color = Color.White
+    Private mGridClr As Color = Color.DarkGray
+    Private mColHeadHght As Integer = 25
     Private mMultiSel As Boolean
     Private mRowHdrVis As Boolean
     Private mHCellBckClr As Color
-    Private mSortGlyph As Boolean
+    Private mSortGlyph As Boolean = True
 
 #Region " Public Properties "
     <Category("Border")> _
@@ -303,7 +303,7 @@ Public Class DGVEx
 
 #Region " ClickColor "
     'Get or set the row selection mode
-    Private mRowSelMode As DataGridViewSelectionMode
+    Private mRowSelMode As DataGridViewSelectionMode = DataGridViewSelectionMode.FullRowSelect
 
 
     <DefaultValue(GetType(Color), "LightSteelBlue")> _
@@ -704,17 +704,17 @@ Public Class DGVEx
     Private mHoverrPnt As New Point(0, 0)
     Private mClickPnt As New Point(0, 0)
 
-    Private mHoverrClr As Color
-    Private mClickClr As Color
+    Private mHoverrClr As Color = Color.LightCyan
+    Private mClickClr As Color = Color.LightSteelBlue
 
     Private mHoverMode As Boolean
-    Private mClickMode As Boolean
+    Private mClickMode As Boolean = True
 
-    Private mClickTime As Integer
+    Private mClickTime As Integer = 70
 
-    Private mCellStyle As DataGridViewCellStyle
+    Private mCellStyle As New DataGridViewCellStyle
     Private mAltRowStyle As DataGridViewCellStyle
-    Private mHCellStyle As DataGridViewCellStyle
+    Private mHCellStyle As New DataGridViewCellStyle
     Private mBindingComplete As Boolean
     Private mPaintingCell As Boolean
     Private mShowLstSelr As Boolean

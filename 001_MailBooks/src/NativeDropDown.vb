@@ -87,6 +87,8 @@ Public Class NativeDropDown
         DropDownVisible = True
         Call S.DropDownForm.Show()
         Call S.DropDownForm.Activate()
+        ' Where user32 lacks keybd_event (Mono), the keys are skipped; Focus below moves the focus.
+        On Error Resume Next
         Dim keyVal As Byte
         keyVal = 9
         ' Virtual keys 9 (Tab) and 16 (Shift) send Tab, then Shift+Tab, into the system input
@@ -103,6 +105,7 @@ Public Class NativeDropDown
 
         keyVal = 16
         Call keybd_event(keyVal, 0, CInt(KEYEVENTF_KEYUP), CInt(0))
+        On Error GoTo L0
         ' The filter ignores clicks until this is set, so clicks during setup never count as
         ' outside.
         Filter.DropDownForm = S.DropDownForm

@@ -179,7 +179,7 @@ Public Class fs_ListerEx : Inherits RForm
                 BtnModel = eLST_BtnModels.Auto
 
                 '   Налагане на СТОЙНОСТ за CAPTION-ите на бутона EXIT.
-                If LSTS.Buttons(Bex) <> "" Then
+                If LSTS.Buttons(Bet) <> "" Then
                     btnExit.Text = CStr(LSTS.Buttons(Bet))
                 End If
 
@@ -203,11 +203,11 @@ Public Class fs_ListerEx : Inherits RForm
                 BtnModel = eLST_BtnModels.Auto
 
                 '   Налагане на СТОЙНОСТИ за CAPTION-ите на бутоните.
-                If LSTS.Buttons(Bok) <> "" Then
+                If LSTS.Buttons(Bod) <> "" Then
                     btnOK.Text = CStr(LSTS.Buttons(Bod))
                 End If
 
-                If LSTS.Buttons(Bex) <> "" Then
+                If LSTS.Buttons(Bep) <> "" Then
                     btnExit.Text = CStr(LSTS.Buttons(Bep))
                 End If
 
@@ -302,16 +302,16 @@ Public Class fs_ListerEx : Inherits RForm
                 End Select
 
                 '   Налагане на КАПШЪНИ за бутоните
-                If LSTS.Buttons(Bed) <> "" Then
+                If LSTS.Buttons(Bea) <> "" Then
                     btnExit.Text = CStr(LSTS.Buttons(Bea))
                 End If
-                If LSTS.Buttons(Ben) <> "" Then
+                If LSTS.Buttons(Bec) <> "" Then
                     btnNew.Text = CStr(LSTS.Buttons(Bec))
                 End If
-                If LSTS.Buttons(Bed) <> "" Then
-                    btnDel.Text = CStr(LSTS.Buttons(Bee))
+                If LSTS.Buttons(Bdt) <> "" Then
+                    btnDel.Text = CStr(LSTS.Buttons(Bdx))
                 End If
-                If LSTS.Buttons(Bee) <> "" Then
+                If LSTS.Buttons(Bef) <> "" Then
                     btnEdit.Text = CStr(LSTS.Buttons(Bef))
                 End If
 
@@ -362,19 +362,19 @@ Public Class fs_ListerEx : Inherits RForm
                 End Select
 
                 '   Налагане на КАПШЪНИ за бутоните
-                If LSTS.Buttons(Bok) <> "" Then
-                    btnOK.Text = CStr(LSTS.Buttons(Bol))
+                If LSTS.Buttons(Bod) <> "" Then
+                    btnOK.Text = CStr(LSTS.Buttons(Bod))
                 End If
-                If LSTS.Buttons(Bex) <> "" Then
+                If LSTS.Buttons(Bel) <> "" Then
                     btnExit.Text = CStr(LSTS.Buttons(Bel))
                 End If
-                If LSTS.Buttons(Ben) <> "" Then
+                If LSTS.Buttons(Beh) <> "" Then
                     btnNew.Text = CStr(LSTS.Buttons(Beh))
                 End If
-                If LSTS.Buttons(Bed) <> "" Then
-                    btnDel.Text = CStr(LSTS.Buttons(Bel))
+                If LSTS.Buttons(Bdt) <> "" Then
+                    btnDel.Text = CStr(LSTS.Buttons(Bdx))
                 End If
-                If LSTS.Buttons(Bee) <> "" Then
+                If LSTS.Buttons(Bej) <> "" Then
                     btnEdit.Text = CStr(LSTS.Buttons(Bej))
                 End If
         End Select
@@ -389,7 +389,7 @@ Public Class fs_ListerEx : Inherits RForm
         Dim RecCount As Integer = 0
         ' A False result closes the form. Vln is then capped at the row count, which
         ' SetPnlHeightNwidth relies on.
-        If Not DGV_Fill(DGV, DT, CInt(LSTS.Settings(Fnm)), CType(LSTS.Settings(Noc), Short), LSTS.Settings(Hid), _
+        If Not DGV_Fill(DGV, DT, CInt(LSTS.Settings(Str)), CType(LSTS.Settings(Noc), Short), LSTS.Settings(Hid), _
                        SelectedRowIndex, RecCount, TickColIndex, TitleText) Then GoTo LBL_FORM_CANCEL
 
         ' Броят на видимите редове не надвишава броя на записите.
@@ -1130,7 +1130,7 @@ LBL_FORM_CANCEL:
                 End If
             Else
                 If LSTS.Counter(Caf) <> "" Then
-                    t += " " + LSTS.Counter(Cfs)
+                    t += " " + LSTS.Counter(Caf)
                 End If
             End If
 
@@ -1945,12 +1945,12 @@ LBL_FAIL:
         End If
     End Sub
     Private Sub btnExit_MouseHover(sender As Object, e As EventArgs) Handles btnExit.MouseHover
-        If LSTS.Buttons(Bex) <> "" Then
+        If LSTS.Buttons(Bet) <> "" Then
             TTT.SetToolTip(btnExit, CStr(LSTS.Buttons(Bet)))
         End If
     End Sub
     Private Sub btnDel_MouseHover(sender As Object, e As EventArgs) Handles btnDel.MouseHover
-        If LSTS.Buttons(Bdl) <> "" Then
+        If LSTS.Buttons(Bdet) <> "" Then
             TTT.SetToolTip(btnDel, CStr(LSTS.Buttons(Bdet)))
         End If
     End Sub
@@ -1960,7 +1960,7 @@ LBL_FAIL:
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Private Sub btnEdit_MouseHover(sender As Object, e As EventArgs) Handles btnEdit.MouseHover
-        If LSTS.Buttons(Bee) <> "" Then
+        If LSTS.Buttons(Bef) <> "" Then
             TTT.SetToolTip(btnEdit, CStr(LSTS.Buttons(Bef)))
         End If
     End Sub

@@ -77,7 +77,7 @@ L0:
 
         strings = Split(StrColorRGB, ".", , CompareMethod.Binary)
         If IsArray(strings) = False Then Return (Color)
-        If UBound(strings, 1) <> 3 Then Return (Color)
+        If UBound(strings, 1) <> 2 Then Return (Color)
 
         ' Parts are converted to numbers implicitly; e.g. "10", "20", "30" give 10 + 20*256 +
         ' 30*65536 = 1971210.
