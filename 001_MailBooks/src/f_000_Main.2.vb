@@ -86,7 +86,7 @@ Partial Public Class f_000_Main
         If Not OpenDataBase(FCX, FCY) Then GoTo Out
         '=====================================================================
         If Not LogUser() Then GoTo Out
-        sTmp = "DT_UserRought" & UserID.ToString
+        sTmp = "DT_UserRought " & UserID.ToString
         If Not OpenTable(DT_UserRights, sTmp, 1, FCX, FCY, Nothing) Then GoTo Out
         '----------------------------------------------------------------------
         SetPrimaryKeyAndSort _
@@ -284,7 +284,7 @@ NoModerator:
                 AppPathMP = ""
             End If
         End If
-        sTmp = "DT_UserData" & UserID.ToString
+        sTmp = "DT_UserData " & UserID.ToString
         If Not OpenTable(dtUsers, sTmp, 1, FCX, FCY, Nothing) Then GoTo Out
         If dtUsers.Rows.Count = 0 Then
             GoTo Out
