@@ -7,7 +7,7 @@
 set -eu
 here="$(cd "$(dirname "$0")" && pwd)"
 root="$(dirname "$here")"
-run="${MAILBOOKS_DB_DIR:-/tmp/mailbooks-mariadb}"
+run=/tmp/mailbooks-mariadb
 data="$run/data"; sock="$run/mysqld.sock"; pidf="$run/mysqld.pid"
 
 if [ -f "$pidf" ]; then
@@ -17,6 +17,10 @@ if [ -f "$pidf" ]; then
     for _ in $(seq 1 100); do kill -0 "$pid" 2>/dev/null || break; sleep 0.1; done
     kill -0 "$pid" 2>/dev/null && kill -9 "$pid"
   fi
+fi
+# A MariaDB that the Debian package started as a service would hold the port: ask it to shut down.
+if [ -S /run/mysqld/mysqld.sock ]; then
+  mariadb-admin --no-defaults --socket=/run/mysqld/mysqld.sock -uroot shutdown >/dev/null 2>&1 || true
 fi
 rm -rf "$run"; mkdir -p "$data"
 
