@@ -23,7 +23,7 @@ touch "$root/data/MB_Settings/log/$(date +%Y%m%d_%H%M%S)"
 
 # TLS: a certificate for 127.0.0.1 made now, signed by a CA kept in $MB_FTP_CA (made once) that cert-sync puts in
 # this user's Mono trust store, so the programs' check (no SslPolicyErrors) passes.
-ca=${MB_FTP_CA:-$HOME/.config/mailbooks-ftp}
+ca=${MB_FTP_CA:-${HOME:-/root}/.config/mailbooks-ftp}
 if [ ! -f "$ca/ca.crt" ]; then
   mkdir -p "$ca"
   openssl req -x509 -newkey rsa:2048 -nodes -days 3650 -subj "/O=MailBooks test/CN=MailBooks FTP CA $(date +%s)" \
@@ -37,9 +37,10 @@ openssl x509 -req -in "$root/ftp.csr" -CA "$ca/ca.crt" -CAkey "$ca/ca.key" -set_
 setsid /usr/bin/python3 stubs/ftp-server.py "$root/data" "$root/ftp.crt" "$root/ftp.key" \
   >"$root/ftp.log" 2>&1 </dev/null &
 echo $! >"$root/ftp.pid"
+# Ready once this server has bound its port (its log says so) and accepts a connection.
 for _ in $(seq 100); do
-  if (exec 3<>/dev/tcp/127.0.0.1/21) 2>/dev/null; then exit 0; fi
   kill -0 "$(cat "$root/ftp.pid")" 2>/dev/null || break
+  if grep -q ">>> starting" "$root/ftp.log" && (exec 3<>/dev/tcp/127.0.0.1/21) 2>/dev/null; then exit 0; fi
   sleep 0.1
 done
 echo "FTP server did not start; see $root/ftp.log" >&2
