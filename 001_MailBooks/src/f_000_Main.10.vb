@@ -19,7 +19,7 @@ Partial Public Class f_000_Main
     Private Const gsLastVerFolder As String = "Helper"
     Private Const gsLastVerPas As String = "Password"
     ' The server settings file in the MB_Settings account of the FTP server.
-    Private Const FileLastEXE As String = "MB_Settings.xml"
+    Private Const FileLastEXE As String = "LastEXE.xml"
     Private Const AppFileMP As String = "MBHelper.exe"
 
     ' The in-memory BooksList, StagesNames and TypesNames tables.

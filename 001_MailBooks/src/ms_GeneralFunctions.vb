@@ -13,6 +13,7 @@ Public Module ms_GeneralFunctions
     Public PathTed As String = ""
 
     Public Const CR As String = vbCrLf
+    Public Const CRLF As String = vbCrLf
     Public Const CR2 As String = vbCrLf & vbCrLf
     Public Const StrRGB As String = "R.G.B"
     Public Const StrPaddings As String = "L.R.T.B"
@@ -157,6 +158,7 @@ Public Module ms_GeneralFunctions
     Public Enum enmCenterTo
         CenterToForm
         CenterToClientArea
+        CenterToScreen
     End Enum
 
     ''' <summary>
@@ -210,6 +212,8 @@ Public Module ms_GeneralFunctions
             YVal = CInt(CentY)
         End If
 
+        ' CenterToScreen with a form: the middle of the working area, set by the two lines below.
+        If VarType(CentX) = VariantType.Object AndAlso CentY = enmCenterTo.CenterToScreen Then XVal = 0 : YVal = 0
         If XVal = 0 Then XVal = My.Computer.Screen.WorkingArea.Width / 2
         If YVal = 0 Then YVal = My.Computer.Screen.WorkingArea.Height / 2
 

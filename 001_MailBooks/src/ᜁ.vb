@@ -18,7 +18,7 @@ Friend NotInheritable Class ᜁ
     Friend Const ណᜇ As String = "MailBooks"
     Friend Const ថᜇ As String = "Agent"
     Friend Const ធᜇ As String = "Users"
-    Friend Const បᜇ As String = "MBAgent"
+    Friend Const បᜇ As String = "Agent"
     Friend Const ពᜇ As String = "ពᜇ"
     Friend Const កᜇ As String = "LogDate"
     Friend Const រᜇ As String = "រᜇ"
