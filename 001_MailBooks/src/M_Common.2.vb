@@ -290,7 +290,6 @@ ErrM:
         AddNewAuthor = 0
         Dim SQL = InsAutors & SqlText(Author) & M3 & SqlText(Lat) & MS7
         Dim CT As New SqlCommand(SQL, DB)
-        Try
             CT.Transaction = T
             CT.ExecuteNonQuery()
 
@@ -299,9 +298,7 @@ ErrM:
 
             'передача значения в возвращаемую переменную
             AddNewAuthor = CT.ExecuteScalar()
-        Finally
             If CT IsNot Nothing Then CT.Dispose()
-        End Try
 Err_:
     End Function
     Friend Function AddNewAuthor(ByRef Author As String, ByRef Lat As String, ByRef Author2 As String, ByRef Lat2 As String, ByRef Author3 As String, ByRef Lat3 As String, ByRef Author4 As String, ByRef Lat4 As String, Optional ByRef T As SqlTransaction = Nothing) As Integer
@@ -311,7 +308,6 @@ Err_:
         AddNewAuthor = 0
         Dim SQL As String = InsAutors & SqlText(Author) & M3 & SqlText(Lat) & "','" & SqlText(Author2) & M3 & SqlText(Lat2) & M3 & SqlText(Author3) & M3 & SqlText(Lat3) & M3 & SqlText(Author4) & M3 & SqlText(Lat4) & "')"
         Dim CT As New SqlCommand(SQL, DB)
-        Try
             CT.Transaction = T
             CT.ExecuteNonQuery()
 
@@ -319,9 +315,7 @@ Err_:
             CT.CommandText = SelAutorID
             '3. передача значения в возвращаемую переменную
             AddNewAuthor = CT.ExecuteScalar()
-        Finally
             If CT IsNot Nothing Then CT.Dispose()
-        End Try
 Err_:
     End Function
     Friend Function AddNewBook(ByRef AuthorID As Integer, ByRef BookID As Integer, ByRef Book As String, ByRef Seria As String, ByRef Part As String, ByRef Year As String, ByVal Lang As String, ByVal LatBook As String, ByVal Genres As String, ByVal AnnExists As String, Optional ByRef T As SqlTransaction = Nothing, Optional ByVal EditPart As Boolean = False) As Boolean
@@ -384,7 +378,7 @@ Err_:
                     .Item(Tfld_Books_Genres) = Genres
                     .Item(Tfld_Books_Annot) = AnnExists
                     .Item(Tfld_Books_LatName) = LatBook
-                    .Item(Tfld_Books_LastInsert) = 0
+                    .Item(Tfld_Books_LastInsert) = Now
                 End With
 
                 BT.Rows.Add(BR)
@@ -607,12 +601,9 @@ Err_:
 
         Sql = InsLinks & DescID.ToString & M3 & SqlText(Link) & MS7
         Dim CT As New SqlCommand(Sql, DB)
-        Try
             CT.Transaction = T
             CT.ExecuteNonQuery()
-        Finally
             If CT IsNot Nothing Then CT.Dispose()
-        End Try
 
         SS = True
 Err_:
@@ -633,12 +624,9 @@ Err_:
         SQL &= State_ & State.ToString & " "
         SQL &= WhAutorID & AuthorID.ToString
         Dim CT As New SqlCommand(SQL, DB)
-        Try
             CT.Transaction = T
             CT.ExecuteNonQuery()
-        Finally
             If CT IsNot Nothing Then CT.Dispose()
-        End Try
 
         SS = True
 Err_:
@@ -659,15 +647,12 @@ Err_:
         SQL &= Genre2_ & Genre2.ToString & ","
         SQL &= Genre3_ & Genre3.ToString & ","
         SQL &= Annot_ & Annotation.ToString & ","
-        SQL &= LastInsert & LastIns.ToString & NS1
+        SQL &= LastInsert & LastIns.ToString("yyyy-MM-dd HH:mm:ss") & NS1
         SQL &= W_ & BookID.ToString
         Dim CT As New SqlCommand(SQL, DB)
-        Try
             CT.Transaction = T
             CT.ExecuteNonQuery()
-        Finally
             If CT IsNot Nothing Then CT.Dispose()
-        End Try
 
         SS = True
 Err_:
@@ -683,14 +668,11 @@ Err_:
         Sql &= LastInsPar & W_ & BookID.ToString
 
         Dim CT As New SqlCommand(Sql, DB)
-        Try
             CT.Parameters.AddWithValue("1", LastIns)
 
             CT.Transaction = T
             CT.ExecuteNonQuery()
-        Finally
             If CT IsNot Nothing Then CT.Dispose()
-        End Try
 
         SS = True
 Err_:
@@ -706,14 +688,11 @@ Err_:
         Sql &= YearPar & W_ & BookID.ToString
 
         Dim CT As New SqlCommand(Sql, DB)
-        Try
             CT.Parameters.AddWithValue("1", Year)
 
             CT.Transaction = T
             CT.ExecuteNonQuery()
-        Finally
             If CT IsNot Nothing Then CT.Dispose()
-        End Try
 
         SS = True
 Err_:

@@ -1,4 +1,4 @@
-Imports Elvivex.Forms
+Imports MailBooks
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class f_500_Settings
@@ -25,24 +25,24 @@ Partial Class f_500_Settings
         Me.Panel1 = New System.Windows.Forms.Panel()
         Me.l2 = New System.Windows.Forms.Label()
         Me.pnlFind = New System.Windows.Forms.Panel()
-        Me.chkGenre = New Elvivex.Forms.RadioBtn()
-        Me.chkSeria = New Elvivex.Forms.RadioBtn()
-        Me.chkAutor = New Elvivex.Forms.RadioBtn()
-        Me.chkName = New Elvivex.Forms.RadioBtn()
-        Me.optMain = New Elvivex.Forms.RadioBtn()
-        Me.optFull = New Elvivex.Forms.RadioBtn()
-        Me.optMy = New Elvivex.Forms.RadioBtn()
-        Me.chkOwner = New Elvivex.Forms.RadioBtn()
+        Me.chkGenre = New MailBooks.RadioBtn()
+        Me.chkSeria = New MailBooks.RadioBtn()
+        Me.chkAutor = New MailBooks.RadioBtn()
+        Me.chkName = New MailBooks.RadioBtn()
+        Me.optMain = New MailBooks.RadioBtn()
+        Me.optFull = New MailBooks.RadioBtn()
+        Me.optMy = New MailBooks.RadioBtn()
+        Me.chkOwner = New MailBooks.RadioBtn()
         Me.l3 = New System.Windows.Forms.Label()
         Me.l4 = New System.Windows.Forms.Label()
-        Me.btnExit = New Elvivex.Forms.BtnEx()
-        Me.btnMainSave = New Elvivex.Forms.BtnEx()
-        Me.btnMainNull = New Elvivex.Forms.BtnEx()
-        Me.TxtEx1 = New Elvivex.Forms.TxtEx()
-        Me.btnFullNull = New Elvivex.Forms.BtnEx()
-        Me.btnFullSave = New Elvivex.Forms.BtnEx()
+        Me.btnExit = New MailBooks.BtnEx()
+        Me.btnMainSave = New MailBooks.BtnEx()
+        Me.btnMainNull = New MailBooks.BtnEx()
+        Me.TxtEx1 = New MailBooks.TxtEx()
+        Me.btnFullNull = New MailBooks.BtnEx()
+        Me.btnFullSave = New MailBooks.BtnEx()
         Me.Label1 = New System.Windows.Forms.Label()
-        Me.btnSave = New Elvivex.Forms.BtnEx()
+        Me.btnSave = New MailBooks.BtnEx()
         Me.Panel2 = New System.Windows.Forms.Panel()
         Me.Panel1.SuspendLayout()
         Me.pnlFind.SuspendLayout()
@@ -164,8 +164,8 @@ Partial Class f_500_Settings
         Me.optMain.Checked = True
         Me.optMain.CheckMarkColor = System.Drawing.Color.Blue
         Me.optMain.CheckValue = 1
-        Me.optMain.ColorTheme = Elvivex.Forms.RadioBtn.enmColorTheme.Blue
-        Me.optMain.ControlType = Elvivex.Forms.RadioBtn.enmControlType.OptionButton
+        Me.optMain.ColorTheme = MailBooks.RadioBtn.enmColorTheme.Blue
+        Me.optMain.ControlType = MailBooks.RadioBtn.enmControlType.OptionButton
         Me.optMain.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(204, Byte))
         Me.optMain.Location = New System.Drawing.Point(0, 0)
         Me.optMain.Modified = True
@@ -181,8 +181,8 @@ Partial Class f_500_Settings
         Me.optFull.BackColorEnd = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer))
         Me.optFull.BorderColor = System.Drawing.Color.SteelBlue
         Me.optFull.CheckMarkColor = System.Drawing.Color.Blue
-        Me.optFull.ColorTheme = Elvivex.Forms.RadioBtn.enmColorTheme.Blue
-        Me.optFull.ControlType = Elvivex.Forms.RadioBtn.enmControlType.OptionButton
+        Me.optFull.ColorTheme = MailBooks.RadioBtn.enmColorTheme.Blue
+        Me.optFull.ControlType = MailBooks.RadioBtn.enmControlType.OptionButton
         Me.optFull.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(204, Byte))
         Me.optFull.Location = New System.Drawing.Point(0, 29)
         Me.optFull.Name = "optFull"
@@ -197,8 +197,8 @@ Partial Class f_500_Settings
         Me.optMy.BackColorEnd = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer))
         Me.optMy.BorderColor = System.Drawing.Color.SteelBlue
         Me.optMy.CheckMarkColor = System.Drawing.Color.Blue
-        Me.optMy.ColorTheme = Elvivex.Forms.RadioBtn.enmColorTheme.Blue
-        Me.optMy.ControlType = Elvivex.Forms.RadioBtn.enmControlType.OptionButton
+        Me.optMy.ColorTheme = MailBooks.RadioBtn.enmColorTheme.Blue
+        Me.optMy.ControlType = MailBooks.RadioBtn.enmControlType.OptionButton
         Me.optMy.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(204, Byte))
         Me.optMy.Location = New System.Drawing.Point(0, 58)
         Me.optMy.Name = "optMy"
@@ -215,7 +215,7 @@ Partial Class f_500_Settings
         Me.chkOwner.Checked = True
         Me.chkOwner.CheckMarkColor = System.Drawing.Color.Blue
         Me.chkOwner.CheckValue = 1
-        Me.chkOwner.ColorTheme = Elvivex.Forms.RadioBtn.enmColorTheme.Blue
+        Me.chkOwner.ColorTheme = MailBooks.RadioBtn.enmColorTheme.Blue
         Me.chkOwner.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(204, Byte))
         Me.chkOwner.Location = New System.Drawing.Point(324, 273)
         Me.chkOwner.Modified = True
@@ -331,7 +331,7 @@ Partial Class f_500_Settings
         Me.ButtonsBackColorEnd = System.Drawing.Color.FromArgb(CType(CType(206, Byte), Integer), CType(CType(205, Byte), Integer), CType(CType(229, Byte), Integer))
         Me.ButtonsForeColorOver = System.Drawing.Color.FromArgb(CType(CType(78, Byte), Integer), CType(CType(77, Byte), Integer), CType(CType(110, Byte), Integer))
         Me.ClientSize = New System.Drawing.Size(689, 501)
-        Me.ColorTheme = Elvivex.Forms.enmColorTheme.Metalic
+        Me.ColorTheme = MailBooks.enmColorTheme.Metalic
         Me.Controls.Add(Me.Panel2)
         Me.Controls.Add(Me.btnSave)
         Me.Controls.Add(Me.btnFullNull)
@@ -362,24 +362,24 @@ Partial Class f_500_Settings
     Friend WithEvents l1 As System.Windows.Forms.Label
     Friend WithEvents Panel1 As System.Windows.Forms.Panel
     Friend WithEvents l2 As System.Windows.Forms.Label
-    Friend WithEvents optMy As Elvivex.Forms.RadioBtn
-    Friend WithEvents optFull As Elvivex.Forms.RadioBtn
-    Friend WithEvents optMain As Elvivex.Forms.RadioBtn
+    Friend WithEvents optMy As MailBooks.RadioBtn
+    Friend WithEvents optFull As MailBooks.RadioBtn
+    Friend WithEvents optMain As MailBooks.RadioBtn
     Friend WithEvents pnlFind As System.Windows.Forms.Panel
-    Friend WithEvents chkGenre As Elvivex.Forms.RadioBtn
-    Friend WithEvents chkSeria As Elvivex.Forms.RadioBtn
-    Friend WithEvents chkAutor As Elvivex.Forms.RadioBtn
-    Friend WithEvents chkName As Elvivex.Forms.RadioBtn
-    Friend WithEvents chkOwner As Elvivex.Forms.RadioBtn
+    Friend WithEvents chkGenre As MailBooks.RadioBtn
+    Friend WithEvents chkSeria As MailBooks.RadioBtn
+    Friend WithEvents chkAutor As MailBooks.RadioBtn
+    Friend WithEvents chkName As MailBooks.RadioBtn
+    Friend WithEvents chkOwner As MailBooks.RadioBtn
     Friend WithEvents l3 As System.Windows.Forms.Label
     Friend WithEvents l4 As System.Windows.Forms.Label
-    Public WithEvents btnExit As Elvivex.Forms.BtnEx
-    Public WithEvents btnMainSave As Elvivex.Forms.BtnEx
-    Public WithEvents btnMainNull As Elvivex.Forms.BtnEx
-    Friend WithEvents TxtEx1 As Elvivex.Forms.TxtEx
-    Public WithEvents btnFullNull As Elvivex.Forms.BtnEx
-    Public WithEvents btnFullSave As Elvivex.Forms.BtnEx
+    Public WithEvents btnExit As MailBooks.BtnEx
+    Public WithEvents btnMainSave As MailBooks.BtnEx
+    Public WithEvents btnMainNull As MailBooks.BtnEx
+    Friend WithEvents TxtEx1 As MailBooks.TxtEx
+    Public WithEvents btnFullNull As MailBooks.BtnEx
+    Public WithEvents btnFullSave As MailBooks.BtnEx
     Friend WithEvents Label1 As System.Windows.Forms.Label
-    Public WithEvents btnSave As Elvivex.Forms.BtnEx
+    Public WithEvents btnSave As MailBooks.BtnEx
     Friend WithEvents Panel2 As System.Windows.Forms.Panel
 End Class

@@ -21,7 +21,7 @@ Partial Module m_Common
         sTmp += "Lat2=@Lat2,"
         sTmp += "HCode=" & HCode.ToString & ","
         sTmp += "Exclude=" & Exclude.ToString & ","
-        sTmp += "Rating=" & Rating.ToString & ","
+        sTmp += "Rating=" & Rating.ToString(Globalization.CultureInfo.InvariantCulture) & ","
         sTmp += "RatingNum=" & RatingNum.ToString & ","
         sTmp += "ToDate=@ToDate "
         sTmp += "WHERE BookID=" & BookID.ToString
@@ -52,10 +52,10 @@ L0:
         If Fmt <> "0" Then sTmp += "Fmt=@Fmt,"
         sTmp += "Workers=@Workers,"
         sTmp += "Notes=@Notes,"
-        sTmp += "Link=" & Link.ToString & ","
+        sTmp += "Link=" & Link.ToString & " "
         If RatingNum > 0 Then
-            sTmp += "RatingNum=" & RatingNum.ToString & " "
-            sTmp += "Rating=" & Rating.ToString & ","
+            sTmp += ",RatingNum=" & RatingNum.ToString & ","
+            sTmp += "Rating=" & Rating.ToString(Globalization.CultureInfo.InvariantCulture) & " "
         End If
         sTmp += "WHERE DescID=" & DescID.ToString
         '_____________________________________________________________
@@ -84,6 +84,7 @@ L0:
         Else
             DTLinks.TableName = "Links"
             SetPrimaryKeyAndSort(DTLinks, "LinkID")
+            SetAutoIncrementColumn(DTLinks, "LinkID")
             Dim Cnt As Integer = DTLinks.Rows.Count
             If Cnt = 0 Then
                 If Link = "" Then

@@ -81,12 +81,12 @@ Err_:   : ErrPrc() : GoTo Xit_
         Prompt = "Изберете произведение"
         Dim EX = New DGVEx
         EX.AllowUserToResizeColumns = False
-        Call DGV_AddColumn(EX, cName, , True, 500)
-        Call DGV_AddColumn(EX, cLang, , True, 250)
-        Call DGV_AddColumn(EX, cYear, , True, 60, eDGV_ColType.Automatic, eDGV_Align.Center)
-        Call DGV_AddColumn(EX, cPagesCount, , True, 60, eDGV_ColType.Automatic, eDGV_Align.Center)
-        Call DGV_AddColumn(EX, cXML, , False)
-        Call DGV_AddColumn(EX, cStatus, , True, 90, eDGV_ColType.Automatic, eDGV_Align.Center, , 0, 0, eDGV_SortMode.Sortable, 0)
+        Call DGV_AddColumn(EX, cName, "Name", True, 500)
+        Call DGV_AddColumn(EX, cLang, "Lang", True, 250)
+        Call DGV_AddColumn(EX, cYear, "Year", True, 60, eDGV_ColType.Automatic, eDGV_Align.Center)
+        Call DGV_AddColumn(EX, cPagesCount, "PartNumber", True, 60, eDGV_ColType.Automatic, eDGV_Align.Center)
+        Call DGV_AddColumn(EX, cXML, "Code", False)
+        Call DGV_AddColumn(EX, cStatus, "BookID", True, 90, eDGV_ColType.Automatic, eDGV_Align.Center, , 0, 0, eDGV_SortMode.Sortable, 0)
 
         Call ClearLSTS()
         LSTS.Settings = LSTS_Settings(eLST_WorkModes.SelectPlus, 20, "Избор на произведение за автор: " & Author, , , , , , cMerge, , , True, enmColorTheme.Metalic, , , , , 15, 12)
@@ -108,11 +108,11 @@ Err_:   : ErrPrc() : GoTo Xit_
 
         Dim EX = New DGVEx
         EX.AllowUserToResizeColumns = False
-        Call DGV_AddColumn(EX, cName, , True, 500)
-        Call DGV_AddColumn(EX, cLang, , True, 250)
-        Call DGV_AddColumn(EX, cYear, , True, 60, eDGV_ColType.Automatic, eDGV_Align.Center)
-        Call DGV_AddColumn(EX, cPagesCount, , True, 60, eDGV_ColType.Automatic, eDGV_Align.Center)
-        Call DGV_AddColumn(EX, cXML, , False)
+        Call DGV_AddColumn(EX, cName, "Name", True, 500)
+        Call DGV_AddColumn(EX, cLang, "Lang", True, 250)
+        Call DGV_AddColumn(EX, cYear, "Year", True, 60, eDGV_ColType.Automatic, eDGV_Align.Center)
+        Call DGV_AddColumn(EX, cPagesCount, "PartNumber", True, 60, eDGV_ColType.Automatic, eDGV_Align.Center)
+        Call DGV_AddColumn(EX, cXML, "Code", False)
 
         Call ClearLSTS()
         LSTS.Settings = LSTS_Settings(, 20, "Избрани книги: " & Author)
@@ -132,13 +132,13 @@ Err_:   : ErrPrc() : GoTo Xit_
         Prompt = "Въведете име на произведение"
         Dim EX = New DGVEx
         EX.AllowUserToResizeColumns = False
-        Call DGV_AddColumn(EX, cYear, , True, 150)
-        Call DGV_AddColumn(EX, cName, , True, 300)
-        Call DGV_AddColumn(EX, cLang, , True, 200)
-        Call DGV_AddColumn(EX, cPagesCount, , True, 60, eDGV_ColType.Automatic, eDGV_Align.Right, , 0, 10)
-        Call DGV_AddColumn(EX, cPubPlace, , True, 90, eDGV_ColType.Automatic, eDGV_Align.Center, , 0, 0, eDGV_SortMode.Sortable, 0)
-        Call DGV_AddColumn(EX, cPubYear, , True, 90, eDGV_ColType.Automatic, eDGV_Align.Right, , 5, 0)
-        Call DGV_AddColumn(EX, cStatus, "-", False)
+        Call DGV_AddColumn(EX, cYear, "AuthorName", True, 150)
+        Call DGV_AddColumn(EX, cName, "Name", True, 300)
+        Call DGV_AddColumn(EX, cLang, "SeriaName", True, 200)
+        Call DGV_AddColumn(EX, cPagesCount, "PartNumber", True, 60, eDGV_ColType.Automatic, eDGV_Align.Right, , 0, 10)
+        Call DGV_AddColumn(EX, cPubPlace, "Lang", True, 90, eDGV_ColType.Automatic, eDGV_Align.Center, , 0, 0, eDGV_SortMode.Sortable, 0)
+        Call DGV_AddColumn(EX, cPubYear, "Code", True, 90, eDGV_ColType.Automatic, eDGV_Align.Right, , 5, 0)
+        Call DGV_AddColumn(EX, cStatus, "Authors", False)
         Call ClearLSTS()
         LSTS.Settings = LSTS_Settings(, 20, Title)
         LSTS.Counter = LSTS_Counter()
@@ -170,7 +170,7 @@ Err_:   : ErrPrc() : GoTo Xit_
         If (DT.Rows.Count = 0) Then GoTo Xit_
 
         Dim EX = New DGVEx
-        Call DGV_AddColumn(EX, "Наименование", , True, 700, , , , , , eDGV_SortMode.NotSortable)
+        Call DGV_AddColumn(EX, "Наименование", "Serial", True, 700, , , , , , eDGV_SortMode.NotSortable)
 
         Call ClearLSTS()
         LSTS.Settings = LSTS_Settings(, 20, "Избор на Серия")
@@ -185,6 +185,11 @@ Err_:   : ErrPrc() : GoTo Xit_
 Xit_:   : CloseTable(DT) : Return Sr
 Err_:   : ErrPrc() : GoTo Xit_
     End Function
+
+    ''' <summary> Shows the error that sent a picker to its Err_ label. </summary>
+    Private Sub ErrPrc()
+        EHandler("ErrPrc", 0, "", Err.Number, Err.Description, 0, 0, "", enmColorTheme.Metalic)
+    End Sub
 
 #End Region
 

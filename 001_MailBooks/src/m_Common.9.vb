@@ -221,4 +221,16 @@ Out_Pro:
         Return St
     End Function
 
+    ''' <summary>
+    ''' SetNewPart's check of a part: 4 letters, each of them once.
+    ''' </summary>
+    Private Function Replicante(ByVal St As String, ByVal CX As Integer, ByVal CY As Integer) As Boolean
+        If St.Length <> 4 Then Return False
+        For i As Integer = 0 To 3
+            If Not Char.IsLetter(St(i)) Then Return False
+            If St.IndexOf(St(i)) <> i Then Return False
+        Next
+        Return True
+    End Function
+
 End Module

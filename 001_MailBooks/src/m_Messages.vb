@@ -5,6 +5,13 @@ Public Module m_Messages
     Public Enum e_ShowMsg As Byte ''' Result
         No = 0
         Yes = 1
+        NOP = No
+        OnError = Yes
+        Show = Yes
+        ShowErrors = Yes
+        ShowIfError = Yes
+        YesMsg = Yes
+        mYes = Yes
     End Enum
 
     ''' <summary>

@@ -84,12 +84,15 @@ Public Module ms_ListerEx
         <Description("Контролно поле")> Check = 9
         <Description("Цифрова с подсказка")> NumericToolTip = 51
         <Description("Автоматично")> Automatic = 111
+        ctNumber = Numeric
+        ctFilePath = [String]
     End Enum
     Public Enum eDGV_Align As Byte
         <Description("Подравняване в ляво")> Left
         <Description("Подравняване в центъра")> Center
         <Description("Подравняване в дясно")> Right
         <Description("Автоматично")> Automatic = 111
+        alCenter = Center
     End Enum
     ''' <summary>
     ''' NotSortable is 0, so DGV_AddColumn treats any other value or combination as sortable.
