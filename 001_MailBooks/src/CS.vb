@@ -9,7 +9,8 @@ Friend NotInheritable Class CS
     ' The book (Books), its author (Names) and its annotation (Annotations).
     Friend Const GetSel_B_A As String = "SELECT * FROM Books WHERE BookID = "
     Friend Const GetSel_A As String = "SELECT *, LatName AS AuthorLatName FROM Names WHERE Code = "
-    Friend Const GetSel_B_Sua As String = "SELECT * FROM Annotations WHERE BookID = "
+    ' A book without an annotation row still gets one row (its Annot empty).
+    Friend Const GetSel_B_Sua As String = "SELECT b.BookID, COALESCE(a.Annot, '') AS Annot FROM Books b LEFT JOIN Annotations a ON a.BookID = b.BookID WHERE b.BookID = "
     ' The books to move this one to, in the columns of SelectBookForAuthor's grid (BooksList, with the
     ' author's code in the 6th column and, for GetSimilarAuthors, the author's Latin name as Book).
     Friend Const GetSel_Main_By_Seria As String = "SELECT AuthorName, Name, SeriaName, PartNumber, Lang, Authors AS Code, Authors FROM BooksList WHERE Seria = '"
