@@ -121,8 +121,8 @@ Friend NotInheritable Class Cnst
     Friend Const SpaceAfterMark As String = ";"
     Friend Const JoinMark As String = "/"
     Friend Const JoinMarkReplace As String = "/"
-    Friend Const OpenParenReplace As String = " ("
-    Friend Const CloseParenReplace As String = ") "
+    Friend Const OpenParenReplace As String = "("
+    Friend Const CloseParenReplace As String = ")"
 
     ' AuthorExists: the author (Names) by its Latin name, by its second and third spellings, then alike.
     Friend Const SqlAuthorByName As String = "SELECT FullName, Code FROM Names WHERE LatName = '"
