@@ -443,6 +443,8 @@ Out:
         Return Path.GetFullPath(FullName).StartsWith(BasePath, StringComparison.OrdinalIgnoreCase)
     End Function
     Private Sub f_000_Main_Shown(sender As System.Object, e As System.EventArgs) Handles Me.Shown
+        ' Mono raises Shown even for a form that its Load has closed: nothing is shown then.
+        If Me.IsDisposed Then Exit Sub
         On Error Resume Next
         Application.DoEvents()
         If GetSetting(gsAppName, gsDesktopRegSec, "01", "") = "1" Then

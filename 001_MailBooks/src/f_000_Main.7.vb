@@ -152,16 +152,14 @@ ExitProc:
 
     Private Sub btnExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExit.Click
 
-        ' The user must confirm only when My list is selected. Disabling the form blocks further
-        ' clicks while it closes.
+        ' The user must confirm only when My list is selected. The form is not disabled before it
+        ' closes: Mono does not close a disabled form.
         If optMyList.Checked Then
             Select Case MsgEx(x8(57), enmMsgTypes.mQuestion, FCX, FCY, x8(59), enmColorTheme.Metalic)
                 Case enmMsgResult.mYes
-                    Me.Enabled = False
                     Me.Close()
             End Select
         Else
-            Me.Enabled = False
             Me.Close()
         End If
 

@@ -210,13 +210,13 @@ CreateUser:
                                     Else
                                         MsgEx("Няма регистриран потребителски код!" & vbCrLf & "Програмата ще се затвори.", _
                                         m_Messages.enmMsgTypes.mWarning, FCX, FCY, "", enmColorTheme.Metalic)
+                                        m_Common.sTmp = "UPDATE Users SET LastUpdate = getdate() WHERE Id = " & m_Common.UserID.ToString()
+                                        Call m_Common.ExecuteNonQueryCommand(m_Common.sTmp, Nothing, 0)
                                         m_Common.UserID = Nothing
                                         m_Common.UserName = ""
                                         m_Common.UserPass = ""
                                         m_Common.UserMail = ""
                                         m_Common.SaveRegData()
-                                        m_Common.sTmp = "UPDATE Users SET LastUpdate = getdate() WHERE Id = " & m_Common.UserID.ToString()
-                                        Call m_Common.ExecuteNonQueryCommand(m_Common.sTmp, Nothing, 0)
                                         Application.Exit()
                                         GoTo CloseAndExit
                                     End If

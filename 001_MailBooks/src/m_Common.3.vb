@@ -294,6 +294,8 @@ L2:
             sTmp = "Пользователь не опознан !"
             If DT.Rows.Count = 0 Then
                 MsgEx(sTmp, enmMsgTypes.mWarning, f_000_Main.FCX, f_000_Main.FCY, "", enmColorTheme.Metalic)
+                ' A saved login that is not recognised signs in again from the start (UserID 0).
+                UserID = 0
                 With f_010_Login
                     .txtUserName.Text = UserName
                     .txtUserPass.Text = UserPass
@@ -312,6 +314,7 @@ L2:
                 PM = DeCryptor(CStr(C("Cmail")), CryptoKey)
                 If UserName.ToUpper <> UCase(C.Item("UserName")) OrElse UserPass <> PP OrElse UserMail <> PM Then
                     MsgEx(sTmp, enmMsgTypes.mWarning, f_000_Main.FCX, f_000_Main.FCY, "", enmColorTheme.Metalic)
+                    UserID = 0
                     With f_010_Login
                         .txtUserName.Text = UserName
                         .txtUserPass.Text = UserPass

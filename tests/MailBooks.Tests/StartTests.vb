@@ -1,0 +1,256 @@
+Imports System.Data
+Imports System.Reflection
+Imports MailBooks
+
+''' <summary>
+''' Issue 4: the start of MailBooks (f_000_Main's Load and Shown as the program joins them), the sign-in through
+''' f_010_Login (LogUser), registration, a refused password, the account change and the exit, against the servers
+''' of stubs/. The program runs as it does from its start (Application.Run of the main form); timers on the same
+''' message loop act as the user on each window once it is on screen.
+''' </summary>
+Public Class StartTests
+
+    Private Const Key As String = "MailBooksKey"
+
+    ''' <summary>
+    ''' A timer that, once a visible form of type T is open, runs Act on it once (Act must end what it opened). A
+    ''' failing Act closes the form; the failure is rethrown by Dispose.
+    ''' </summary>
+    Private Class OnForm(Of T As Form)
+        Implements IDisposable
+        Private ReadOnly Tmr As New Timer With {.Interval = 150}
+        Private Failure As Exception = Nothing
+        Public Done As Boolean = False
+
+        Public Sub New(ByVal Act As Action(Of T), Optional ByVal Ready As Func(Of T, Boolean) = Nothing)
+            AddHandler Tmr.Tick, Sub()
+                                     Dim F As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
+                                     If F Is Nothing OrElse (Ready IsNot Nothing AndAlso Not Ready(F)) Then Return
+                                     Tmr.Stop()
+                                     Done = True
+                                     Try
+                                         Act(F)
+                                     Catch ex As Exception
+                                         Failure = ex
+                                         F.Close()
+                                     End Try
+                                 End Sub
+            Tmr.Start()
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Tmr.Dispose()
+            If Failure IsNot Nothing Then Throw New Exception("Acting on " & GetType(T).Name & " failed", Failure)
+        End Sub
+    End Class
+
+    ''' <summary>The main window once the start has shown its list (the rows of the main list in the grid).</summary>
+    Private Shared Function Started(ByVal F As f_000_Main) As Boolean
+        Return F.dgvBooks.Rows.Count > 0 AndAlso F.dgvBooks.Tag IsNot Nothing AndAlso CInt(F.dgvBooks.Tag) = 0
+    End Function
+
+    ''' <summary>Runs the program from its start form until the form closes; a watchdog ends a start that hangs.</summary>
+    Private Shared Sub RunProgram()
+        m_Common.UserID = 0
+        Dim Watchdog As New Timer With {.Interval = 60000}
+        AddHandler Watchdog.Tick, Sub()
+                                      Watchdog.Stop()
+                                      For Each F As Form In Application.OpenForms.Cast(Of Form)().Reverse().ToList()
+                                          F.Close()
+                                      Next
+                                  End Sub
+        Watchdog.Start()
+        Try
+            Application.Run(MailBooks.My.MyProject.Forms.f_000_Main)
+        Finally
+            Watchdog.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>A login saved as the program saves it after a sign-in (SaveRegData).</summary>
+    Private Shared Sub SaveLogin(ByVal Id As Integer, ByVal Name As String, ByVal Pass As String, ByVal Mail As String)
+        m_Common.UserID = Id : m_Common.UserName = Name : m_Common.UserPass = Pass : m_Common.UserMail = Mail
+        m_Common.SaveRegData()
+    End Sub
+
+    Private Shared Sub ClearLogin()
+        Try
+            DeleteSetting("MailBooks", "Login")
+        Catch
+        End Try
+    End Sub
+
+    Private Shared Function Query(ByVal Sql As String) As DataTable
+        Dim T As DataTable = Nothing
+        Assert.True(m_Common.OpenDataBase())
+        Try
+            Assert.True(m_Common.OpenTable(T, Sql))
+        Finally
+            m_Common.CloseDataBase(m_Common.DB)
+        End Try
+        Return T
+    End Function
+
+    ''' <summary>The highest log row now, so that a test sees only the rows its run writes.</summary>
+    Private Shared Function LastLogID() As Integer
+        Return CInt(Query("SELECT COALESCE(MAX(LogID), 0) FROM ActionsLogMB").Rows(0)(0))
+    End Function
+
+    ''' <summary>The satellites (Agent.exe) started from the program's folder.</summary>
+    Private Shared Function Satellites() As List(Of Integer)
+        Dim Ids As New List(Of Integer)
+        For Each P As Process In Process.GetProcessesByName("Agent")
+            Try
+                If IO.File.ReadAllText("/proc/" & P.Id & "/cmdline").StartsWith(Application.StartupPath) Then Ids.Add(P.Id)
+            Catch
+            End Try
+        Next
+        Return Ids
+    End Function
+
+    Private Shared Sub FillLogin(ByVal F As f_010_Login, ByVal Name As String, ByVal Pass As String, ByVal Mail As String)
+        F.txtUserName.Text = Name
+        F.txtUserPass.Text = Pass
+        F.txtMail.Text = Mail
+        F.btnOK.RaiseEventClick()
+    End Sub
+
+    <Fact>
+    Public Sub Start_SavedDeveloperLogin_ShowsMainListWritesStartRowAndStartsSatellite()
+        SaveLogin(1, "Developer1", "Dev1Pass", "dev1@mailbooks.test")
+        Dim FirstLog As Integer = LastLogID()
+        Dim Rows As Integer = -1, Title As String = "", Version As String = "", Agents As New List(Of Integer)
+        Using Dialog As New OnForm(Of f_010_Login)(Sub(f) f.btnExit.RaiseEventClick()),
+              Main As New OnForm(Of f_000_Main)(Sub(f)
+                                                    Rows = f.dgvBooks.Rows.Count
+                                                    Title = f.Text
+                                                    Version = f.ProductVersion
+                                                    Agents = Satellites()
+                                                    f.btnExit.RaiseEventClick()
+                                                End Sub, AddressOf Started)
+            RunProgram()
+            Assert.False(Dialog.Done, "the saved login signs in without the dialog")
+        End Using
+        Assert.Equal(1, m_Common.UserID)
+        Assert.Equal(CInt(Query("SELECT COUNT(*) FROM MainList").Rows(0)(0)), Rows)
+        Assert.EndsWith("[ Χρήστης:Developer1]", Title)
+        Assert.NotEmpty(Agents)
+        Dim Log As DataTable = Query("SELECT * FROM ActionsLogMB WHERE LogID > " & FirstLog & " AND UserID = 1 AND Access = 'Δείξε'")
+        Assert.Equal("0", Log.Rows(0)("RCTS"))
+        Assert.Equal(Version, Log.Rows(0)("AppVer"))
+        Assert.False(String.IsNullOrEmpty(Log.Rows(0)("TryDate").ToString))
+    End Sub
+
+    <Fact>
+    Public Sub SignIn_DialogWithDeveloperAccount_SavesTheLoginAndStarts()
+        ClearLogin()
+        Dim Rows As Integer = -1
+        Using Dialog As New OnForm(Of f_010_Login)(Sub(f) FillLogin(f, "Developer3", "Dev3Pass", "dev3@mailbooks.test")),
+              Main As New OnForm(Of f_000_Main)(Sub(f)
+                                                    Rows = f.dgvBooks.Rows.Count
+                                                    f.btnExit.RaiseEventClick()
+                                                End Sub, AddressOf Started)
+            RunProgram()
+            Assert.True(Dialog.Done)
+        End Using
+        Assert.Equal(3, m_Common.UserID)
+        Assert.True(Rows > 0)
+        Assert.Equal("3", GetSetting("MailBooks", "Login", "UserID", ""))
+        Assert.Equal("Developer3", ms_Crypto.DeCryptor(GetSetting("MailBooks", "Login", "UserName", ""), Key))
+    End Sub
+
+    <Fact>
+    Public Sub Register_NewUser_IsSavedThenStoppedByTheInstallFolderGate()
+        ClearLogin()
+        Dim Name As String = "H5Reg" & (Now.Ticks Mod 1000000000).ToString
+        Dim NextId As Integer = CInt(Query("SELECT MAX(Id) + 1 FROM Users").Rows(0)(0))
+        Dim FirstLog As Integer = LastLogID()
+        Dim Gate As String = ""
+        Using Dialog As New OnForm(Of f_010_Login)(Sub(f) FillLogin(f, Name, "NewPass7", Name.ToLower & "@mailbooks.test")),
+              Message As New OnForm(Of fs_Messages)(Sub(f)
+                                                        Gate = f.MsgText
+                                                        f.Close()
+                                                    End Sub, Function(f) Dialog.Done)
+            RunProgram()
+        End Using
+        Assert.StartsWith("Το Πρόγραμμα δεν είναι ρυθμισμένο να τρέχει στο Φάκελο", Gate)
+        Dim U As DataRow = Query("SELECT * FROM Users WHERE UpCUserName = '" & Name.ToUpper & "'").Rows(0)
+        Assert.Equal(NextId, CInt(U("Id")))
+        Assert.Equal(NextId, m_Common.UserID)
+        Assert.NotEqual("NewPass7", U("UserPass"))
+        Assert.Equal("NewPass7", ms_Crypto.DeCryptor(U("UserPass"), Key))
+        Assert.Equal(Name.ToLower & "@mailbooks.test", ms_Crypto.DeCryptor(U("UserEMail"), Key))
+        Assert.Equal(0, Query("SELECT * FROM ActionsLogMB WHERE LogID > " & FirstLog & " AND UserID = " & NextId & " AND Access <> 'LogOff'").Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub SignIn_WrongPassword_IsRefusedAndCancelEndsTheProgram()
+        ClearLogin()
+        Dim Refused As String = "", StillOpen As Boolean = False
+        Using Message As New OnForm(Of fs_Messages)(Sub(f)
+                                                        Refused = f.MsgText
+                                                        f.Close()
+                                                    End Sub),
+              Dialog As New OnForm(Of f_010_Login)(Sub(f)
+                                                       FillLogin(f, "Developer1", "Wrong1Pass", "dev1@mailbooks.test")
+                                                       StillOpen = f.Visible
+                                                       f.btnExit.RaiseEventClick()
+                                                   End Sub)
+            RunProgram()
+        End Using
+        Assert.StartsWith("Вече има регистрирана потребител с имена Developer1.", Refused)
+        Assert.True(StillOpen, "the dialog stays open after the refusal")
+        Assert.Equal(0, m_Common.UserID)
+    End Sub
+
+    <Fact>
+    Public Sub AccountChange_UpdatesTheSignedInUsersRow()
+        ' A user of its own (MAX(Id)+1), signed in as after LogUser.
+        Dim Id As Integer = CInt(Query("SELECT MAX(Id) + 1 FROM Users").Rows(0)(0))
+        Dim Name As String = "H5Acc" & Id.ToString
+        Assert.True(m_Common.OpenDataBase())
+        Assert.Equal(1, m_Common.ExecuteNonQueryCommand("INSERT INTO Users (Id, UserName, UserPass, UserEMail) VALUES (" & Id & ", '" & Name &
+                                                        "', '" & ms_Crypto.EnCryptor("OldPass1", Key) & "', '" & ms_Crypto.EnCryptor("old@mailbooks.test", Key) & "')"))
+        m_Common.CloseDataBase(m_Common.DB)
+        m_Common.UserID = Id : m_Common.UserName = Name : m_Common.UserPass = "OldPass1" : m_Common.UserMail = "old@mailbooks.test"
+        Dim Shown As String = ""
+        Using Dialog As New OnForm(Of f_010_Login)(Sub(f)
+                                                       Shown = f.txtUserName.Text
+                                                       FillLogin(f, Name & "x", "NewPass2", "new@mailbooks.test")
+                                                   End Sub)
+            MailBooks.My.MyProject.Forms.f_000_Main.btnAccount.RaiseEventClick()
+        End Using
+        Assert.Equal(Name, Shown)
+        Assert.Equal(Id, m_Common.UserID)
+        Dim U As DataRow = Query("SELECT * FROM Users WHERE Id = " & Id).Rows(0)
+        Assert.Equal(Name & "x", U("UserName"))
+        Assert.Equal("NewPass2", ms_Crypto.DeCryptor(U("UserPass"), Key))
+        Assert.Equal("new@mailbooks.test", ms_Crypto.DeCryptor(U("UserEMail"), Key))
+        ' LogUser's names for the same account follow (Cpass/Cmail are what a saved login is checked against).
+        Assert.Equal(U("UserPass"), U("Cpass"))
+        Assert.Equal(U("UserEMail"), U("Cmail"))
+        Assert.Equal("NewPass2", ms_Crypto.DeCryptor(GetSetting("MailBooks", "Login", "UserPass", ""), Key))
+    End Sub
+
+    <Fact>
+    Public Sub Exit_WithEsc_WritesLogOffClosesTheDatabaseAndEndsTheSatellite()
+        SaveLogin(1, "Developer1", "Dev1Pass", "dev1@mailbooks.test")
+        SaveSetting("MailBooks", "Stop", "Count", "5")
+        Dim FirstLog As Integer = LastLogID()
+        Dim Agents As New List(Of Integer)
+        Using Main As New OnForm(Of f_000_Main)(Sub(f)
+                                                    Agents = Satellites()
+                                                    GetType(Control).GetMethod("OnKeyUp", BindingFlags.Instance Or BindingFlags.NonPublic).
+                                                        Invoke(f, New Object() {New KeyEventArgs(Keys.Escape)})
+                                                End Sub, AddressOf Started)
+            RunProgram()
+        End Using
+        Assert.Equal(ConnectionState.Closed, m_Common.DB.State)
+        Assert.Equal("0", GetSetting("MailBooks", "Stop", "Count", ""))
+        Assert.NotEmpty(Query("SELECT * FROM ActionsLogMB WHERE LogID > " & FirstLog & " AND UserID = 1 AND Access = 'LogOff'").Rows)
+        Assert.NotEmpty(Agents)
+        Threading.Thread.Sleep(500)
+        Assert.Empty(Satellites().Intersect(Agents))
+    End Sub
+
+End Class
