@@ -10,14 +10,15 @@ root="$(dirname "$here")"
 run=/tmp/mailbooks-mariadb
 data="$run/data"; sock="$run/mysqld.sock"; pidf="$run/mysqld.pid"
 
-if [ -f "$pidf" ]; then
-  pid="$(cat "$pidf")"
-  if kill -0 "$pid" 2>/dev/null; then
-    kill "$pid"
-    for _ in $(seq 1 100); do kill -0 "$pid" 2>/dev/null || break; sleep 0.1; done
-    kill -0 "$pid" 2>/dev/null && kill -9 "$pid"
-  fi
-fi
+# The previous instance: the mariadbd started on this data folder (found by its command line, so that one whose
+# folder was already removed is found too).
+for c in /proc/[0-9]*/cmdline; do
+  { tr '\0' ' ' <"$c"; } 2>/dev/null | grep -q -- "^mariadbd .*--datadir=$data " || continue
+  pid="${c#/proc/}"; pid="${pid%/cmdline}"
+  kill "$pid" 2>/dev/null || true
+  for _ in $(seq 1 100); do kill -0 "$pid" 2>/dev/null || break; sleep 0.1; done
+  kill -0 "$pid" 2>/dev/null && kill -9 "$pid"
+done
 # A MariaDB that the Debian package started as a service would hold the port: ask it to shut down.
 if [ -S /run/mysqld/mysqld.sock ]; then
   mariadb-admin --no-defaults --socket=/run/mysqld/mysqld.sock -uroot shutdown >/dev/null 2>&1 || true
