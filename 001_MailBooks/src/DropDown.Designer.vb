@@ -106,42 +106,36 @@ Partial Class DropDown
         '
         Me.Col0.HeaderText = ""
         Me.Col0.Name = "Col0"
-        Me.Col0.Width = 0
         Me.Col0.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable
         '
         'Col1
         '
         Me.Col1.HeaderText = ""
         Me.Col1.Name = "Col1"
-        Me.Col1.Width = 0
         Me.Col1.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable
         '
         'Col2
         '
         Me.Col2.HeaderText = ""
         Me.Col2.Name = "Col2"
-        Me.Col2.Width = 0
         Me.Col2.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable
         '
         'Col3
         '
         Me.Col3.HeaderText = ""
         Me.Col3.Name = "Col3"
-        Me.Col3.Width = 0
         Me.Col3.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable
         '
         'Col4
         '
         Me.Col4.HeaderText = ""
         Me.Col4.Name = "Col4"
-        Me.Col4.Width = 0
         Me.Col4.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable
         '
         'Col5
         '
         Me.Col5.HeaderText = ""
         Me.Col5.Name = "Col5"
-        Me.Col5.Width = 0
         Me.Col5.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable
         '
         'tmrFocus

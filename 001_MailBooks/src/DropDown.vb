@@ -145,14 +145,13 @@ Public Class DropDown
         ' A width of 0 hides the column. Col1's final width is set later by Load_DDG or
         ' Filter_DDG.
         If DDS.ColWidth(0) = 0 Then
-            Col0.Width = 0
             Col0.Visible = False
         Else
             Col0.Width = DDS.ColWidth(0)
         End If
 
         If DDS.ColWidth(1) = 0 Then
-            If Col0.Width = 0 Then
+            If Not Col0.Visible Then
                 Col2.Width = DGV.Width - 2
             Else
                 Col2.Width = DGV.Width - Col1.Width - 2
@@ -161,25 +160,21 @@ Public Class DropDown
             Col1.Width = DDS.ColWidth(1)
         End If
         If DDS.ColWidth(2) = 0 Then
-            Col2.Width = 0
             Col2.Visible = False
         Else
             Col2.Width = DDS.ColWidth(2)
         End If
         If DDS.ColWidth(3) = 0 Then
-            Col3.Width = 0
             Col3.Visible = False
         Else
             Col3.Width = DDS.ColWidth(3)
         End If
         If DDS.ColWidth(4) = 0 Then
-            Col4.Width = 0
             Col4.Visible = False
         Else
             Col4.Width = DDS.ColWidth(4)
         End If
         If DDS.ColWidth(5) = 0 Then
-            Col5.Width = 0
             Col5.Visible = False
         Else
             Col5.Width = DDS.ColWidth(5)

@@ -86,6 +86,7 @@ Public Class RForm
     Public Sub New()
         MyBase.New()
         Me.FormBorderStyle = Windows.Forms.FormBorderStyle.None
+        Me.MaximizeBox = False
         Me.SetStyle(ControlStyles.ResizeRedraw Or ControlStyles.OptimizedDoubleBuffer Or ControlStyles.AllPaintingInWmPaint, True)
         SetPadding()
     End Sub
@@ -169,6 +170,17 @@ Public Class RForm
         End Get
         Set(ByVal value As Color)
             mButtonsForeColorOver = value
+            Invalidate()
+        End Set
+    End Property
+
+    <DefaultValue(False)> _
+    Public Shadows Property MaximizeBox() As Boolean
+        Get
+            Return MyBase.MaximizeBox
+        End Get
+        Set(ByVal value As Boolean)
+            MyBase.MaximizeBox = value
             Invalidate()
         End Set
     End Property
