@@ -91,6 +91,11 @@ Public Class RForm
         SetPadding()
     End Sub
 
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then TTClose.Dispose()
+        MyBase.Dispose(disposing)
+    End Sub
+
 #Region "Properties"
     ''' <summary>
     ''' Screen X of the form's centre. Callers set it before showing a form to centre it there; once
