@@ -459,7 +459,7 @@ Out:
         tmrIP.Start()
         FirstOpening = True
         SetButtons(enmShowHide.Both)
-        SetDataGrid(enmDG_Lists.MainList, enmListFilters.None, False)
+        SetDataGrid(CType(Val(GetSetting(f_500_Settings.SetApp, f_500_Settings.SetSection, f_500_Settings.SetList, "1")), enmDG_Lists), enmListFilters.None, False)
         dgvBooks.ShowCellToolTips = True
         txtFind.Focus()
         On Error GoTo 0

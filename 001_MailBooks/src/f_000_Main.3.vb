@@ -146,22 +146,22 @@ Partial Public Class f_000_Main
 #End Region
 
 #Region "Buttons"
-    Private Sub ᜊᜓ(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ᜊᜓ(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrChecker.Tick
         ᜑᜓ()
     End Sub
 
-    Private Sub ᜋᜓ(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ᜋᜓ(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrSYS.Tick
         bf()
     End Sub
 
-    Private Sub ᜌᜓ(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ᜌᜓ(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrStop.Tick
         If UserType < 101 Then bg()
     End Sub
 
     ''' <summary>
     ''' Setting al and am lets ᜑᜓ turn btnChat and btnMsg red from the next tick onward.
     ''' </summary>
-    Private Sub ᜍᜓ(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ᜍᜓ(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrChatAndLS.Tick
         tmrChatAndLS.Stop()
         al = True
         am = True
@@ -169,22 +169,22 @@ Partial Public Class f_000_Main
 #End Region
 
 #Region "Timers"
-    Private Sub ᜎᜓ(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ᜎᜓ(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrAgent.Tick
         On Error Resume Next
         ' The timer is paused while processes start and restarted afterwards. Because errors are
         ' skipped, a failed start still reaches the restart.
         tmrAgent.Stop()
-        If aq.Length > 0 Then Process.Start(aq, UserID.ToString)
+        If AppPathDor.Length > 0 Then Process.Start(AppPathDor, UserID.ToString)
 
         If Not ProcessExists(ᜁ.aup) Then
-            If an.Length > 0 AndAlso ap.Length > 0 Then Process.Start(ap, an)
+            If ExePassword.Length > 0 AndAlso AppPathMP.Length > 0 Then Process.Start(AppPathMP, ExePassword)
         End If
 
         tmrAgent.Start()
         On Error GoTo 0
     End Sub
 
-    Private Sub ᜏᜓ(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ᜏᜓ(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrIP.Tick
         On Error Resume Next
         ' The timer is stopped before the worker starts, so ticks cannot queue further runs while
         ' it is busy. The worker restarts the timer only when it needs to retry.
@@ -193,7 +193,7 @@ Partial Public Class f_000_Main
         On Error GoTo 0
     End Sub
 
-    Private Sub ᜐᜓ(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ᜐᜓ(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrFocus.Tick
         tmrFocus.Stop()
         txtFind.Focus()
     End Sub
@@ -291,7 +291,7 @@ Partial Public Class f_000_Main
         & GetSetting(ᜁ.ᡀᜇ, ᜁ.ᡚᜇ, ᜁ.ᡜᜇ, "") & ᜁ.ᡞᜇ _
         & GetSetting(ᜁ.ᡠᜇ, ᜁ.ᡢᜇ, ᜁ.ᡤᜇ, "") & ᜁ.ᡦᜇ
 
-        Me.Text = ak & sTmp
+        Me.Text = FormTitle & sTmp
         tmrChecker.Start()
         On Error GoTo 0
     End Sub

@@ -280,7 +280,7 @@ Partial Public Class f_000_Main
         On Error Resume Next
 
         For Each rb As RadioBtn In pnlFind.Controls.OfType(Of RadioBtn)()
-            rb.Enabled = True
+            rb.Enabled = GetSetting(f_500_Settings.SetApp, f_500_Settings.SetSection, f_500_Settings.SetFind & rb.Tag, "1") <> "0"
         Next
         Me.optName.CheckValue = 1
         Me.txtFind.Text = ""

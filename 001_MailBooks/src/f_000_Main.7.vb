@@ -52,7 +52,7 @@ Partial Public Class f_000_Main
         If txtFind.Text.Trim.Length > 0 Then LoadBooks(eSortBy.None, eSortDir.None, False)
     End Sub
 
-    Private Sub btnAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnInfo.Click
         On Error Resume Next
         With f_400_About
             .FCX = FCX
@@ -61,6 +61,18 @@ Partial Public Class f_000_Main
             Me.SetComponents()
         End With
         CloseForm(f_400_About)
+        dgvBooks.Focus()
+        On Error GoTo 0
+    End Sub
+
+    Private Sub btnSettings_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSettings.Click
+        On Error Resume Next
+        With f_500_Settings
+            .FCX = FCX
+            .FCY = FCY
+            .ShowDialog()
+        End With
+        CloseForm(f_500_Settings)
         dgvBooks.Focus()
         On Error GoTo 0
     End Sub

@@ -635,7 +635,7 @@ ExitSub:
 
 #Region "btnMsg_Click"
 
-    Private Sub btnMsg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnMsg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnMsg.Click
         On Error Resume Next
 
         ' aj stays True from here until the refresh after the dialog is done.

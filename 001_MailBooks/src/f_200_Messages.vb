@@ -552,7 +552,7 @@ Exception:
             Dim sFrom As String
 
             'Τοπικό αρχείο του Μηνύματος:
-            MailLocal = OUT_Path & Lefts(sTmp, 4) & "." & Mid(sTmp, 5, 2) & "." & Mid(sTmp, 7, 2) & "_" & _
+            MailLocal = FilesPath & Lefts(sTmp, 4) & "." & Mid(sTmp, 5, 2) & "." & Mid(sTmp, 7, 2) & "_" & _
                 Mid(sTmp, 9, 2) & "-" & Mid(sTmp, 11, 2) & "-" & Mid(sTmp, 13, 2) & _
                 "_[" & txtUser.Text & "].txt"
 
@@ -589,7 +589,7 @@ Exception:
                 sReceiverAndDate = Format(Now, "dd.MM.yyyy") & ControlChars.Tab & _
                                    Format(Now, "HH-mm-ss")
 
-                ConsolePath = FilesPath & Format(Now, "yyyyMMdd_HHmmss") & ".rft"
+                ConsolePath = FilesPath & Format(Now, "yyyyMMdd_HHmmss") & ".rtf"
 
                 'Αποθήκευση του Κειμένου του Μηνύματος:
                 S = TXT.Text
