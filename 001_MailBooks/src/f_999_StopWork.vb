@@ -20,15 +20,21 @@ Public Class f_999_StopWork
         btnOK.Select()
     End Sub
 
+    ' The main form is enabled before it is closed and this screen closes with it: under Mono a form that this
+    ' modal screen disables ignores Close, and the screen outlives its owner.
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         ' Both timers stop first so no tick calls Close again.
         tmrExit.Stop()
         tmrTime.Stop()
+        f_000_Main.Enabled = True
         f_000_Main.Close()
+        Me.Close()
     End Sub
 
     Private Sub tmrExit_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrExit.Tick
+        f_000_Main.Enabled = True
         f_000_Main.Close()
+        Me.Close()
     End Sub
 
     Private Sub tmrTime_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrTime.Tick

@@ -1,0 +1,266 @@
+Imports System.Reflection
+Imports MailBooks
+
+''' <summary>
+''' Issue 9: messages, the server notices and the main window's timers, About and Settings, each reached from
+''' f_000_Main as the program joins it, signed in as a developer account.
+''' </summary>
+Public Class Issue9Tests
+
+    ''' <summary>
+    ''' Starts a timer that, once a form of type T is shown, runs Act on it (which must end the dialog). A failing
+    ''' Act closes the form and its exception is rethrown by the returned scope.
+    ''' </summary>
+    Private Class WhenShown(Of T As Form)
+        Implements IDisposable
+        Private ReadOnly Tmr As New Timer With {.Interval = 100}
+        Private Failure As Exception = Nothing
+
+        Public Sub New(ByVal Act As Action(Of T))
+            AddHandler Tmr.Tick, Sub()
+                                     Dim F As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
+                                     If F Is Nothing Then Return
+                                     Tmr.Stop()
+                                     Try
+                                         Act(F)
+                                     Catch ex As Exception
+                                         Failure = ex
+                                         F.Close()
+                                     End Try
+                                 End Sub
+            Tmr.Start()
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Tmr.Dispose()
+            If Failure IsNot Nothing Then Throw New Exception("Acting on " & GetType(T).Name & " failed", Failure)
+        End Sub
+    End Class
+
+    Private Shared ReadOnly Accounts As New Dictionary(Of Integer, String()) From {
+        {1, {"Developer1", "Dev1Pass", "dev1@mailbooks.test"}}, {3, {"Developer3", "Dev3Pass", "dev3@mailbooks.test"}}}
+
+    ''' <summary>
+    ''' Starts the main window as the program does, signed in from the saved login of developer account Id; the
+    ''' satellite stand-in goes beside the runner (StartPath). Returns once the window is shown.
+    ''' </summary>
+    Private Shared Function StartMain(ByVal Id As Integer) As f_000_Main
+        Dim Agent As String = IO.Path.Combine(Application.StartupPath, "Agent.exe")
+        If Not IO.File.Exists(Agent) Then IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Agent.exe"), Agent)
+        m_Common.UserID = Id : m_Common.UserName = Accounts(Id)(0) : m_Common.UserPass = Accounts(Id)(1) : m_Common.UserMail = Accounts(Id)(2)
+        m_Common.SaveRegData()
+        m_Common.UserID = 0
+        Dim F As f_000_Main = MailBooks.My.MyProject.Forms.f_000_Main
+        F.Show()
+        For i As Integer = 1 To 20 : Application.DoEvents() : Threading.Thread.Sleep(20) : Next
+        Assert.True(F.Visible AndAlso m_Common.UserID = Id, "the main window did not start")
+        Return F
+    End Function
+
+    ''' <summary>Runs a private handler of the main window, as its event does.</summary>
+    Private Shared Sub Run(ByVal F As f_000_Main, ByVal Name As String)
+        GetType(f_000_Main).GetMethod(Name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(F, New Object() {F, EventArgs.Empty})
+    End Sub
+
+    ''' <summary>The names of the messages waiting in the MB_Messages account of the server.</summary>
+    Private Shared Function ServerMessages() As List(Of String)
+        Using Client As New Limilabs.FTP.Client.Ftp
+            Client.Mode = Limilabs.FTP.Client.FtpMode.Passive
+            Client.Connect(HiddenStrings.ServerIP, 21)
+            Client.Login(HiddenStrings.MB_Messages, HiddenStrings.PassMSG)
+            Return Client.GetList().Select(Function(i) i.Name).ToList()
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub Message_FromDeveloper1_ReachesDeveloper3()
+        Dim Text As String = "H10 message " & Now.Ticks.ToString
+        Dim F As f_000_Main = StartMain(1)
+        Try
+            ' Developer1 picks the addressee from the users' list (SelUserName) and sends.
+            Using New WhenShown(Of f_200_Messages)(Sub(m)
+                                                       Using New WhenShown(Of fs_ListerEx)(Sub(l)
+                                                                                               l.txtFind.Text = "Developer3"
+                                                                                               l.btnOK.RaiseEventClick()
+                                                                                           End Sub)
+                                                           m.btnUser.RaiseEventClick()
+                                                       End Using
+                                                       m.TXT.Text = Text
+                                                       m.btnSend.RaiseEventClick()
+                                                       m.btnExit.RaiseEventClick()
+                                                   End Sub)
+                F.btnMsg.RaiseEventClick()
+            End Using
+        Finally
+            F.Close()
+        End Try
+        Assert.Contains(ServerMessages(), Function(n) n.StartsWith("0000000001_0000000003_"))
+
+        Dim Conversation As String = ""
+        F = StartMain(3)
+        Try
+            Using New WhenShown(Of f_200_Messages)(Sub(m)
+                                                       Conversation = m.RTB.Text
+                                                       m.btnExit.RaiseEventClick()
+                                                   End Sub)
+                F.btnMsg.RaiseEventClick()
+            End Using
+        Finally
+            F.Close()
+        End Try
+        Assert.Contains(Text, Conversation)
+        ' The day's file is named by the server's date (yyyy.MM.dd.rtf): the one written last.
+        Dim DayName As String = IO.Directory.GetFiles(m_Common.StartPath & "Messages", "????.??.??.rtf").OrderBy(Function(n) IO.File.GetLastWriteTime(n)).Last()
+        Dim DayFile As New RichTextBox With {.Rtf = IO.File.ReadAllText(DayName)}
+        Assert.Contains(Text, DayFile.Text)
+        Assert.DoesNotContain(ServerMessages(), Function(n) n.StartsWith("0000000001_0000000003_"))
+    End Sub
+
+    <Fact>
+    Public Sub Message_ToSelf_IsRefused()
+        Dim Warning As String = ""
+        Dim F As f_000_Main = StartMain(3)
+        Try
+            Using New WhenShown(Of f_200_Messages)(Sub(m)
+                                                       m.txtUser.Text = "Developer3"
+                                                       m.txtUser.Tag = 3
+                                                       m.TXT.Text = "to myself"
+                                                       Using New WhenShown(Of fs_Messages)(Sub(w)
+                                                                                               Warning = w.RTB.Text
+                                                                                               w.Close()
+                                                                                           End Sub)
+                                                           m.btnSend.RaiseEventClick()
+                                                       End Using
+                                                       m.btnExit.RaiseEventClick()
+                                                   End Sub)
+                F.btnMsg.RaiseEventClick()
+            End Using
+        Finally
+            F.Close()
+        End Try
+        Assert.Equal("T226", Warning.Trim)
+        Assert.DoesNotContain(ServerMessages(), Function(n) n.StartsWith("0000000003_0000000003_"))
+    End Sub
+
+    <Fact>
+    Public Sub Checker_PaintsTheFlaggedButtonRed()
+        Dim F As f_000_Main = StartMain(1)
+        Try
+            SaveSetting("MailBooks", "Flags", "Requests", "0")
+            Run(F, "ᜊᜓ")
+            Assert.Equal(Color.Black, F.btnRequests.ForeColor)
+            SaveSetting("MailBooks", "Flags", "Requests", "1")
+            Run(F, "ᜊᜓ")
+            Assert.Equal(Color.Red, F.btnRequests.ForeColor)
+            Assert.StartsWith("Ο Αρχειοθέτης", F.Text)
+            Assert.Contains("Developer1", F.Text)
+        Finally
+            SaveSetting("MailBooks", "Flags", "Requests", "0")
+            F.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ServerNotice_IsShownOnce()
+        Dim Stem As String = "H10Notice" & Now.Ticks.ToString
+        Dim Folder As String = IO.Path.Combine(If(Environment.GetEnvironmentVariable("MB_FTP_ROOT"), "/tmp/mailbooks-ftp"), "data", "MB_Sys", "Info")
+        IO.Directory.CreateDirectory(Folder)
+        IO.File.WriteAllText(IO.Path.Combine(Folder, Stem & ".rtf"), "{\rtf1\ansi Server notice " & Stem & "\par}")
+        Dim Seen As New List(Of String)
+        Dim Closer As New Timer With {.Interval = 100}
+        AddHandler Closer.Tick, Sub()
+                                    For Each I As f_810_Information In Application.OpenForms.OfType(Of f_810_Information)().Where(Function(x) x.Visible).ToList()
+                                        Seen.Add(I.RTB.Text.Trim)
+                                        I.btnExit.RaiseEventClick()
+                                    Next
+                                End Sub
+        Dim F As f_000_Main = StartMain(1)
+        Try
+            SaveSetting("MailBooks", "Sys", "AgentInfo", Stem)
+            SaveSetting("MailBooks", "Sys", "Info", "1")
+            Closer.Start()
+            Run(F, "ᜊᜓ")
+            Assert.True(F.tmrSYS.Enabled)
+            Run(F, "ᜋᜓ")
+            Run(F, "ᜋᜓ")
+        Finally
+            Closer.Dispose()
+            SaveSetting("MailBooks", "Sys", "AgentInfo", "")
+            F.Close()
+            IO.File.Delete(m_Common.StartPath & "Resources\" & Stem & ".rtf")
+            IO.File.Delete(IO.Path.Combine(Folder, Stem & ".rtf"))
+        End Try
+        Assert.Equal({"Server notice " & Stem}, Seen)
+    End Sub
+
+    <Fact>
+    Public Sub StopWork_ClosesTheProgramWhenItsTimeRunsOut()
+        Dim Closed As Boolean = False, Shown As Boolean = False
+        Dim F As f_000_Main = StartMain(3)
+        AddHandler F.FormClosed, Sub() Closed = True
+        Dim UserType As m_Common.eUserType = m_Common.UserType
+        Try
+            ' The screen stops ordinary users (developers are exempt): the session runs as one.
+            m_Common.UserType = m_Common.eUserType.User
+            SaveSetting("MailBooks", "Stop", "Count", "1")
+            Run(F, "ᜊᜓ")
+            Assert.True(F.tmrStop.Enabled)
+            Using New WhenShown(Of f_999_StopWork)(Sub(s)
+                                                       Shown = True
+                                                       s.tmrExit.Stop() : s.tmrExit.Interval = 300 : s.tmrExit.Start() ' its 90 seconds, shortened
+                                                   End Sub)
+                Run(F, "ᜌᜓ")
+            End Using
+        Finally
+            m_Common.UserType = UserType
+            If Not Closed Then F.Close()
+        End Try
+        Assert.True(Shown)
+        Assert.True(Closed)
+        Assert.Equal("0", GetSetting("MailBooks", "Stop", "Count", ""))
+    End Sub
+
+    <Fact>
+    Public Sub About_OpensFromItsButton()
+        Dim Version As String = "", Text As String = ""
+        Dim F As f_000_Main = StartMain(1)
+        Try
+            Using New WhenShown(Of f_400_About)(Sub(a)
+                                                    Version = a.L2.Text
+                                                    Text = a.L6.Text
+                                                    a.btnExit.RaiseEventClick()
+                                                End Sub)
+                F.btnInfo.RaiseEventClick()
+            End Using
+        Finally
+            F.Close()
+        End Try
+        Assert.Equal("VersionPrefix" & F.ProductVersion, Version)
+        Assert.Equal("AboutText", Text)
+    End Sub
+
+    <Fact>
+    Public Sub Settings_ChooseTheListShownAtStart()
+        Dim F As f_000_Main = StartMain(1)
+        Try
+            Assert.True(F.optMainList.Checked)
+            Using New WhenShown(Of f_500_Settings)(Sub(s)
+                                                       s.optFull.RaiseEventClick()
+                                                       s.chkAutor.RaiseEventClick()
+                                                       s.btnSave.RaiseEventClick()
+                                                   End Sub)
+                F.btnSettings.RaiseEventClick()
+            End Using
+            F.Close()
+            F = StartMain(1)
+            Assert.True(F.optFullList.Checked)
+            Assert.False(F.optAutor.Enabled)
+            Assert.True(F.optName.Enabled)
+        Finally
+            SaveSetting("MailBooks", "Settings", "List", "1")
+            SaveSetting("MailBooks", "Settings", "Find1", "1")
+            F.Close()
+        End Try
+    End Sub
+
+End Class
