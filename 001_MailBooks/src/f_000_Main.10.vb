@@ -94,7 +94,8 @@ Partial Public Class f_000_Main
     End Class
 
     Private NotInheritable Class FieldName
-        Friend Const CountChecked As String = "UserID"
+        ' On_chkList: the book whose entries the users' lists show (a double click on a main-list row).
+        Friend Const CountChecked As String = "BookID"
         Friend Const CountListText As String = "InfoNum"
         Friend Const CountTextPrompt As String = "Name"
         Friend Const CountTextFile As String = "Name"

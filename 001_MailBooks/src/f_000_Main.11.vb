@@ -21,26 +21,29 @@ Partial Public Class f_000_Main
             txtFormat.Text = ""
             txtLang.Text = ""
         End If
+        ' Checking a list's option shows it (its CheckedChanged handler); one already checked is shown again here.
         Select Case List
             Case enmDG_Lists.FullList
+                If optFullList.Checked Then Refresh_Grid(enmRefreshType.FullList, enmChangeLevels.None, False)
                 optFullList.Checked = True
-                Refresh_Grid(enmRefreshType.FullList, enmChangeLevels.None, False)
             Case enmDG_Lists.MyList
+                If optMyList.Checked Then Refresh_Grid(enmRefreshType.MyList, enmChangeLevels.None, False)
                 optMyList.Checked = True
-                Refresh_Grid(enmRefreshType.MyList, enmChangeLevels.None, False)
             Case Else
+                If optMainList.Checked Then Refresh_Grid(enmRefreshType.MainList, enmChangeLevels.None, False)
                 optMainList.Checked = True
-                Refresh_Grid(enmRefreshType.MainList, enmChangeLevels.None, False)
         End Select
     End Sub
 
     ''' <summary>
     ''' Shows a list (RefreshType, None keeps the current one) at a level of the history (ChangeLevel):
-    ''' the level history is kept by ReadListBooks, which takes the same three arguments.
+    ''' the level history is kept by ReadListBooks, which takes the same three arguments. A list shown
+    ''' from its start is a first entry (btnBack shows it again); a search in it adds a level.
     ''' </summary>
     Private Sub Refresh_Grid(ByVal RefreshType As enmRefreshType, ByVal ChangeLevel As enmChangeLevels, ByVal SetUserFilter As Boolean)
         If _tblBooksForView Is Nothing Then NewLevelsTable()
         If RefreshType <> enmRefreshType.None Then Enm_RefreshType = RefreshType
+        If ChangeLevel = enmChangeLevels.None Then FirstOpening = (RefreshType <> enmRefreshType.None)
         ReadListBooks(CType(RefreshType, eTypeList), CType(ChangeLevel, eTypeBookList), SetUserFilter)
     End Sub
 
@@ -54,14 +57,37 @@ Partial Public Class f_000_Main
     End Sub
 
     ''' <summary>
-    ''' Reads the list ReadListBooks has chosen into the grid: the books of one owner (0 for all), the row
-    ''' to select and the first row shown (-1 for none). These are Find's own arguments.
+    ''' Reads the list ReadListBooks has chosen into the grid: the entries of one book (0 for all), the row
+    ''' to select and the first row shown (-1 for none). These are Find's own arguments. The view decides
+    ''' the table Find searches: the main list's titles, or the users' entries (also for an owner search
+    ''' in the main list); the chosen list decides the language list.
     ''' </summary>
     Private Sub SET_BooksNeedRead(ByVal OwnerListID As Integer, ByVal RowCur As Integer, ByVal RowScroll As Integer)
-        az = _TypeList
+        az = _TypeNewList
         ay = _TypeList
         Enm_MainView = _TypeNewList
+        MarkOwnBooks()
         Find(OwnerListID, RowCur, RowScroll)
+    End Sub
+
+    ''' <summary>
+    ''' The own-book column (Own) for the signed-in user: a main-list book he has an entry of is g_04_There,
+    ''' another g_03_No (a click adds it to his library); in the users' lists his own entries are g_03_No
+    ''' (a click takes them out), the others' g_04_There.
+    ''' </summary>
+    Private Sub MarkOwnBooks()
+        On Error Resume Next
+        Dim Mine As New List(Of Integer)
+        For Each R As DataRow In DT_Full.Rows
+            If R.RowState <> DataRowState.Deleted Then
+                If CInt(R(g_027)) = UserID Then Mine.Add(CInt(R(g_00b)))
+                R(ᜁ.bch) = IIf(CInt(R(g_027)) = UserID, g_03_No, g_04_There)
+            End If
+        Next
+        For Each R As DataRow In DT_Main.Rows
+            If R.RowState <> DataRowState.Deleted Then R(ᜁ.bah) = IIf(Mine.Contains(CInt(R(g_00b))), g_04_There, g_03_No)
+        Next
+        On Error GoTo 0
     End Sub
 
     ''' <summary>The level history of the lists (ReadListBooks), newest level first by WorkFields.Qty.</summary>
@@ -191,26 +217,44 @@ L0:
 
 #Region "Grid"
     ''' <summary>
-    ''' A click on the own-book mark of a main-list book: the user adds his copy of the selected book
-    ''' with the editor.
+    ''' A click on the own-book mark of a main-list book: the book goes into the user's library, as an
+    ''' entry of his (the next DescID and his next order, the book's language); the lists are read again.
     ''' </summary>
     Private Sub SetRelationAsMe(ByVal RowIndex As Integer)
-        dgvBooks.ClearSelection()
-        dgvBooks.Rows(RowIndex).Selected = True
-        PlsEnable(FCX, FCY, True, ms_GeneralFunctions.enmColorThemes.Blue)
-        WorkMode = eModes.Copy
-        OpenEditForm()
+        On Error GoTo L0
+        With dgvBooks.Rows(RowIndex)
+            If Not OpenDataBase(FCX, FCY) Then GoTo L0
+            Using Cmd As New SqlClient.SqlCommand("INSERT INTO Descriptions (DescID, BookID, UserID, Orders, Lang) " &
+                "SELECT COALESCE(MAX(DescID), 0) + 1, @BookID, @UserID, " &
+                "(SELECT COALESCE(MAX(Orders), 0) + 1 FROM Descriptions WHERE UserID = @UserID), @Lang FROM Descriptions", DB)
+                Cmd.Parameters.AddWithValue("@BookID", CInt(.Cells(g_00b).Value))
+                Cmd.Parameters.AddWithValue("@UserID", UserID)
+                Cmd.Parameters.AddWithValue("@Lang", .Cells(ᜁ.ᝎᜈ).Value.ToString)
+                Cmd.ExecuteNonQuery()
+            End Using
+        End With
+        ReloadBooksGrid()
+L0:
+        CloseDataBase(DB)
     End Sub
 
-    ''' <summary>The same click in the users' lists: the user's own copy is deleted, after a question.</summary>
+    ''' <summary>
+    ''' The same click on one of the user's own entries in the users' lists: after a question the entry
+    ''' leaves his library; the lists are read again.
+    ''' </summary>
     Private Sub UnSetRelationAsMe(ByVal RowIndex As Integer)
+        On Error GoTo L0
         If CInt(Val(dgvBooks.Rows(RowIndex).Cells(g_027).Value.ToString)) <> UserID Then Exit Sub
         If MsgEx(g_091, enmMsgTypes.mQuestion, FCX, FCY, g_093, enmColorTheme.Metalic) = enmMsgResult.mNo Then Exit Sub
-        If DeleteDesc(dgvBooks.Rows(RowIndex)) Then
-            Refresh_Grid(enmRefreshType.None, enmChangeLevels.None, False)
-        Else
-            ReturnFocus()
-        End If
+        If Not OpenDataBase(FCX, FCY) Then GoTo L0
+        Using Cmd As New SqlClient.SqlCommand("DELETE FROM Descriptions WHERE DescID = @DescID AND UserID = @UserID", DB)
+            Cmd.Parameters.AddWithValue("@DescID", CInt(dgvBooks.Rows(RowIndex).Cells(g_00d).Value))
+            Cmd.Parameters.AddWithValue("@UserID", UserID)
+            Cmd.ExecuteNonQuery()
+        End Using
+        ReloadBooksGrid()
+L0:
+        CloseDataBase(DB)
     End Sub
 
     ''' <summary>
@@ -247,7 +291,7 @@ L0:
     End Sub
 
     ''' <summary>
-    ''' After a dialog: the rights the start worked out go to the context menu, the list fonts are set,
+    ''' After a dialog: the rights the start worked out go to the context menu,
     ''' the title shows the signed-in user's name and the buttons work again.
     ''' </summary>
     Private Sub SetComponents()
@@ -255,8 +299,6 @@ L0:
         MayEdit_User = EditBooksRight2
         MayDelete_Main = DelBooksRight1
         MayDelete_User = DelBooksRight2
-        Fnt_Bold = BoldFont
-        Fnt_Red = RegularFont
         ' The start's title ends with the user's name after its last colon.
         If FormTitle <> "" Then FormTitle = FormTitle.Substring(0, FormTitle.LastIndexOf(":") + 1) & UserName & "]"
         Me.Text = FormTitle

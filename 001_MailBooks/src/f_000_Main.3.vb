@@ -33,7 +33,7 @@ Partial Public Class f_000_Main
 #End Region
 
 #Region "Form"
-    Private Sub ᜃᜓ(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ᜃᜓ(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dgvBooks.Resize
         ' The main list has 9 columns and the full list has 11. If the bound table has fewer
         ' columns, each failing width assignment is skipped and the rest still run.
         On Error Resume Next
@@ -193,7 +193,7 @@ Partial Public Class f_000_Main
         On Error GoTo 0
     End Sub
 
-    Private Sub ᜐᜓ(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ᜐᜓ(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrFocus.Tick
         tmrFocus.Stop()
         txtFind.Focus()
     End Sub

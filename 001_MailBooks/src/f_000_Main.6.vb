@@ -11,19 +11,16 @@ Partial Public Class f_000_Main
     Private BtnTmp As BtnEx
     Private Lin3D As Line3D
     Private DT_Level As DataTable
-    Private Fnt_Bold As Font
-    Private Fnt_Red As Font
     Private MayEdit_Main As Boolean
     Private MayEdit_User As Boolean
     Private MayDelete_Main As Boolean
     Private MayDelete_User As Boolean
     Private Enm_RefreshType As enmRefreshType
     Private Enm_MainView As enmMainView
-    Private FirstEnter As Boolean
     Private RowToFocus As Integer
 #End Region
 
-    Private Sub dgvBooks_CellFormatting(sender As Object, e As DataGridViewCellEventArgs)
+    Private Sub dgvBooks_CellFormatting(sender As Object, e As DataGridViewCellEventArgs) Handles dgvBooks.CellDoubleClick
         If e.RowIndex >= 0 Then
             Select Case Enm_MainView
                 Case enmMainView.MainList
@@ -40,7 +37,7 @@ Partial Public Class f_000_Main
         '----------
     End Sub
 
-    Private Sub dgvBooks_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs)
+    Private Sub dgvBooks_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles dgvBooks.CellMouseDown
 
         ' On Error Resume Next keeps a mouse event from raising; a failing step, such as reading
         ' SelectedRows(0) with nothing selected, is skipped and the handler goes on.
@@ -73,7 +70,7 @@ Partial Public Class f_000_Main
         '----------
     End Sub
 
-    Private Sub dgvBooks_CellMouseUp(sender As Object, e As DataGridViewCellMouseEventArgs)
+    Private Sub dgvBooks_CellMouseUp(sender As Object, e As DataGridViewCellMouseEventArgs) Handles dgvBooks.CellMouseUp
 
         On Error Resume Next
         If Not e.RowIndex >= 0 OrElse Not e.ColumnIndex >= 0 Then Exit Sub
@@ -104,7 +101,7 @@ Partial Public Class f_000_Main
         '----------
     End Sub
 
-    Private Sub dgvBooks_CellMouseEnter(sender As Object, e As DataGridViewCellEventArgs)
+    Private Sub dgvBooks_CellMouseEnter(sender As Object, e As DataGridViewCellEventArgs) Handles dgvBooks.CellMouseEnter
 
         On Error Resume Next
         If e.RowIndex < 0 Then Exit Sub
@@ -132,7 +129,7 @@ Partial Public Class f_000_Main
         '----------
     End Sub
 
-    Private Sub dgvBooks_CellMouseLeave(sender As Object, e As DataGridViewCellEventArgs)
+    Private Sub dgvBooks_CellMouseLeave(sender As Object, e As DataGridViewCellEventArgs) Handles dgvBooks.CellMouseLeave
 
         On Error Resume Next
         If e.RowIndex < 0 Then Exit Sub
@@ -148,7 +145,7 @@ Partial Public Class f_000_Main
         '----------
     End Sub
 
-    Private Sub dgvBooks_CellLeave(sender As Object, e As DataGridViewCellEventArgs)
+    Private Sub dgvBooks_CellLeave(sender As Object, e As DataGridViewCellEventArgs) Handles dgvBooks.CellLeave
 
         On Error Resume Next
         If e.RowIndex < 0 Then Exit Sub
@@ -159,7 +156,7 @@ Partial Public Class f_000_Main
         '----------
     End Sub
 
-    Private Sub dgvBooks_RowPrePaint(sender As Object, e As DataGridViewRowPrePaintEventArgs)
+    Private Sub dgvBooks_RowPrePaint(sender As Object, e As DataGridViewRowPrePaintEventArgs) Handles dgvBooks.RowPrePaint
 
         On Error Resume Next
         ' Colouring applies only to views whose enum value is above 1. A "1" in g_015 turns one
@@ -183,7 +180,7 @@ Partial Public Class f_000_Main
         '----------
     End Sub
 
-    Private Sub dgvBooks_DataBindingComplete(sender As Object, e As EventArgs)
+    Private Sub dgvBooks_DataBindingComplete(sender As Object, e As EventArgs) Handles dgvBooks.DataBindingComplete
 
         On Error Resume Next
         ' Selects the row whose key matches the one taken on the header press, makes it current
@@ -220,7 +217,7 @@ Partial Public Class f_000_Main
         '----------
     End Sub
 
-    Private Sub dgvBooks_CellToolTipTextNeeded(sender As Object, e As DataGridViewCellToolTipTextNeededEventArgs)
+    Private Sub dgvBooks_CellToolTipTextNeeded(sender As Object, e As DataGridViewCellToolTipTextNeededEventArgs) Handles dgvBooks.CellToolTipTextNeeded
 
         On Error Resume Next
         ' The details tooltip is for column 6 in the views above 1. Users 1 and 3 also get the
@@ -275,18 +272,18 @@ Partial Public Class f_000_Main
         '----------
     End Sub
 
-    Private Sub dgvBooks_Scroll(sender As Object, e As ScrollEventArgs)
+    Private Sub dgvBooks_Scroll(sender As Object, e As ScrollEventArgs) Handles dgvBooks.Scroll
         '_____Refresh Form After scroll of DataGridView has finished.
         tmrFocus.Start()
         '----------
     End Sub
 
-    Private Sub dgvBooks_Sorted(sender As Object, e As EventArgs)
+    Private Sub dgvBooks_Sorted(sender As Object, e As EventArgs) Handles dgvBooks.Sorted
         ' As after a scroll, the timer starts once sorting has finished.
         tmrFocus.Start()
     End Sub
 
-    Private Sub dgvBooks_HeaderMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs)
+    Private Sub dgvBooks_HeaderMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles dgvBooks.ColumnHeaderMouseClick
 
         On Error Resume Next
         ' The grid's sort is copied into DT_Main's extended properties only in the main list and
@@ -531,7 +528,7 @@ CloseDB:
     End Sub
 #End Region
 
-    Private Sub txtFind_KeyDown(sender As Object, e As KeyEventArgs)
+    Private Sub txtFind_KeyDown(sender As Object, e As KeyEventArgs) Handles txtFind.KeyDown
 
         ' Navigation keys move focus to the grid and are sent again there, so the list can be
         ' browsed from the search box. SuppressKeyPress keeps the text box from acting on them as
@@ -569,7 +566,7 @@ CloseDB:
         End If
     End Sub
 
-    Private Sub txtFind_KeyPress(sender As Object, e As KeyPressEventArgs)
+    Private Sub txtFind_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtFind.KeyPress
         ' Enter searches only when the text is not blank.
         If e.KeyChar = Chr(13) AndAlso txtFind.Text.Trim.Length > 0 Then
             Refresh_Grid(enmRefreshType.None, enmChangeLevels.None, False)
@@ -577,11 +574,11 @@ CloseDB:
         '----------
     End Sub
 
-    Private Sub txtFind_MouseWheel(sender As Object, e As MouseEventArgs)
+    Private Sub txtFind_MouseWheel(sender As Object, e As MouseEventArgs) Handles txtFind.MouseWheel
         dgvBooks.Focus()
     End Sub
 
-    Private Sub txtLang_EnabledChanged(sender As Object, e As EventArgs)
+    Private Sub txtLang_EnabledChanged(sender As Object, e As EventArgs) Handles txtLang.EnabledChanged
         If CType(txtLang, TxtEx).Enabled = True Then
             lblLang.Enabled = True
             btnLang.Enabled = True
@@ -592,20 +589,20 @@ CloseDB:
         '----------
     End Sub
 
-    Private Sub txtLang_Validating(sender As Object, e As EventArgs)
+    Private Sub txtLang_Validating(sender As Object, e As EventArgs) Handles txtLang.Validating
 
         Application.DoEvents()
         txtFind.Focus()
         '----------
     End Sub
 
-    Private Sub txtLang_Validated(sender As Object, e As EventArgs)
+    Private Sub txtLang_Validated(sender As Object, e As EventArgs) Handles txtLang.Validated
         ' The refresh runs only while the grid's Tag is 0.
         If dgvBooks.Tag = 0 Then Refresh_Grid(enmRefreshType.None, enmChangeLevels.None, False)
         '----------
     End Sub
 
-    Private Sub txtFormat_EnabledChanged(sender As Object, e As EventArgs)
+    Private Sub txtFormat_EnabledChanged(sender As Object, e As EventArgs) Handles txtFormat.EnabledChanged
 
         If CType(txtFormat, TxtEx).Enabled = True Then
             lblFormat.Enabled = True
@@ -617,27 +614,27 @@ CloseDB:
         '----------
     End Sub
 
-    Private Sub txtFormat_Validating(sender As Object, e As EventArgs)
+    Private Sub txtFormat_Validating(sender As Object, e As EventArgs) Handles txtFormat.Validating
 
         Application.DoEvents()
         txtFind.Focus()
         '----------
     End Sub
 
-    Private Sub txtFormat_Validated(sender As Object, e As EventArgs)
+    Private Sub txtFormat_Validated(sender As Object, e As EventArgs) Handles txtFormat.Validated
         ' The refresh runs only while the grid's Tag is 0, as it does for the language box.
         If dgvBooks.Tag = 0 Then Refresh_Grid(enmRefreshType.None, enmChangeLevels.None, False)
         '----------
     End Sub
 
-    Private Sub optMainList_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub optMainList_CheckedChanged(sender As Object, e As EventArgs) Handles optMainList.CheckedChanged
         ' CheckedChanged also fires on the option that is cleared. Only the newly checked option
         ' refreshes, so a switch reloads the grid once.
         With optMainList
             If .Checked Then
-                .Font = Fnt_Bold
-                optFullList.Font = Fnt_Red
-                optMyList.Font = Fnt_Red
+                .Font = BoldFont
+                optFullList.Font = RegularFont
+                optMyList.Font = RegularFont
                 '-----
                 Refresh_Grid(enmRefreshType.MainList, enmChangeLevels.None, False)
             End If
@@ -645,12 +642,12 @@ CloseDB:
         '----------
     End Sub
 
-    Private Sub optFiltList_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub optFiltList_CheckedChanged(sender As Object, e As EventArgs) Handles optFullList.CheckedChanged
         With optFullList
             If .Checked Then
-                .Font = Fnt_Bold
-                optMainList.Font = Fnt_Red
-                optMyList.Font = Fnt_Red
+                .Font = BoldFont
+                optMainList.Font = RegularFont
+                optMyList.Font = RegularFont
                 '-----
                 Refresh_Grid(enmRefreshType.FullList, enmChangeLevels.None, False)
             End If
@@ -658,12 +655,12 @@ CloseDB:
         '----------
     End Sub
 
-    Private Sub optMyList_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub optMyList_CheckedChanged(sender As Object, e As EventArgs) Handles optMyList.CheckedChanged
         With optMyList
             If .Checked Then
-                .Font = Fnt_Bold
-                optMainList.Font = Fnt_Red
-                optFullList.Font = Fnt_Red
+                .Font = BoldFont
+                optMainList.Font = RegularFont
+                optFullList.Font = RegularFont
                 '-----
                 Refresh_Grid(enmRefreshType.MyList, enmChangeLevels.None, False)
             End If
@@ -671,7 +668,7 @@ CloseDB:
         '----------
     End Sub
 
-    Private Sub btnLoad_Click(sender As Object, e As EventArgs)
+    Private Sub btnLoad_Click(sender As Object, e As EventArgs) Handles btnLoad.Click
 
         PlsEnable((FCX), (FCY), True, ms_GeneralFunctions.enmColorThemes.Blue)
         ' Both tables are reloaded, then the grid is refreshed at the last level.
@@ -688,7 +685,7 @@ CloseDB:
     Private Sub btnBack_Click(sender As Object, e As EventArgs) Handles btnBack.Click
 
         ' On the first entry, Back reloads the chosen list from its start.
-        If FirstEnter Then
+        If FirstOpening Then
             '_____From want level is selected the one from Menu option
             If optMainList.Checked Then
                 '_____User selected from the menu the main table MainList

@@ -723,7 +723,7 @@ TheEnd:
 
 #Region "btnHideBooks_Click"
 
-    Private Sub btnHideBooks_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub btnHideBooks_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnHideBooks.Click
         On Error GoTo ExitSub
 
         If OpenDataBase(FCX, FCY) = False Then GoTo ExitSub

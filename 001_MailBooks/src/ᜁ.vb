@@ -185,10 +185,12 @@ Friend NotInheritable Class ᜁ
     Friend Const ayo As String = "UPDATE Users SET IP1 = '"
     Friend Const ayq As String = "', IP2 = '"
     Friend Const ays As String = "' WHERE Id = "
-    Friend Const ayu As String = "SELECT m.*, n.Name2 AS Author2, n.LatName AS LatAuthor, COALESCE(g.Genre, '') AS GenreName, 'No' AS Own FROM MainList m JOIN Names n ON n.Code = m.CodeOfAuth LEFT JOIN Genres g ON g.GenreID = m.Genre ORDER BY m.Author, m.Name"
+    ' The grid's columns come first, in the order the widths (ᜃᜓ) and the own-book column (8) count them.
+    Friend Const ayu As String = "SELECT m.Author, m.Name, m.NameOfSeria, m.PartNumber, m.Lang, m.Year, COALESCE(g.Genre, '') AS GenreName, m.Fdate, CAST('' AS CHAR(10)) AS Own, m.BookID, m.Code, m.CodeOfAuth, m.CodeOfSeria, m.Genre, m.HasAnnot, m.Rating, m.RatingNum, n.Name2 AS Author2, n.LatName AS LatAuthor FROM MainList m JOIN Names n ON n.Code = m.CodeOfAuth LEFT JOIN Genres g ON g.GenreID = m.Genre ORDER BY m.Author, m.Name"
     Friend Const ayw As String = "SortColumn"
     Friend Const ayy As String = "SortOrder"
-    Friend Const aza As String = "SELECT f.*, n.Name2 AS Author2, n.LatName AS LatAuthor, 'No' AS Own FROM FullList f JOIN Names n ON n.Code = f.CodeOfAuth ORDER BY f.Author, f.Name"
+    ' The same for the users' lists (the own-book column is 10, the owner's details are in column 6's tooltip).
+    Friend Const aza As String = "SELECT f.Author, f.Name, f.NameOfSeria, f.Part, f.Fmt, f.Lang, f.Owner, f.FDate, f.Publisher, f.Edition, CAST('' AS CHAR(10)) AS Own, f.DescID, f.BookID, f.Code, f.UserID, f.Orders, f.ToDate, f.Year, f.Workers, f.Notes, f.Link, f.Hidden, f.CodeOfAuth, f.CodeOfSeria, n.Name2 AS Author2, n.LatName AS LatAuthor FROM FullList f JOIN Names n ON n.Code = f.CodeOfAuth ORDER BY f.Author, f.Name"
     Friend Const azc As String = "BookID > 0"
     Friend Const aze As String = " AND Name LIKE '%"
     Friend Const ᥐᜇ As String = "%'"
@@ -250,8 +252,10 @@ Friend NotInheritable Class ᜁ
     Friend Const baf As String = "baf"
     Friend Const bah As String = "Own"
     Friend Const ᝠᜈ As String = "ᝠᜈ"
-    Friend Const ᝢᜈ As String = "DescID > 0 "
-    Friend Const ᝤᜈ As String = "UserID = "
+    ' Another user's hidden entries are left out; the signed-in user's own entries carry Own = g_03_No (MarkOwnBooks).
+    Friend Const ᝢᜈ As String = "(Hidden = 0 OR Own = 'No') "
+    ' The entries of one book (On_chkList: the main-list row's BookID).
+    Friend Const ᝤᜈ As String = "(Hidden = 0 OR Own = 'No') AND BookID = "
     Friend Const ᝦᜈ As String = "AND UserID = "
     Friend Const ᝨᜈ As String = "AND Name LIKE '%"
     Friend Const ᝪᜈ As String = "%' "
