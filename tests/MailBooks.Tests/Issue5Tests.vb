@@ -124,6 +124,7 @@ Public Class Issue5Tests
         Assert.All(Column("NameOfSeria"), Sub(N) Assert.Equal("Hercule Poirot", N))
         Assert.Equal(Count("SELECT COUNT(*) FROM Books WHERE Seria = 2"), F.dgvBooks.Rows.Count)
         Assert.StartsWith(F.dgvBooks.Rows.Count.ToString, F.LN.Text)
+        Seen.Clear()
         Search(F.optName, "no such title")
         Assert.Equal(0, F.dgvBooks.Rows.Count)
         Assert.Contains("bcl", Seen)
