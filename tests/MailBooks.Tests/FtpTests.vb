@@ -8,8 +8,8 @@ Public Class FtpTests
         Dim DT As New DataTable
         Using client As New Ftp()
             client.Mode = FtpMode.Passive
-            client.Connect("127.0.0.1", 21)
-            client.Login("MB_Settings", "freepass_pw")
+            client.Connect(MailBooks.HiddenStrings.ServerIP, 21)
+            client.Login(MailBooks.HiddenStrings.MB_Settings, MailBooks.HiddenStrings.FreePassFTP)
             Assert.True(client.FileExists("LastEXE.xml"))
             DT.ReadXml(New StringReader(System.Text.Encoding.UTF8.GetString(client.Download("LastEXE.xml"))))
         End Using
