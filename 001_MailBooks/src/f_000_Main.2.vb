@@ -19,7 +19,7 @@ Partial Public Class f_000_Main
     Private DelBooksRight2 As Boolean
     Private FirstOpening As Boolean
 
-    Private Sub f_000_Main_Load(sender As System.Object, e As System.EventArgs)
+    Private Sub f_000_Main_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         On Error GoTo Out
         UncPath = My.Application.Info.DirectoryPath
         Limilabs.FTP.Licensing.LicenseHelper.UseMachineKeyStore(True)
@@ -442,7 +442,7 @@ Out:
         Dim BasePath As String = Path.GetFullPath(StartPath)
         Return Path.GetFullPath(FullName).StartsWith(BasePath, StringComparison.OrdinalIgnoreCase)
     End Function
-    Private Sub f_000_Main_Shown(sender As System.Object, e As System.EventArgs)
+    Private Sub f_000_Main_Shown(sender As System.Object, e As System.EventArgs) Handles Me.Shown
         On Error Resume Next
         Application.DoEvents()
         If GetSetting(gsAppName, gsDesktopRegSec, "01", "") = "1" Then
