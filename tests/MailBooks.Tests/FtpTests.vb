@@ -18,4 +18,16 @@ Public Class FtpTests
             Assert.False(IsDBNull(DT.Rows(0).Item(column)), column)
         Next
     End Sub
+
+    ' A sent book (UploadBook, as MB_Books) is deleted over TLS as MB_Delete (DeleteBook), whose certificate check
+    ' (ValidateCerificate) takes the server's certificate only when it has no SslPolicyErrors.
+    <Fact>
+    Public Sub UploadedBookIsDeletedOverTls()
+        Dim local As String = Path.GetTempFileName()
+        File.WriteAllBytes(local, New Byte(99) {})
+        Dim remote As String = "0000000001 Книга β.pdf"
+        Assert.Equal(100, MailBooks.m_Common.UploadBook(local, remote))
+        Assert.True(MailBooks.m_Common.DeleteBook(remote))
+        File.Delete(local)
+    End Sub
 End Class
