@@ -557,7 +557,7 @@ L3:
 		On Error Resume Next
 		AppState.sTmp = TextValues.ᝄᜂ
 		With My.Forms.TextViewerForm
-			.TextType = AppState.TextFormat.RTF
+			.TextType = MailBooks.e_TxtType.RTF
 			.TextOrFileName = AppState.sTmp
 			.WidthForm = 820
 			.HeightForm = 355
@@ -577,7 +577,7 @@ L3:
 		'---------------------------------------------------------------------------------------------------
 		If isReady = False Then Exit Sub
 		Dim CurrentMoth As String
-		CurrentMoth = AppState.ᝊᜂ(LabelTitle.Text, 4)
+		CurrentMoth = Mid(LabelTitle.Text, 7, 4)
 		If ComboYear.Text < CurrentMoth Then
 			isReady = False
 			ComboMonth.SelectedIndex = 11
@@ -595,10 +595,10 @@ L3:
 		Dim Oil As Integer
 		If isReady = False Then Exit Sub
 		Oil = CInt(Val(Mid(LabelTitle.Text, 4, 2)))
-		If ComboMonth.SelectedIndex < Oil Then
+		If ComboMonth.SelectedIndex + 1 < Oil Then
 			Dim nday As Integer = AppState.ᝄᜂ(CInt(Val(ComboYear.Text)), ComboMonth.SelectedIndex + 1)
 			ShowListing(CByte(nday))
-		ElseIf ComboMonth.SelectedIndex > Oil Then
+		ElseIf ComboMonth.SelectedIndex + 1 > Oil Then
 			ShowListing(1)
 		End If
     End Sub
@@ -1259,7 +1259,7 @@ L0:
 						.Close()
 						AppState.IsActivate = True
 						With My.Forms.TextViewerForm
-							.TextType = AppState.TextFormat.FILE
+							.TextType = MailBooks.e_TxtType.FILE
 							.TextOrFileName = LocFile
 							.Title = TextValues.le
 							.ShowDialog()
@@ -1335,7 +1335,7 @@ L0:
 						If Err.Number = 0 Then
 							.Close()
 							With My.Forms.TextViewerForm
-								.TextType = AppState.TextFormat.FILE
+								.TextType = MailBooks.e_TxtType.FILE
 								.TextOrFileName = fLoc
 								.Title = TextValues.mc
 								.ShowDialog()

@@ -4,7 +4,7 @@ Option Explicit On
 Public Class TextViewerForm
     Inherits System.Windows.Forms.Form
 
-    Friend TextType As AppState.TextFormat = AppState.TextFormat.RTF
+    Friend TextType As MailBooks.e_TxtType = MailBooks.e_TxtType.RTF
     Friend CX As Integer = 0
     Friend CY As Integer = 0
     Friend WidthForm As Integer = 0
@@ -42,9 +42,9 @@ Public Class TextViewerForm
         PromptLabel.Text = Prompt
         PromptLabel.TextAlign = CType(PromptAlign, System.Drawing.ContentAlignment)
         If Title.Length > 0 Then Me.Text = Title
-        If TextType = AppState.TextFormat.RTF Then
+        If TextType = MailBooks.e_TxtType.RTF Then
             TextView.Rtf = TextOrFileName
-        ElseIf TextType = AppState.TextFormat.TXT Then
+        ElseIf TextType = MailBooks.e_TxtType.TXT Then
             If TextFont Is Nothing Then TextFont = AppState.CreateFont("Tahoma", 9.75!, False, False, False, False)
             TextView.Font = TextFont
             TextView.Text = TextOrFileName
