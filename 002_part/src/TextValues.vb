@@ -40,7 +40,7 @@ Friend Module TextValues
 	Friend Const ᣐ As String = "\/:*?""<>|"	' 146
 	Friend Const ᣒ As String = "ᣒ"	' 147
 	Friend Const ᣔ As String = "ᣔ"	' 147
-	Friend Const ᣖ As String = ".user"	' 163
+	Friend Const ᣖ As String = ".usr"	' 163
 	Friend Const ᣀ As String = "ᣀ"	' 170
 	Friend Const ᣚ As String = "ᣚ"	' 170
 	Friend Const ᣜ As String = "ᣜ"	' 170
@@ -174,7 +174,7 @@ Friend Module TextValues
 	Friend Const អᜂ As String = "Chat"	' 1056
 	Friend Const ឤᜂ As String = "Flags"	' 1056
 	Friend Const ឦᜂ As String = "File"	' 1056
-	Friend Const ឨᜂ As String = ".user"	' 1098
+	Friend Const ឨᜂ As String = ".usr"	' 1098
 	Friend Const ឪᜂ As String = "ឪᜂ"	' 1109
 	Friend Const ឬᜂ As String = "ឬᜂ"	' 1109
 	Friend Const ឮᜂ As String = "ឮᜂ"	' 1122
