@@ -32,9 +32,11 @@ Friend Module AppState
 		End Set
 	End Property
 
+	' GetDateAndTime gives yyyyMMdd from the server's /log/ file but yyyy-MM-dd from its other sources (the database,
+	' the clock); Chat counts with yyyyMMdd
 	Friend ReadOnly Property WorkDate As String
 		Get
-			Return MailBooks.m_Common.WorkDate
+			Return Replace(MailBooks.m_Common.WorkDate, "-", "")
 		End Get
 	End Property
 
