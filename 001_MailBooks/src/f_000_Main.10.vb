@@ -201,15 +201,17 @@ Partial Public Class f_000_Main
     Private Const gs_BooksBindingXMLTableColBookID As String = "[BgBk-BookID]"
     Private Const gs_BooksBindingXMLTableColFileSource As String = "BgBk-BookFileName"
     Private Const gs_AllBooks As String = "AllBooks"
+    ' The row is one of the six columns the send list selects from AllBooks: the one who asked (BookSendData), the
+    ' book's name (BookInternID), the file's extension (BookFileType) and the sender (BookOwner).
     Private Const gs_AllBooks_Client As String = "BookSendData"
     Private Const gs_AllBooks_BookID As String = "BookID"
     Private Const gs_AllBooks_BookSendType As String = "BookSendType"
-    Private Const gs_AllBooks_IP As String = "IP"
+    Private Const gs_AllBooks_IP As String = "BookOwner"
     Private Const gs_AllBooks_FileType As String = "BookFileType"
-    Private Const gs_AllBooks_FullUserName As String = "FullUserName"
+    Private Const gs_AllBooks_FullUserName As String = "BookSendData"
     Private Const gs_AllBooks_BookInternID As String = "BookInternID"
-    Private Const gs_AllBooks_CompName As String = "CompName"
-    Private Const gs_AllBooks_BookName As String = "BookName"
+    Private Const gs_AllBooks_CompName As String = "BookSendData"
+    Private Const gs_AllBooks_BookName As String = "BookInternID"
     Private Const gs_AllBooks_BookSendChkSum As String = "BookSendChkSum"
     Private Const gs_Kav As String = " - "
     Private Const gs_aroba As String = "@"
@@ -264,7 +266,11 @@ Partial Public Class f_000_Main
     Private Const UserBooksCount_AppName As String = AppName
     Private Const UserBooksCount_SectionName As String = "Params"
     Private Const UserBooksCount_KeyName As String = "UserBooksCount"
-    Private Const c_BooksOfUSER As String = "SELECT * FROM SentBooks WHERE UserId = {0} ORDER BY SentDate"
+    ' The books waiting for me, also under the names of the columns of the list they are picked from
+    ' (SelectBookForGet's grid reads its cells by name and needs as many columns as it has).
+    Private Const c_BooksOfUSER As String = "SELECT s.*, s.BookId AS Nomer, s.FileName AS Ime, s.OwnerName AS Izdatelstvo, " &
+        "s.SentDate AS Dosie, s.FileSize AS ""Eks."", s.BookCode AS ""Br."", s.OwnerId AS Kod, s.ServerPath AS Korica, " &
+        "'' AS ISBN, s.FileWwwPath AS Format FROM SentBooks s WHERE s.UserId = {0} ORDER BY s.SentDate"
     Private Const c_BookOfUSER As String = "SentBooks"
     Private Const c_BookOfUSERByID1 As String = "SELECT * FROM SentBooks WHERE UserId = "
     Private Const c_BookOfUSERByID2 As String = " AND BookId = "
@@ -279,7 +285,12 @@ Partial Public Class f_000_Main
     Private Const c_DT_OwnerName As String = "OwnerName"
     Private Const c_DT_DeletedBookOnPC As String = "ServerPath"
     Private Const Sign_Books As String = " ["
-    Private Const c_ViewRequest As String = "SELECT * FROM Requests WHERE ToUser = {0} ORDER BY ReqDate"
+    ' The requests to me, under the names of the columns of m_Common.ViewRequests' list, which reads its cells by
+    ' name and needs as many columns as it has.
+    Private Const c_ViewRequest As String = "SELECT r.*, r.BookID AS Nomer, b.Name AS Ime, u.UserName AS Izdatelstvo, " &
+        "r.ReqDate AS Dosie, r.Status AS ""Eks."", r.ReqID AS ""Br."", r.FromUser AS Kod, r.ReqText AS Korica, " &
+        "'' AS ISBN, '' AS Format FROM Requests r JOIN Books b ON b.BookID = r.BookID JOIN Users u ON u.Id = r.FromUser " &
+        "WHERE r.ToUser = {0} ORDER BY r.ReqDate"
     Private Const c_Hide_All_Books As String = "UPDATE Users u LEFT JOIN Descriptions d ON d.UserID = u.Id SET u.HideBooks = 1, d.Hidden = 1 WHERE u.Id = "
     Private Const c_Show_All_Books As String = "UPDATE Users u LEFT JOIN Descriptions d ON d.UserID = u.Id SET u.HideBooks = 0, d.Hidden = 0 WHERE u.Id = "
     Private Const ApplicationN As String = "ApplicationN"

@@ -69,7 +69,7 @@ Partial Public Class f_000_Main
         On Error Resume Next
         ' Shell returns at once (Wait is False), so the catalogue stays usable while the folder is
         ' open.
-        Shell(x8(0) & BooksDir, AppWinStyle.NormalFocus, False, -1)
+        Shell(x8(0) & BooksDir.Replace("\"c, IO.Path.DirectorySeparatorChar), AppWinStyle.NormalFocus, False, -1)
         dgvBooks.Focus()
         On Error GoTo 0
     End Sub
@@ -167,11 +167,11 @@ ExitProc:
 
     End Sub
 
-    Private Sub f_000_Main_Activated(ByVal sender As Object, ByVal e As System.EventArgs)
-        ' On the main list, activation only reloads the books. Otherwise it runs the request flow
-        ' for the selected book.
+    Private Sub f_000_Main_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnRequests.Click
+        ' On the main list, whose books have no owner, the button shows the requests made to this
+        ' user. Otherwise it runs the request flow for the selected book.
         If az = eListType.MainList Then
-            LoadBooks(eSortBy.None, eSortDir.None, True)
+            ViewRequests(sender, e)
         Else
             ' Every exit from here on, the success path included, runs through ErrHandler. That
             ' closes the table, hides the wait box, re-enables the grid and closes the database.

@@ -8,7 +8,7 @@ Partial Public Class f_000_Main
     ''' הכנסת ספרים לאנגין
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub tmrChecker_Tick(sender As System.Object, e As System.EventArgs)
+    Private Sub tmrChecker_Tick(sender As System.Object, e As System.EventArgs) Handles btnSend.Click
 
         'יצירת משתנים שישמשו את הפונקציה
         Dim TransS As SqlTransaction = Nothing
@@ -28,8 +28,8 @@ Partial Public Class f_000_Main
         '--- טעינת הטבלאות של הGRID והקובץ
 
         On Error GoTo Herr
-        ' Stops the timer first, since the dialogs and message boxes below pump messages and
-        ' another tick could otherwise run this routine again mid-transfer.
+        ' Stops the checker first, so that it does not recolour the buttons while the dialogs and
+        ' message boxes below pump messages; the list reloaded at the end starts it again.
         tmrChecker.Stop()
 
         sClient = "" : nBookType = 0 : nBookID = 0 : sFullBkName = "" : sBookName = "" : sIP = "" : sMacAddress = "" : sFullUserName = ""

@@ -140,7 +140,7 @@ Partial Public Class f_000_Main
     ''' Downloads the books the user ticks into BooksDir, one transaction per book, then shows a
     ''' summary and stores how many books are still in the list.
     ''' </summary>
-    Private Sub GetNewBooks(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub GetNewBooks(ByVal sender As Object, ByVal e As EventArgs) Handles btnGet.Click
 
         Dim MaxUserBooksCount As Integer
 

@@ -14,16 +14,14 @@ Partial Module m_Common
         DGV.AllowUserToResizeColumns = False
         DGV.ShowCellToolTips = True
         DGV_AddColumn(DGV, "V", "", True, 50, eDGV_ColType.Check, eDGV_Align.Automatic, , , , eDGV_SortMode.Sortable, , eDGV_Align.Center, , , False, False, False, 0)
-        DGV_AddColumn(DGV, qq.ID, "Nomer", True, 100, , eDGV_Align.Left)
-        DGV_AddColumn(DGV, qq.Name, "Ime", True, 150, , eDGV_Align.Left)
-        DGV_AddColumn(DGV, qq.Publisher, "Izdatelstvo", True, 300, , eDGV_Align.Left)
-        DGV_AddColumn(DGV, qq.PDate, "Dosie", True, 200, , eDGV_Align.Left)
-        DGV_AddColumn(DGV, qq.BCnt, "Eks.", True, 60, , eDGV_Align.Right)
-        DGV_AddColumn(DGV, qq.bN, "Br.", True, 60, , eDGV_Align.Center)
-        DGV_AddColumn(DGV, qq.AC, "Kod", True, 90, , eDGV_Align.Center)
-        DGV_AddColumn(DGV, qq.NP, "Korica", False, 100, , eDGV_Align.Automatic)
-        DGV_AddColumn(DGV, qq.ISBN, "ISBN", False, 100, , eDGV_Align.Automatic)
-        DGV_AddColumn(DGV, qq.Format, "Format", False, 100, , eDGV_Align.Automatic)
+        ' The grid reads its cells from DT by column name and needs no more columns than DT has: DT holds
+        ' the six columns the send list selects from AllBooks.
+        DGV_AddColumn(DGV, qq.ID, "BookID", True, 100, , eDGV_Align.Left)
+        DGV_AddColumn(DGV, qq.Name, "BookInternID", True, 150, , eDGV_Align.Left)
+        DGV_AddColumn(DGV, qq.Publisher, "BookSendData", True, 300, , eDGV_Align.Left)
+        DGV_AddColumn(DGV, qq.NP, "BookSendType", False, 100, , eDGV_Align.Automatic)
+        DGV_AddColumn(DGV, qq.ISBN, "BookOwner", False, 100, , eDGV_Align.Automatic)
+        DGV_AddColumn(DGV, qq.Format, "BookFileType", False, 100, , eDGV_Align.Automatic)
         ' LSTS is shared module state, so it is cleared before each list is set up; otherwise
         ' settings from the previous list could carry over.
         ClearLSTS()
@@ -49,8 +47,7 @@ E_H:
         DGV = New DGVEx
         DGV.AllowUserToResizeColumns = False
         DGV.ShowCellToolTips = True
-        ' This column set matches SelectBookForSend column for column. Change both together to
-        ' keep the send and receive lists alike.
+        ' The books waiting for this user come with these column names (c_BooksOfUSER).
         DGV_AddColumn(DGV, "V", "", True, 50, eDGV_ColType.Check, eDGV_Align.Automatic, , , , eDGV_SortMode.Sortable, , eDGV_Align.Center, , , False, False, False, 0)
         DGV_AddColumn(DGV, qq.ID, "Nomer", True, 100, , eDGV_Align.Left)
         DGV_AddColumn(DGV, qq.Name, "Ime", True, 150, , eDGV_Align.Left)

@@ -1,0 +1,30 @@
+-- The book exchange (f_000_Main.7/.8/.9: request a book, send it, receive it), beyond 01_schema.sql.
+-- The program writes a request (Requests), sends what stands in its sending list (AllBooks) and receives what
+-- stands in its list of sent books (SentBooks); the server joins the three.
+
+-- The request row is saved through the command builder with ReqDate and Status unset (NULL): they take their
+-- defaults. The owner's copy of the book then waits in the owner's sending list, for the one who asked: its
+-- name (BookSendData), the book's name (BookInternID) and the copy's format, the file's extension (BookFileType).
+CREATE TRIGGER Requests_Defaults BEFORE INSERT ON Requests FOR EACH ROW
+  SET NEW.ReqText = COALESCE(NEW.ReqText, ''), NEW.ReqDate = COALESCE(NEW.ReqDate, NOW(3)),
+      NEW.Status = COALESCE(NEW.Status, 0);
+
+CREATE TRIGGER Requests_AllBooks AFTER INSERT ON Requests FOR EACH ROW
+  INSERT INTO AllBooks (BookInternID, BookSendData, BookFileType, BookOwner, DescID, ToUser)
+  SELECT b.Name, u.UserName, d.Fmt, NEW.ToUser, d.DescID, NEW.FromUser
+  FROM Descriptions d JOIN Books b ON b.BookID = d.BookID JOIN Users u ON u.Id = NEW.FromUser
+  WHERE d.UserID = NEW.ToUser AND d.BookID = NEW.BookID
+  ORDER BY d.DescID LIMIT 1;
+
+-- Sending writes the uploaded file's name (BookSendChkSum, "<key> <file name>") in the same transaction as the
+-- upload: the book leaves the sending list (BookConfirmSend 1) and waits for the one who asked in SentBooks.
+CREATE TRIGGER AllBooks_Sent BEFORE UPDATE ON AllBooks FOR EACH ROW
+  SET NEW.BookConfirmSend = IF(NEW.BookSendChkSum <> OLD.BookSendChkSum AND NEW.BookSendChkSum <> '', 1,
+                               NEW.BookConfirmSend);
+
+CREATE TRIGGER AllBooks_SentBooks AFTER UPDATE ON AllBooks FOR EACH ROW
+  INSERT INTO SentBooks (BookId, BookCode, UserId, OwnerId, OwnerName, ServerPath, FileName)
+  SELECT NEW.BookID, COALESCE(b.Code, NEW.BookID), NEW.ToUser, NEW.BookOwner, u.UserName, NEW.BookSendChkSum,
+         SUBSTRING(NEW.BookSendChkSum, LOCATE(' ', NEW.BookSendChkSum) + 1)
+  FROM Users u LEFT JOIN Descriptions d ON d.DescID = NEW.DescID LEFT JOIN Books b ON b.BookID = d.BookID
+  WHERE u.Id = NEW.BookOwner AND NEW.BookSendChkSum <> OLD.BookSendChkSum AND NEW.BookSendChkSum <> '';

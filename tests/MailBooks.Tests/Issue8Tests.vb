@@ -1,0 +1,128 @@
+Imports System.Reflection
+Imports MailBooks
+Imports Limilabs.FTP.Client
+
+''' <summary>
+''' Issue 8: the book exchange. Developer3 asks Developer1 for a book (btnRequests), Developer1 sees the requests
+''' (btnRequests on the main list) and sends the book over FTP (btnSend), Developer3 receives it (btnGet); the
+''' transfer log (btnLogs, f_300_Logs). Each test signs in as a developer account and drives f_000_Main.
+''' </summary>
+Public Class Issue8Tests
+
+    Private Shared ReadOnly Accounts As New Dictionary(Of Integer, String()) From {
+        {1, {"Developer1", "Dev1Pass", "dev1@mailbooks.test"}}, {3, {"Developer3", "Dev3Pass", "dev3@mailbooks.test"}}}
+
+    ''' <summary>The texts of the messages (fs_Messages) the program showed while Dialogs ran.</summary>
+    Private Shared Shown As New List(Of String)
+
+    ''' <summary>Starts the main window signed in from the saved login of developer account Id.</summary>
+    Private Shared Function StartMain(ByVal Id As Integer) As f_000_Main
+        Dim Agent As String = IO.Path.Combine(Application.StartupPath, "Agent.exe")
+        If Not IO.File.Exists(Agent) Then IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Agent.exe"), Agent)
+        m_Common.UserID = Id : m_Common.UserName = Accounts(Id)(0) : m_Common.UserPass = Accounts(Id)(1) : m_Common.UserMail = Accounts(Id)(2)
+        m_Common.SaveRegData()
+        m_Common.UserID = 0
+        Dim F As f_000_Main = MailBooks.My.MyProject.Forms.f_000_Main
+        F.Show()
+        For i As Integer = 1 To 20 : Application.DoEvents() : Threading.Thread.Sleep(20) : Next
+        Assert.True(F.Visible AndAlso m_Common.UserID = Id, "the main window did not start")
+        Return F
+    End Function
+
+    ''' <summary>
+    ''' Runs Work while a timer hands every dialog that opens to Act: a message (fs_Messages) is noted in Shown and
+    ''' answered Yes unless Act handles it.
+    ''' </summary>
+    Private Shared Sub Dialogs(ByVal Act As Func(Of Form, Boolean), ByVal Work As Action)
+        Dim Done As New List(Of Form)
+        Dim Tmr As New Timer With {.Interval = 100}
+        AddHandler Tmr.Tick, Sub()
+                                 For Each D As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                     If Not D.Modal OrElse Not D.Visible OrElse Done.Contains(D) Then Continue For
+                                     Done.Add(D)
+                                     Dim M As fs_Messages = TryCast(D, fs_Messages)
+                                     If M IsNot Nothing Then Shown.Add(M.MsgText)
+                                     If Act(D) Then Continue For
+                                     If M IsNot Nothing Then M.btnYes.RaiseEventClick() Else D.Close()
+                                 Next
+                             End Sub
+        Shown.Clear()
+        Tmr.Start()
+        Try
+            Work()
+        Finally
+            Tmr.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>In a book list (fs_ListerEx), ticks the rows whose cell Col is Value and presses OK.</summary>
+    Private Shared Function Pick(ByVal D As Form, ByVal Col As String, ByVal Value As String) As Boolean
+        Dim L As fs_ListerEx = TryCast(D, fs_ListerEx)
+        If L Is Nothing Then Return False
+        For Each R As DataGridViewRow In L.DGV.Rows
+            R.Cells(0).Value = R.Cells(Col).Value.ToString = Value
+        Next
+        L.btnOK.RaiseEventClick()
+        Return True
+    End Function
+
+    ''' <summary>Runs a private handler of the main window, as its event does.</summary>
+    Private Shared Sub Run(ByVal F As f_000_Main, ByVal Name As String)
+        GetType(f_000_Main).GetMethod(Name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(F, New Object() {F, EventArgs.Empty})
+    End Sub
+
+    Private Shared Function Query(ByVal Sql As String) As DataTable
+        Dim T As DataTable = Nothing
+        Assert.True(m_Common.OpenDataBase())
+        Try
+            Assert.True(m_Common.OpenTable(T, Sql))
+        Finally
+            m_Common.CloseDataBase(m_Common.DB)
+        End Try
+        Return T
+    End Function
+
+    <Fact>
+    Public Sub Request_Developer3AsksDeveloper1ForABook()
+        Dim F As f_000_Main = StartMain(3)
+        Try
+            ' The full list, with its owners; Developer1's copy of book 4.
+            F.optFullList.Checked = True
+            Run(F, "optFiltList_CheckedChanged")
+            Dim Row As DataGridViewRow = F.dgvBooks.Rows.Cast(Of DataGridViewRow)().First(
+                Function(R) R.Cells("UserID").Value.ToString = "1" AndAlso R.Cells("BookID").Value.ToString = "4")
+            F.dgvBooks.ClearSelection() : Row.Selected = True
+            Dialogs(Function(D) False, Sub() F.btnRequests.RaiseEventClick())
+            IO.File.WriteAllText("/tmp/h9x/t1.txt", String.Join(vbLf, Shown))
+        Finally
+            F.Close()
+        End Try
+        Dim Asked As DataTable = Query("SELECT * FROM AllBooks a JOIN Requests r ON r.ToUser = a.BookOwner AND r.FromUser = a.ToUser WHERE r.FromUser = 3 AND r.ToUser = 1 AND r.BookID = 4")
+        Assert.Equal(1, Asked.Rows.Count)
+        Assert.Equal("Developer3", Asked.Rows(0)("BookSendData"))
+        Assert.Equal("Murder on the Orient Express", Asked.Rows(0)("BookInternID"))
+    End Sub
+
+    <Fact>
+    Public Sub ViewRequests_Developer1SeesWhoAskedForWhat()
+        Dim Seen As New List(Of String)
+        Dim F As f_000_Main = StartMain(1)
+        Try
+            ' On the main list the button lists the requests to the signed-in user (the seed: Developer3 asks for book 2).
+            Dialogs(Function(D)
+                        Dim L As fs_ListerEx = TryCast(D, fs_ListerEx)
+                        If L Is Nothing Then Return False
+                        For Each R As DataGridViewRow In L.DGV.Rows
+                            Seen.Add(R.Cells("Izdatelstvo").Value.ToString & ": " & R.Cells("Ime").Value.ToString)
+                        Next
+                        L.btnExit.RaiseEventClick()
+                        Return True
+                    End Function, Sub() F.btnRequests.RaiseEventClick())
+        Finally
+            F.Close()
+        End Try
+        IO.File.WriteAllText("/tmp/h9x/t2.txt", String.Join(vbLf, Seen) & vbLf & String.Join(vbLf, Shown))
+        Assert.Contains("Developer3: Епопея на забравените", Seen)
+        Assert.Equal("1", GetSetting("MailBooks", "Flags", "Requests", ""))
+    End Sub
+End Class
