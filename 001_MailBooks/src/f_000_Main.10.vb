@@ -215,7 +215,8 @@ Partial Public Class f_000_Main
     Private Const gs_AllBooks_BookSendChkSum As String = "BookSendChkSum"
     Private Const gs_Kav As String = " - "
     Private Const gs_aroba As String = "@"
-    Private Const gs_Comment As String = " - "
+    ' FormatToFileName makes "<left> - <right>" of "<left>~<right>".
+    Private Const gs_Comment As String = "~"
     Private Const gs_AllFiles As String = "gs_AllFiles|*.*"
     Private Const gs_Format0Point00 As String = "0.00"
     Private Const gs_HebTranslation1_QNotTrns As String = "pdf"

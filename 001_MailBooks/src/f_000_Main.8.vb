@@ -273,7 +273,8 @@ getOldFileName:
                     .EndEdit()
                 End With
 
-                If Not UpdateTable(DT, "", e_ShowMsg.Show, Me, , TransS) Then GoTo InternalErr
+                ' Saved through the query it was read with: DT holds only these two columns.
+                If Not UpdateTable(DT, sTmp, e_ShowMsg.Show, Me, , TransS) Then GoTo InternalErr
 
                 CloseTable(DT)
 

@@ -82,6 +82,30 @@ Public Class Issue8Tests
         Return T
     End Function
 
+    ''' <summary>The size of a file in the MB_Books account of the FTP server, -1 if it is not there.</summary>
+    Private Shared Function ServerBookSize(ByVal Name As String) As Long
+        Using Client As New Ftp
+            Client.Mode = FtpMode.Passive
+            Client.Connect(HiddenStrings.ServerIP, 21)
+            Client.Login(HiddenStrings.MB_Books, HiddenStrings.FreePassFTP)
+            Return If(Client.FileExists(Name), Client.GetFileSize(Name), -1)
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Developer3 asks Developer1 for book BookID (a Requests row, as the request flow saves it); returns the row
+    ''' the server puts in Developer1's sending list (AllBooks.BookID).
+    ''' </summary>
+    Private Shared Function Asked(ByVal BookID As Integer) As Integer
+        Assert.True(m_Common.OpenDataBase())
+        Try
+            Assert.Equal(1, m_Common.ExecuteNonQueryCommand("INSERT INTO Requests (FromUser, ToUser, BookID) VALUES (3, 1, " & BookID & ")"))
+        Finally
+            m_Common.CloseDataBase(m_Common.DB)
+        End Try
+        Return CInt(Query("SELECT MAX(BookID) FROM AllBooks WHERE BookOwner = 1 AND ToUser = 3").Rows(0)(0))
+    End Function
+
     <Fact>
     Public Sub Request_Developer3AsksDeveloper1ForABook()
         Dim F As f_000_Main = StartMain(3)
@@ -124,5 +148,31 @@ Public Class Issue8Tests
         IO.File.WriteAllText("/tmp/h9x/t2.txt", String.Join(vbLf, Seen) & vbLf & String.Join(vbLf, Shown))
         Assert.Contains("Developer3: Епопея на забравените", Seen)
         Assert.Equal("1", GetSetting("MailBooks", "Flags", "Requests", ""))
+    End Sub
+
+    <Fact>
+    Public Sub Send_Developer1UploadsTheBoundFile()
+        Dim ID As Integer = Asked(1)
+        ' The file remembered for the book, where the send flow looks first (StartPath's BooksBinding.xml).
+        Dim Book As String = IO.Path.Combine(IO.Path.GetTempPath, "Под игото " & ID & ".pdf")
+        IO.File.WriteAllBytes(Book, New Byte(2999) {})
+        Dim Binding As New DataSet("BooksBinding")
+        Dim T As DataTable = Binding.Tables.Add("Books")
+        T.Columns.Add("BgBk-BookID", GetType(Integer))
+        T.Columns.Add("BgBk-BookFileName", GetType(String))
+        T.Rows.Add(ID, Book)
+        Binding.WriteXml(IO.Path.Combine(Application.StartupPath, "BooksBinding.xml"), XmlWriteMode.WriteSchema)
+
+        Dim F As f_000_Main = StartMain(1)
+        Try
+            Dialogs(Function(D) Pick(D, "BookID", ID.ToString), Sub() F.btnSend.RaiseEventClick())
+        Finally
+            F.Close()
+        End Try
+        IO.File.WriteAllText("/tmp/h9x/t3.txt", String.Join(vbLf, Shown))
+        Dim Sent As DataRow = Query("SELECT * FROM AllBooks WHERE BookID = " & ID).Rows(0)
+        Assert.Equal(1, CInt(Sent("BookConfirmSend")))
+        Assert.Equal(3000, ServerBookSize(Sent("BookSendChkSum")))
+        Assert.Equal(1, Query("SELECT * FROM SentBooks WHERE UserId = 3 AND BookId = " & ID).Rows.Count)
     End Sub
 End Class
