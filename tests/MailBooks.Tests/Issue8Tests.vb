@@ -175,4 +175,37 @@ Public Class Issue8Tests
         Assert.Equal(3000, ServerBookSize(Sent("BookSendChkSum")))
         Assert.Equal(1, Query("SELECT * FROM SentBooks WHERE UserId = 3 AND BookId = " & ID).Rows.Count)
     End Sub
+
+    <Fact>
+    Public Sub Get_Developer3DownloadsIntoBooks_AndTheServerCopyGoes()
+        ' Developer1 has sent book 2: its file waits in MB_Books under the name the sending list holds.
+        Dim ID As Integer = Asked(2)
+        Dim Name As String = "Developer3 - Епопея " & ID & ".FB2"
+        Dim Remote As String = "T_" & ID & " " & Name
+        Dim Local As String = IO.Path.Combine(IO.Path.GetTempPath, Name)
+        IO.File.WriteAllBytes(Local, New Byte(1233) {})
+        Using Client As New Ftp
+            Client.Mode = FtpMode.Passive
+            Client.Connect(HiddenStrings.ServerIP, 21)
+            Client.Login(HiddenStrings.MB_Books, HiddenStrings.FreePassFTP)
+            Client.Upload(Remote, Local)
+        End Using
+        Assert.True(m_Common.OpenDataBase())
+        Try
+            m_Common.ExecuteNonQueryCommand("UPDATE AllBooks SET BookSendChkSum = '" & Remote & "' WHERE BookID = " & ID)
+        Finally
+            m_Common.CloseDataBase(m_Common.DB)
+        End Try
+
+        Dim F As f_000_Main = StartMain(3)
+        Try
+            Dialogs(Function(D) Pick(D, "Nomer", ID.ToString), Sub() F.btnGet.RaiseEventClick())
+        Finally
+            F.Close()
+        End Try
+        IO.File.WriteAllText("/tmp/h9x/t4.txt", String.Join(vbLf, Shown))
+        Assert.Equal(1234, New IO.FileInfo(IO.Path.Combine(Application.StartupPath, "Books", Name)).Length)
+        Assert.Equal(-1, ServerBookSize(Remote))
+        Assert.Equal(0, Query("SELECT * FROM SentBooks WHERE BookId = " & ID).Rows.Count)
+    End Sub
 End Class
