@@ -5,8 +5,10 @@
 import logging
 import os
 import sys
+import time
 
 from pyftpdlib.authorizers import DummyAuthorizer
+from pyftpdlib.filesystems import AbstractedFS
 from pyftpdlib.handlers import TLS_FTPHandler
 from pyftpdlib.servers import FTPServer
 
@@ -23,8 +25,27 @@ ACCOUNTS = {
 }
 
 
+class ClockFS(AbstractedFS):
+    """MB_Settings' /log/ holds one file named by the server's date and time (yyyyMMdd_HHmmss), which the programs
+    read as the server's clock (GetDateAndTime): it is renamed to the current time before each listing."""
+
+    def listdir(self, path):
+        if os.path.realpath(path) == CLOCK:
+            for name in os.listdir(path):
+                try:
+                    os.rename(os.path.join(path, name), os.path.join(path, time.strftime("%Y%m%d_%H%M%S")))
+                except OSError:
+                    pass
+        return super().listdir(path)
+
+
+CLOCK = None
+
+
 def main():
+    global CLOCK
     root, certfile, keyfile = sys.argv[1:4]
+    CLOCK = os.path.realpath(os.path.join(root, "MB_Settings", "log"))
     logging.basicConfig(level=logging.INFO, format="%(asctime)s %(message)s")
     authorizer = DummyAuthorizer()
     for user, (password, folder) in ACCOUNTS.items():
@@ -33,6 +54,7 @@ def main():
         authorizer.add_user(user, password, home, perm="elradfmwMT")
     handler = TLS_FTPHandler
     handler.authorizer = authorizer
+    handler.abstracted_fs = ClockFS
     handler.certfile = certfile
     handler.keyfile = keyfile
     handler.passive_ports = range(50000, 50100)

@@ -71,6 +71,11 @@ Public Class Issue8Tests
         GetType(f_000_Main).GetMethod(Name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(F, New Object() {F, EventArgs.Empty})
     End Sub
 
+    ''' <summary>How many entries of table Tbl of the transfer log (Diary.xml, read into m_Common.DS) name Book.</summary>
+    Private Shared Function Logged(ByVal Tbl As String, ByVal Book As String) As Integer
+        Return m_Common.DS.Tables(Tbl).Select("BookName = '" & Book & "'").Length
+    End Function
+
     Private Shared Function Query(ByVal Sql As String) As DataTable
         Dim T As DataTable = Nothing
         Assert.True(m_Common.OpenDataBase())
@@ -116,15 +121,17 @@ Public Class Issue8Tests
             Dim Row As DataGridViewRow = F.dgvBooks.Rows.Cast(Of DataGridViewRow)().First(
                 Function(R) R.Cells("UserID").Value.ToString = "1" AndAlso R.Cells("BookID").Value.ToString = "4")
             F.dgvBooks.ClearSelection() : Row.Selected = True
+            Dim Logs As Integer = Logged("Login", "Murder on the Orient Express")
             Dialogs(Function(D) False, Sub() F.btnRequests.RaiseEventClick())
-            IO.File.WriteAllText("/tmp/h9x/t1.txt", String.Join(vbLf, Shown))
+            Assert.Equal(Logs + 1, Logged("Login", "Murder on the Orient Express"))
         Finally
             F.Close()
         End Try
-        Dim Asked As DataTable = Query("SELECT * FROM AllBooks a JOIN Requests r ON r.ToUser = a.BookOwner AND r.FromUser = a.ToUser WHERE r.FromUser = 3 AND r.ToUser = 1 AND r.BookID = 4")
-        Assert.Equal(1, Asked.Rows.Count)
-        Assert.Equal("Developer3", Asked.Rows(0)("BookSendData"))
-        Assert.Equal("Murder on the Orient Express", Asked.Rows(0)("BookInternID"))
+        Assert.Equal(1, Query("SELECT * FROM Requests WHERE FromUser = 3 AND ToUser = 1 AND BookID = 4").Rows.Count)
+        ' The copy now waits in Developer1's sending list, for Developer3.
+        Dim Waiting As DataRow = Query("SELECT a.* FROM AllBooks a JOIN Descriptions d ON d.DescID = a.DescID " &
+                                       "WHERE a.BookOwner = 1 AND a.ToUser = 3 AND d.BookID = 4").Rows.Cast(Of DataRow)().Single()
+        Assert.Equal({"Developer3", "Murder on the Orient Express", "EPUB"}, {Waiting("BookSendData"), Waiting("BookInternID"), Waiting("BookFileType")})
     End Sub
 
     <Fact>
@@ -145,7 +152,6 @@ Public Class Issue8Tests
         Finally
             F.Close()
         End Try
-        IO.File.WriteAllText("/tmp/h9x/t2.txt", String.Join(vbLf, Seen) & vbLf & String.Join(vbLf, Shown))
         Assert.Contains("Developer3: Епопея на забравените", Seen)
         Assert.Equal("1", GetSetting("MailBooks", "Flags", "Requests", ""))
     End Sub
@@ -165,11 +171,12 @@ Public Class Issue8Tests
 
         Dim F As f_000_Main = StartMain(1)
         Try
+            Dim Logs As Integer = Logged("Logoff", "Под игото")
             Dialogs(Function(D) Pick(D, "BookID", ID.ToString), Sub() F.btnSend.RaiseEventClick())
+            Assert.Equal(Logs + 1, Logged("Logoff", "Под игото"))
         Finally
             F.Close()
         End Try
-        IO.File.WriteAllText("/tmp/h9x/t3.txt", String.Join(vbLf, Shown))
         Dim Sent As DataRow = Query("SELECT * FROM AllBooks WHERE BookID = " & ID).Rows(0)
         Assert.Equal(1, CInt(Sent("BookConfirmSend")))
         Assert.Equal(3000, ServerBookSize(Sent("BookSendChkSum")))
@@ -199,13 +206,82 @@ Public Class Issue8Tests
 
         Dim F As f_000_Main = StartMain(3)
         Try
+            Dim Logs As Integer = Logged("ActionsMB", Name)
             Dialogs(Function(D) Pick(D, "Nomer", ID.ToString), Sub() F.btnGet.RaiseEventClick())
+            Assert.Equal(Logs + 1, Logged("ActionsMB", Name))
         Finally
             F.Close()
         End Try
-        IO.File.WriteAllText("/tmp/h9x/t4.txt", String.Join(vbLf, Shown))
         Assert.Equal(1234, New IO.FileInfo(IO.Path.Combine(Application.StartupPath, "Books", Name)).Length)
         Assert.Equal(-1, ServerBookSize(Remote))
         Assert.Equal(0, Query("SELECT * FROM SentBooks WHERE BookId = " & ID).Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub Send_AFileOverMaxBookSize_IsRefused()
+        ' No file is remembered for the new row: the flow asks for one (OpenFileDialog), one byte over the limit.
+        Dim ID As Integer = Asked(2)
+        IO.File.Delete(IO.Path.Combine(Application.StartupPath, "BooksBinding.xml"))
+        Dim F As f_000_Main = StartMain(1)
+        Dim Big As String = IO.Path.Combine(IO.Path.GetTempPath, "big " & ID & ".fb2")
+        Using S As New IO.FileStream(Big, IO.FileMode.Create)
+            S.SetLength(m_Common.MaxBookSize * 1000000 + 1)
+        End Using
+        Try
+            Dialogs(Function(D)
+                        If Pick(D, "BookID", ID.ToString) Then Return True
+                        ' Mono's file dialog: its form holds the dialog, whose file name box and Open button are used.
+                        Dim Owner As FieldInfo = D.GetType.GetField("owner", BindingFlags.Instance Or BindingFlags.NonPublic)
+                        Dim Dlg As FileDialog = If(Owner Is Nothing, Nothing, TryCast(Owner.GetValue(D), FileDialog))
+                        If Dlg Is Nothing Then Return False
+                        Dim Part = Function(N As String) GetType(FileDialog).GetField(N, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(Dlg)
+                        DirectCast(Part("fileNameComboBox"), ComboBox).Text = Big
+                        DirectCast(Part("openSaveButton"), Button).PerformClick()
+                        Return True
+                    End Function, Sub() F.btnSend.RaiseEventClick())
+        Finally
+            F.Close()
+            IO.File.Delete(Big)
+        End Try
+        Assert.Contains("gs_MaxSizeIs20gs_Mega", Shown)
+        Dim Row As DataRow = Query("SELECT * FROM AllBooks WHERE BookID = " & ID).Rows(0)
+        Assert.Equal("", Row("BookSendChkSum"))
+        Assert.Equal(0, CInt(Row("BookConfirmSend")))
+    End Sub
+
+    <Fact>
+    Public Sub Logs_ShowRequestSendAndReceipt_AndTheSearchFindsTheBook()
+        Dim Book As String = "Log book " & Now.Ticks
+        Dim Found As New Dictionary(Of String, Integer)
+        Dim F As f_000_Main = StartMain(3)
+        Try
+            ' The three entries as the request, send and receive flows write them (SaveLog 1, 2, enm_Log.BookDOWNLOAD),
+            ' at a time no other entry has (the log's key).
+            Dim At As String = Format(Now.AddYears(-20), "dd\.MM\.yyyy HH\:mm\:ss")
+            m_Common.SaveLog(1, At, "Developer1", Book, "Author", "", "PDF")
+            m_Common.SaveLog(2, At, "Developer3", Book, "Developer3", "1", "PDF", "/tmp/book.pdf")
+            m_Common.SaveLog(3, At, "7", Book, "Developer1", "", "0", "Books/book.pdf")
+            Dialogs(Function(D)
+                        Dim L As f_300_Logs = TryCast(D, f_300_Logs)
+                        If L Is Nothing Then Return False
+                        Dim Count = Function(Opt As RadioBtn, Find As String) As Integer
+                                        L.txtFind.Text = Find
+                                        Opt.RaiseEventClick()
+                                        Return L.dgvLogs.Rows.Cast(Of DataGridViewRow)().Count(Function(R) R.Cells("BookName").Value.ToString = Book)
+                                    End Function
+                        Found("Request") = Count(L.optRequest, "")
+                        Found("Send") = Count(L.optSend, "")
+                        Found("Get") = Count(L.optGet, "")
+                        Found("Search") = Count(L.optGet, Book.ToLower)
+                        L.txtFind.Text = "no such " & Book
+                        L.btnEnter.RaiseEventClick()
+                        Found("None") = L.dgvLogs.Rows.Count
+                        L.btnExit.RaiseEventClick()
+                        Return True
+                    End Function, Sub() F.btnLogs.RaiseEventClick())
+        Finally
+            F.Close()
+        End Try
+        Assert.Equal({1, 1, 1, 1, 0}, {Found("Request"), Found("Send"), Found("Get"), Found("Search"), Found("None")})
     End Sub
 End Class
