@@ -176,7 +176,7 @@ Partial Public Class f_000_Main
         On Error GoTo ExitSub
 
 
-        ' The checker timer is stopped for the whole run, and this method does not start it again.
+        ' The checker timer is stopped for the whole run and started again at the end.
         tmrChecker.Stop()
 
         PlsEnable(FCX, FCY, True)
@@ -552,6 +552,7 @@ TheEnd:
 
         CloseDataBase(DB)
 
+        tmrChecker.Start()
         dgvBooks.Focus()
         Exit Sub
 
