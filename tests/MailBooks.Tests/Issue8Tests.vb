@@ -264,15 +264,17 @@ Public Class Issue8Tests
             Dialogs(Function(D)
                         Dim L As f_300_Logs = TryCast(D, f_300_Logs)
                         If L Is Nothing Then Return False
-                        Dim Count = Function(Opt As RadioBtn, Find As String) As Integer
-                                        L.txtFind.Text = Find
+                        Dim Count = Function(Opt As RadioBtn) As Integer
                                         Opt.RaiseEventClick()
                                         Return L.dgvLogs.Rows.Cast(Of DataGridViewRow)().Count(Function(R) R.Cells("BookName").Value.ToString = Book)
                                     End Function
-                        Found("Request") = Count(L.optRequest, "")
-                        Found("Send") = Count(L.optSend, "")
-                        Found("Get") = Count(L.optGet, "")
-                        Found("Search") = Count(L.optGet, Book.ToLower)
+                        Found("Request") = Count(L.optRequest)
+                        Found("Send") = Count(L.optSend)
+                        Found("Get") = Count(L.optGet)
+                        ' Search by title (the default), in any case: only this book; then a title no entry has.
+                        L.txtFind.Text = Book.ToLower
+                        L.btnEnter.RaiseEventClick()
+                        Found("Search") = L.dgvLogs.Rows.Count
                         L.txtFind.Text = "no such " & Book
                         L.btnEnter.RaiseEventClick()
                         Found("None") = L.dgvLogs.Rows.Count
