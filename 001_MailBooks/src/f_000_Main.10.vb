@@ -201,7 +201,7 @@ Partial Public Class f_000_Main
     Private Const gs_BooksBindingXMLTableColBookID As String = "[BgBk-BookID]"
     Private Const gs_BooksBindingXMLTableColFileSource As String = "BgBk-BookFileName"
     Private Const gs_AllBooks As String = "AllBooks"
-    ' The row is one of the six columns the send list selects from AllBooks: the one who asked (BookSendData), the
+    ' Each is one of the six columns the send list selects from AllBooks: the one who asked (BookSendData), the
     ' book's name (BookInternID), the file's extension (BookFileType) and the sender (BookOwner).
     Private Const gs_AllBooks_Client As String = "BookSendData"
     Private Const gs_AllBooks_BookID As String = "BookID"
