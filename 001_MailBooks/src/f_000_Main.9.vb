@@ -140,7 +140,7 @@ Partial Public Class f_000_Main
     ''' Downloads the books the user ticks into BooksDir, one transaction per book, then shows a
     ''' summary and stores how many books are still in the list.
     ''' </summary>
-    Private Sub GetNewBooks(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub GetNewBooks(ByVal sender As Object, ByVal e As EventArgs) Handles btnGet.Click
 
         Dim MaxUserBooksCount As Integer
 
@@ -176,7 +176,7 @@ Partial Public Class f_000_Main
         On Error GoTo ExitSub
 
 
-        ' The checker timer is stopped for the whole run, and this method does not start it again.
+        ' The checker timer is stopped for the whole run and started again at the end.
         tmrChecker.Stop()
 
         PlsEnable(FCX, FCY, True)
@@ -552,6 +552,7 @@ TheEnd:
 
         CloseDataBase(DB)
 
+        tmrChecker.Start()
         dgvBooks.Focus()
         Exit Sub
 
