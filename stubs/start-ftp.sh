@@ -12,6 +12,7 @@ if [ -f "$root/ftp.pid" ]; then
   kill "$pid" 2>/dev/null || true
   for _ in $(seq 50); do kill -0 "$pid" 2>/dev/null || break; sleep 0.1; done
 fi
+pkill -f "stubs/ftp-server.py" 2>/dev/null && sleep 0.5 || true
 rm -rf "$root"
 mkdir -p "$root/data"
 for tree in 001_MailBooks/src/Data/ftp 002_part/src/Data/ftp; do
