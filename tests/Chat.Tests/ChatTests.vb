@@ -155,7 +155,7 @@ Public Class DayLogTests
 	<Fact>
 	Public Sub TodaysFileShows()
 		Assert.True(C.Shows("Today " & C.Today))
-		Assert.Equal(AppState.UserName, "Ann")
+		Assert.Equal("Ann", AppState.UserName)
 	End Sub
 
 	' An earlier year shows its 31 December, a later one its 1 January (the title's year is read from dd.MM.yyyy).
