@@ -219,3 +219,28 @@ Public Class DayLogTests
 		Assert.Equal({"Ls", "Tools"}, titles)
 	End Sub
 End Class
+
+' MailBooks' Chat button (f_000_Main.btnChat) starts the Chat.exe beside MailBooks.exe, which signs in and saves
+' its path for MailBooks.
+Public Class ChatButtonTests
+	<Fact>
+	Public Sub MailBooksChatButtonStartsChat()
+		Dim folder As String = Path.GetDirectoryName(GetType(MailBooks.f_000_Main).Assembly.Location)
+		SavedName("Ann")
+		SaveSetting(TextValues.ᣤ, TextValues.ᣦ, TextValues.ᣨ, "")
+		MailBooks.m_Common.StartPath = folder & "\"
+		MailBooks.My.MyProject.Forms.f_000_Main.btnChat.RaiseEventClick()
+		Try
+			Assert.True(Wait(Function() GetSetting(TextValues.ᣤ, TextValues.ᣦ, TextValues.ᣨ, "") <> "", 30))
+		Finally
+			For Each p As Process In Process.GetProcesses()
+				Dim cmd As String = ""
+				Try
+					cmd = File.ReadAllText("/proc/" & p.Id & "/cmdline")
+				Catch ex As Exception
+				End Try
+				If cmd.Contains("Chat.exe") AndAlso p.Id <> Process.GetCurrentProcess().Id Then p.Kill()
+			Next
+		End Try
+	End Sub
+End Class
