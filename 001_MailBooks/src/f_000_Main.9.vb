@@ -670,7 +670,7 @@ ExitSub:
 
 #Region "btnChat_Click"
 
-    Private Sub btnChat_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub btnChat_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnChat.Click
         Dim sPath As String
 
         On Error Resume Next
@@ -679,7 +679,7 @@ ExitSub:
         ' that file is absent.
         sPath = StartPath & "Chat.exe"
         If FileExists(sPath) = True Then
-            Process.Start(sPath)
+            Process.Start(sPath.Replace("\", IO.Path.DirectorySeparatorChar))
             GoTo TheEnd
         End If
 
@@ -697,7 +697,7 @@ ExitSub:
         End If
 
         If FileExists(sPath) = True Then
-            Process.Start(sPath)
+            Process.Start(sPath.Replace("\", IO.Path.DirectorySeparatorChar))
             GoTo TheEnd
         Else
             MsgEx(c_chatNotFound, _
