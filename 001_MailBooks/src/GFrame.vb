@@ -1,6 +1,3 @@
-Imports System.ComponentModel
-Imports System.Drawing.Drawing2D
-
 ''' <summary>
 ''' Frame container: a vertical gradient background and a gradient border of BorderWidth. Its
 ''' children sit inside Padding (6 by default), so a docked child keeps clear of the border.

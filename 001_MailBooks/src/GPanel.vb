@@ -1,6 +1,3 @@
-Imports System.ComponentModel
-Imports System.Drawing.Drawing2D
-
 ''' <summary>
 ''' Header panel: a band of HeaderHeight with HeaderText, a separator line under it and SubText,
 ''' over a vertical gradient from BackColor to PanelBackColorEnd.

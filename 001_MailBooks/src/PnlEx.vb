@@ -1,5 +1,3 @@
-Imports System.ComponentModel
-
 ''' <summary>
 ''' Panel that paints BackColorDis instead of its BackColor while it is disabled.
 ''' </summary>

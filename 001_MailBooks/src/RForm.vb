@@ -1,6 +1,3 @@
-Imports System.ComponentModel
-Imports System.Drawing.Drawing2D
-
 ''' <summary>
 ''' Borderless base form of every window. It paints its own title bar, frame and caption buttons,
 ''' moves by its title (and resizes by its edges when SizableMoveable), and keeps FCX/FCY, the

@@ -1,6 +1,3 @@
-Imports System.ComponentModel
-Imports System.Drawing.Drawing2D
-
 ''' <summary>
 ''' Painted check box or option button. Checked changes before Click is raised, so a Click handler
 ''' reads the new state. Option buttons of one parent exclude each other.

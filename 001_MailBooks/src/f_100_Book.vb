@@ -1,5 +1,3 @@
-Imports System.Data.SqlClient
-
 ''' <summary>
 ''' A book of my library, by m_Common.WorkMode: Add a new book and my entry of it, Copy the selected entry into a
 ''' new entry of the same book (in another format), Edit the selected book and entry. Opened by f_000_Main
@@ -75,7 +73,7 @@ L1:
         If DB Is Nothing OrElse DB.State <> ConnectionState.Open Then
             If Not OpenDataBase(FCX, FCY) Then GoTo L0
         End If
-        Using xCom As New SqlCommand("SELECT Link FROM Links WHERE DescID = @DescID", DB)
+        Using xCom As New SqlClient.SqlCommand("SELECT Link FROM Links WHERE DescID = @DescID", DB)
             xCom.Parameters.AddWithValue("@DescID", ID)
             Res = If(xCom.ExecuteScalar(), "").ToString
         End Using
@@ -108,7 +106,7 @@ L0:
     ''' written in one transaction: any failure rolls it back and leaves the form open (L8, L9).
     ''' </summary>
     Private Sub btnSave_Click(sender As Object, e As System.EventArgs) Handles btnSave.Click
-        Dim T As SqlTransaction = Nothing
+        Dim T As SqlClient.SqlTransaction = Nothing
         Dim AutID As String = "0"
         Dim A_Name As String = RepairName(txtAuthor.Text.Trim, eChkNames.Author)
         Dim B_Name As String = RepairName(txtName.Text.Trim, eChkNames.Book)

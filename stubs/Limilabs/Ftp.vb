@@ -1,8 +1,6 @@
 ' Stands in for the Limilabs FTP client (namespace Limilabs.FTP.Client of the commercial Ftp.dll, which is not
 ' to be had): Ftp, FtpMode, FtpItem and ServerCertificateValidateEventArgs with only the members MailBooks and Chat
 ' call, each handed on to FluentFTP. ConnectSSL speaks explicit TLS (AUTH TLS) on port 21.
-Imports System.IO
-Imports System.Net.Security
 Imports FluentFTP
 Imports FluentFTP.Client.BaseClient
 
@@ -20,7 +18,7 @@ Namespace Global.Limilabs.FTP.Client
 
     Public Class ServerCertificateValidateEventArgs
         Inherits EventArgs
-        Public Property SslPolicyErrors As SslPolicyErrors
+        Public Property SslPolicyErrors As Net.Security.SslPolicyErrors
         Public Property IsValid As Boolean
     End Class
 
@@ -55,7 +53,7 @@ Namespace Global.Limilabs.FTP.Client
         End Sub
 
         Private Sub OnValidateCertificate(control As BaseFtpClient, e As FtpSslValidationEventArgs)
-            Dim args As New ServerCertificateValidateEventArgs With {.SslPolicyErrors = e.PolicyErrors, .IsValid = e.PolicyErrors = SslPolicyErrors.None}
+            Dim args As New ServerCertificateValidateEventArgs With {.SslPolicyErrors = e.PolicyErrors, .IsValid = e.PolicyErrors = Net.Security.SslPolicyErrors.None}
             RaiseEvent ServerCertificateValidate(Me, args)
             e.Accept = args.IsValid
         End Sub
@@ -98,21 +96,21 @@ Namespace Global.Limilabs.FTP.Client
         End Sub
 
         Public Sub Upload(remotePath As String, localPath As String)
-            If Client.UploadFile(localPath, remotePath) <> FtpStatus.Success Then Throw New IOException("Upload failed: " & remotePath)
+            If Client.UploadFile(localPath, remotePath) <> FtpStatus.Success Then Throw New IO.IOException("Upload failed: " & remotePath)
         End Sub
 
         Public Sub Upload(remotePath As String, data As Byte())
-            If Client.UploadBytes(data, remotePath) <> FtpStatus.Success Then Throw New IOException("Upload failed: " & remotePath)
+            If Client.UploadBytes(data, remotePath) <> FtpStatus.Success Then Throw New IO.IOException("Upload failed: " & remotePath)
         End Sub
 
         Public Function Download(remotePath As String) As Byte()
             Dim data As Byte() = Nothing
-            If Not Client.DownloadBytes(data, remotePath) Then Throw New IOException("Download failed: " & remotePath)
+            If Not Client.DownloadBytes(data, remotePath) Then Throw New IO.IOException("Download failed: " & remotePath)
             Return data
         End Function
 
         Public Sub Download(remotePath As String, localPath As String)
-            If Client.DownloadFile(localPath, remotePath) <> FtpStatus.Success Then Throw New IOException("Download failed: " & remotePath)
+            If Client.DownloadFile(localPath, remotePath) <> FtpStatus.Success Then Throw New IO.IOException("Download failed: " & remotePath)
         End Sub
 
         Public Sub DeleteFile(path As String)
