@@ -1,4 +1,3 @@
-Imports System.IO
 Imports Limilabs.FTP.Client
 
 ' Chat's MainForm against the FTP server of stubs/ (MB_Settings/Chat.xml, MB_ChatUsers, MB_Chat day files).
