@@ -9,14 +9,14 @@ Public Module Ui
 	End Sub
 
 	Sub SavedName(name As String)
-		SaveSetting(TextValues.ᣞ, TextValues.ᣠ, TextValues.ᣢ, If(name = "", "", MailBooks.ms_Crypto.EnCryptor(name, "MailBooksKey")))
+		SaveSetting(TextValues.ᣞ, TextValues.ᣠ, TextValues.ᣢ, If(name = "", "", MailBooks.ms_Crypto.EnCryptor(name, AppState.CryptKey)))
 	End Sub
 
 	Function Login(user As String) As Ftp
 		Dim client As New Ftp
 		client.Mode = FtpMode.Passive
-		client.Connect("127.0.0.1", 21)
-		client.Login(user, "freepass_pw")
+		client.Connect(AppState.ServerIP, 21)
+		client.Login(user, AppState.PassFTP)
 		Return client
 	End Function
 
@@ -119,7 +119,7 @@ Public Class ChatForm
 		SavedName("Ann")
 		AppState.ᝂᜂ()
 		Today = AppState.WorkDate
-		Using client As New FluentFTP.FtpClient("127.0.0.1", "MB_Chat", "freepass_pw")
+		Using client As New FluentFTP.FtpClient(AppState.ServerIP, AppState.MB_Chat, AppState.PassFTP)
 			client.Connect()
 			client.UploadBytes(System.Text.Encoding.UTF8.GetBytes("{\rtf1\ansi Today " & Today & "\par}"), Left(Today, 6) & "/" & Today & TextValues.ji, FluentFTP.FtpRemoteExists.Overwrite, True)
 		End Using
