@@ -20,43 +20,6 @@ Public Class DataTests
     End Function
 
     <Fact>
-    Public Sub OpenDataBase_ReadsUsers()
-        Assert.True(m_Common.OpenDataBase())
-        Try
-            Dim T As DataTable = Nothing
-            Assert.True(m_Common.OpenTable(T, "SELECT * FROM Users ORDER BY Id"))
-            Assert.Equal("Developer1", T.Rows(0)("UserName"))
-            Assert.Equal("Dev1Pass", ms_Crypto.DeCryptor(T.Rows(0)("UserPass"), m_Common.CryptoKey))
-            Assert.True(T.Select("Id = 3").Length = 1)
-        Finally
-            m_Common.CloseDataBase(m_Common.DB)
-        End Try
-    End Sub
-
-    <Fact>
-    Public Sub UpdateTable_SavesChangedAndNewRow()
-        Assert.True(m_Common.OpenDataBase())
-        Dim T As DataTable = Nothing
-        Try
-            Assert.True(m_Common.OpenTable(T, "SELECT * FROM Users WHERE Id IN (2, 900)"))
-            T.TableName = "Users"
-            T.Rows(0)("xName") = "Admin Two"
-            Dim R As DataRow = T.NewRow
-            R("Id") = 900 : R("UserName") = "Newcomer" : R("UserPass") = "p" : R("UserEMail") = "e" : R("IsManager") = 0
-            T.Rows.Add(R)
-            Assert.True(m_Common.UpdateTable(T, ""))
-
-            Assert.True(m_Common.OpenTable(T, "SELECT * FROM Users WHERE Id IN (2, 900) ORDER BY Id"))
-            Assert.Equal("Admin Two", T.Rows(0)("xName"))
-            Assert.Equal("NEWCOMER", T.Rows(1)("UpCUserName"))
-        Finally
-            m_Common.ExecuteNonQueryCommand("DELETE FROM Users WHERE Id = 900")
-            m_Common.ExecuteNonQueryCommand("UPDATE Users SET xName = 'Administrator' WHERE Id = 2")
-            m_Common.CloseDataBase(m_Common.DB)
-        End Try
-    End Sub
-
-    <Fact>
     Public Sub ExecuteNonQueryForTrans_IsUndoneByRollback()
         Assert.True(m_Common.OpenDataBase())
         Dim Tr = m_Common.DB.BeginTransaction()

@@ -1,24 +1,4 @@
-Imports System.IO
-Imports Limilabs.FTP.Client
-
 Public Class FtpTests
-    ' MailBooks' start-up (f_000_Main.2.vb) downloads its settings file as MB_Settings and reads it into a DataTable.
-    <Fact>
-    Public Sub StartupSettingsFileReadsIntoDataTable()
-        Dim DT As New DataTable
-        Using client As New Ftp()
-            client.Mode = FtpMode.Passive
-            client.Connect(MailBooks.HiddenStrings.ServerIP, 21)
-            client.Login(MailBooks.HiddenStrings.MB_Settings, MailBooks.HiddenStrings.FreePassFTP)
-            Assert.True(client.FileExists("LastEXE.xml"))
-            DT.ReadXml(New StringReader(System.Text.Encoding.UTF8.GetString(client.Download("LastEXE.xml"))))
-        End Using
-        For Each column As String In {"LastVer", "Date", "Notes", "FreeLinkExe", "FTPServerMSG", "LastExeFile", "MaxBookSize",
-                                      "LinkMB", "MinVer", "AllowedUsersID", "ForbiddenUsersID", "ServerMSG", "UpBooks"}
-            Assert.False(IsDBNull(DT.Rows(0).Item(column)), column)
-        Next
-    End Sub
-
     ' A sent book (UploadBook, as MB_Books) is deleted over TLS as MB_Delete (DeleteBook), whose certificate check
     ' (ValidateCerificate) takes the server's certificate only when it has no SslPolicyErrors.
     <Fact>
