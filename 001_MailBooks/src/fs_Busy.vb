@@ -71,10 +71,7 @@ Public Class fs_Busy
         End Select
         Me.BackColor = Light
         Me.ForeColor = mDark
-        Try
-            Me.Font = New Font(mFontName, mFontSize, mFontStyle)
-        Catch
-        End Try
+        Me.Font = New Font(mFontName, mFontSize, mFontStyle)
 
         ' Size: the text plus a margin of 20 and the frame; the boxes and lines add a band below.
         Dim TS As Size = TextRenderer.MeasureText(mText, Me.Font)
