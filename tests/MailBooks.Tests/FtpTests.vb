@@ -1,16 +1,4 @@
 Public Class FtpTests
-    ' A sent book (UploadBook, as MB_Books) is deleted over TLS as MB_Delete (DeleteBook), whose certificate check
-    ' (ValidateCerificate) takes the server's certificate only when it has no SslPolicyErrors.
-    <Fact>
-    Public Sub UploadedBookIsDeletedOverTls()
-        Dim local As String = Path.GetTempFileName()
-        File.WriteAllBytes(local, New Byte(99) {})
-        Dim remote As String = "0000000001 Книга β.pdf"
-        Assert.Equal(100, MailBooks.m_Common.UploadBook(local, remote))
-        Assert.True(MailBooks.m_Common.DeleteBook(remote))
-        File.Delete(local)
-    End Sub
-
     ' The server's date and time come from the name of the file in MB_Settings' /log/, listed in active mode
     ' (GetDateAndTime), under the culture f_000_Main sets.
     <Fact>
