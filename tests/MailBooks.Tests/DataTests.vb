@@ -19,6 +19,30 @@ Public Class DataTests
         End Try
     End Function
 
+    ' Issue 3: the data layer reads Users with OpenTable and saves a changed and a new row with UpdateTable.
+    <Fact>
+    Public Sub UpdateTable_SavesChangedAndNewRow()
+        Assert.True(m_Common.OpenDataBase())
+        Dim T As DataTable = Nothing
+        Try
+            Assert.True(m_Common.OpenTable(T, "SELECT * FROM Users WHERE Id IN (2, 900)"))
+            T.TableName = "Users"
+            T.Rows(0)("xName") = "Admin Two"
+            Dim R As DataRow = T.NewRow
+            R("Id") = 900 : R("UserName") = "Newcomer" : R("UserPass") = "p" : R("UserEMail") = "e" : R("IsManager") = 0
+            T.Rows.Add(R)
+            Assert.True(m_Common.UpdateTable(T, ""))
+
+            Assert.True(m_Common.OpenTable(T, "SELECT * FROM Users WHERE Id IN (2, 900) ORDER BY Id"))
+            Assert.Equal("Admin Two", T.Rows(0)("xName"))
+            Assert.Equal("NEWCOMER", T.Rows(1)("UpCUserName"))
+        Finally
+            m_Common.ExecuteNonQueryCommand("DELETE FROM Users WHERE Id = 900")
+            m_Common.ExecuteNonQueryCommand("UPDATE Users SET xName = 'Administrator' WHERE Id = 2")
+            m_Common.CloseDataBase(m_Common.DB)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub ExecuteNonQueryForTrans_IsUndoneByRollback()
         Assert.True(m_Common.OpenDataBase())

@@ -1,4 +1,23 @@
+Imports Limilabs.FTP.Client
+
 Public Class FtpTests
+    ' Issue 3: the start-up settings file (f_000_Main.2.vb) downloaded as MB_Settings with the program's settings
+    ' reads into a DataTable with all its columns.
+    <Fact>
+    Public Sub StartupSettingsFileReadsIntoDataTable()
+        Dim DT As New DataTable
+        Using client As New Ftp()
+            client.Mode = FtpMode.Passive
+            client.Connect(MailBooks.HiddenStrings.ServerIP, 21)
+            client.Login(MailBooks.HiddenStrings.MB_Settings, MailBooks.HiddenStrings.FreePassFTP)
+            DT.ReadXml(New IO.StringReader(System.Text.Encoding.UTF8.GetString(client.Download("LastEXE.xml"))))
+        End Using
+        For Each column As String In {"LastVer", "Date", "Notes", "FreeLinkExe", "FTPServerMSG", "LastExeFile", "MaxBookSize",
+                                      "LinkMB", "MinVer", "AllowedUsersID", "ForbiddenUsersID", "ServerMSG", "UpBooks"}
+            Assert.False(IsDBNull(DT.Rows(0).Item(column)), column)
+        Next
+    End Sub
+
     ' The server's date and time come from the name of the file in MB_Settings' /log/, listed in active mode
     ' (GetDateAndTime), under the culture f_000_Main sets.
     <Fact>
