@@ -408,6 +408,7 @@ ErrExit:
             .FCX = FCX : .FCY = FCY
             .ShowDialog(Me)
             If .RefreshGrid Then
+                LoadTables(enmStepsTable.Both)
                 ReadListBooks(, eTypeBookList.LastLevel)
             Else
                 RestoreLastPos()
