@@ -182,7 +182,7 @@ L1:
         '..................................................
         ' Удаляем записи рецензии и книги
         '..................................................
-        Dim ID As Integer = ExecuteNonQueryCommandForTrans(DB, "DELETE FROM Descriptions WHERE BookID=" & SourceID.ToString, T, "-")
+        Dim ID As Integer = ExecuteNonQueryCommandForTrans(DB, "DELETE FROM Descriptions WHERE DescID=" & SourceID.ToString, T, "-")
         If ID < 0 Then
             MsgEx("@Ошибка при удалении рецензии!", enmMsgTypes.mWarning, FCX, FCY, "", enmColorTheme.Metalic)
             GoTo L2
@@ -208,7 +208,7 @@ L3:
         ' Удаляем строки из таблицы DT_Full и DT_Main
         '.............................................
         Dim DR As DataRow()
-        DR = DT_Full.Select("Orders=" & SourceID.ToString)
+        DR = DT_Full.Select("DescID=" & SourceID.ToString)
         If DR.Length = 0 Then
             ErrFlag = True
         Else

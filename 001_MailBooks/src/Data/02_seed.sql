@@ -53,15 +53,15 @@ INSERT INTO Annotations (BookID, Annot) VALUES
  (1, 'Роман за Априлското въстание.'), (4, 'Poirot on a snowbound train.');
 
 INSERT INTO Descriptions (DescID, BookID, UserID, Orders, Lang, Fmt, Year, Publisher, Workers, Notes) VALUES
- (1, 1, 1, 1, 'BG', 'PDF', '1981', 'Български писател', '', ''),
- (2, 2, 1, 2, 'BG', 'FB2', '1975', 'Народна култура', '', ''),
- (3, 4, 1, 3, 'EN', 'EPUB', '2011', 'HarperCollins', '', ''),
- (4, 3, 3, 1, 'RU', 'DJVU', '1985', 'Художественная литература', '', ''),
- (5, 6, 3, 2, 'RU', 'PDF', '1978', 'Детская литература', '', ''),
- (6, 5, 4, 1, 'EN', 'PDF', '2001', 'HarperCollins', '', ''),
- (7, 7, 4, 2, 'EN', 'EPUB', '1998', 'Penguin', '', ''),
- (8, 8, 2, 1, 'EN', 'FB2', '2004', 'Penguin', '', ''),
- (9, 1, 5, 1, 'BG', 'EPUB', '2010', 'Захарий Стоянов', '', '');
+ (1, 1, 1, 0, 'BG', 'PDF', '1981', 'Български писател', '', ''),
+ (2, 2, 1, 0, 'BG', 'FB2', '1975', 'Народна култура', '', ''),
+ (3, 4, 1, 0, 'EN', 'EPUB', '2011', 'HarperCollins', '', ''),
+ (4, 3, 3, 0, 'RU', 'DJVU', '1985', 'Художественная литература', '', ''),
+ (5, 6, 3, 0, 'RU', 'PDF', '1978', 'Детская литература', '', ''),
+ (6, 5, 4, 0, 'EN', 'PDF', '2001', 'HarperCollins', '', ''),
+ (7, 7, 4, 0, 'EN', 'EPUB', '1998', 'Penguin', '', ''),
+ (8, 8, 2, 0, 'EN', 'FB2', '2004', 'Penguin', '', ''),
+ (9, 1, 5, 0, 'BG', 'EPUB', '2010', 'Захарий Стоянов', '', '');
 
 INSERT INTO Links (DescID, Link) VALUES
  (1, 'https://example.org/vazov'), (3, 'https://example.org/christie');

@@ -8,7 +8,8 @@ CREATE PROCEDURE UserControl()
 -- f_100_Book adds a book and an entry through the data helpers AddNewBook and AddNewDesc/AddOrEditDesc, which
 -- save a DataTable row through the command builder: the columns the helper does not set go as NULL, which
 -- SQL Server would refuse as well; here the row takes each column's default instead. A new book's code is
--- its BookID (as in the seed); a new entry gets the user's next order number and, when it has a link, Link 1.
+-- its BookID (as in the seed); a new entry is no review (Orders 0), is dated (ToDate) when it is added and,
+-- when it has a link, gets Link 1.
 CREATE TRIGGER Books_Defaults BEFORE INSERT ON Books FOR EACH ROW
   SET NEW.Code = IF(COALESCE(NEW.Code, 0) = 0, NEW.BookID, NEW.Code),
       NEW.Auth = COALESCE(NEW.Auth, 0), NEW.Name = COALESCE(NEW.Name, ''), NEW.LatName = COALESCE(NEW.LatName, ''),
@@ -22,8 +23,9 @@ CREATE TRIGGER Books_Defaults BEFORE INSERT ON Books FOR EACH ROW
       NEW.OtvetstvEdit = COALESCE(NEW.OtvetstvEdit, 0), NEW.Modified = COALESCE(NEW.Modified, NOW(3));
 
 CREATE TRIGGER Descriptions_Defaults BEFORE INSERT ON Descriptions FOR EACH ROW
-  SET NEW.Orders = COALESCE(NEW.Orders, (SELECT COALESCE(MAX(d.Orders), 0) + 1 FROM Descriptions d WHERE d.UserID = NEW.UserID)),
-      NEW.FDate = COALESCE(NEW.FDate, NOW(3)), NEW.Part = COALESCE(NEW.Part, ''), NEW.Lang = COALESCE(NEW.Lang, ''),
+  SET NEW.Orders = COALESCE(NEW.Orders, 0),
+      NEW.FDate = COALESCE(NEW.FDate, NOW(3)), NEW.ToDate = COALESCE(NEW.ToDate, NEW.FDate),
+      NEW.Part = COALESCE(NEW.Part, ''), NEW.Lang = COALESCE(NEW.Lang, ''),
       NEW.Fmt = COALESCE(NEW.Fmt, ''), NEW.Year = COALESCE(NEW.Year, ''), NEW.Publisher = COALESCE(NEW.Publisher, ''),
       NEW.Edition = COALESCE(NEW.Edition, ''), NEW.Workers = COALESCE(NEW.Workers, ''), NEW.Notes = COALESCE(NEW.Notes, ''),
       NEW.HasLink = COALESCE(NEW.HasLink, ''), NEW.Link = COALESCE(NEW.Link, IF(COALESCE(NEW.HasLink, '') = '', 0, 1)),
