@@ -72,9 +72,9 @@ L1:                     If MsgEx(LngSys(5115, "") & _
                         Dim AdrID As Integer = Val(DGV.SelectedRows(0).Cells(eMB_Lister_Query.Captions.AdrID.ToString).Value.ToString)
                         Dim TimeStamp As Long = Val(DGV.SelectedRows(0).Cells(eMB_Lister_Query.Captions.TimeStamp.ToString).Value.ToString)
                         ' Pos, AdrID and TimeStamp together identify the record. The same
-                        ' condition selects the row in DT and in DeleteRecords.
+                        ' condition selects the row in DT and, in DT's own table, in DeleteRecords.
                         Dim srch As String = "Pos=" & Pos.ToString & " and AdrID=" & AdrID.ToString & " and TimeStamp=" & TimeStamp.ToString
-                        Dim where As String = "where " & srch
+                        Dim where As String = "DELETE FROM " & DT.TableName & " where " & srch
                         Dim BookName As String = ""
                         Select Case LSTS.Settings(eLST_SettingsProperty.Query_Type)
                             Case eLST_Query_Types.ExtendedSelect, eLST_Query_Types.QuerySelect
