@@ -218,15 +218,14 @@ L0:
 #Region "Grid"
     ''' <summary>
     ''' A click on the own-book mark of a main-list book: the book goes into the user's library, as an
-    ''' entry of his (the next DescID and his next order, the book's language); the lists are read again.
+    ''' entry of his (the next DescID, the book's language); the lists are read again.
     ''' </summary>
     Private Sub SetRelationAsMe(ByVal RowIndex As Integer)
         On Error GoTo L0
         With dgvBooks.Rows(RowIndex)
             If Not OpenDataBase(FCX, FCY) Then GoTo L0
-            Using Cmd As New SqlClient.SqlCommand("INSERT INTO Descriptions (DescID, BookID, UserID, Orders, Lang) " &
-                "SELECT COALESCE(MAX(DescID), 0) + 1, @BookID, @UserID, " &
-                "(SELECT COALESCE(MAX(Orders), 0) + 1 FROM Descriptions WHERE UserID = @UserID), @Lang FROM Descriptions", DB)
+            Using Cmd As New SqlClient.SqlCommand("INSERT INTO Descriptions (DescID, BookID, UserID, Lang) " &
+                "SELECT COALESCE(MAX(DescID), 0) + 1, @BookID, @UserID, @Lang FROM Descriptions", DB)
                 Cmd.Parameters.AddWithValue("@BookID", CInt(.Cells(g_00b).Value))
                 Cmd.Parameters.AddWithValue("@UserID", UserID)
                 Cmd.Parameters.AddWithValue("@Lang", .Cells(ᜁ.ᝎᜈ).Value.ToString)
