@@ -1,6 +1,3 @@
-Imports System.ComponentModel
-Imports System.Drawing.Drawing2D
-
 ''' <summary>
 ''' Borderless base form of every window. It paints its own title bar, frame and caption buttons,
 ''' moves by its title (and resizes by its edges when SizableMoveable), and keeps FCX/FCY, the
@@ -86,8 +83,14 @@ Public Class RForm
     Public Sub New()
         MyBase.New()
         Me.FormBorderStyle = Windows.Forms.FormBorderStyle.None
+        Me.MaximizeBox = False
         Me.SetStyle(ControlStyles.ResizeRedraw Or ControlStyles.OptimizedDoubleBuffer Or ControlStyles.AllPaintingInWmPaint, True)
         SetPadding()
+    End Sub
+
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then TTClose.Dispose()
+        MyBase.Dispose(disposing)
     End Sub
 
 #Region "Properties"
@@ -169,6 +172,17 @@ Public Class RForm
         End Get
         Set(ByVal value As Color)
             mButtonsForeColorOver = value
+            Invalidate()
+        End Set
+    End Property
+
+    <DefaultValue(False)> _
+    Public Shadows Property MaximizeBox() As Boolean
+        Get
+            Return MyBase.MaximizeBox
+        End Get
+        Set(ByVal value As Boolean)
+            MyBase.MaximizeBox = value
             Invalidate()
         End Set
     End Property
