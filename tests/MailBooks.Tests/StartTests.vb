@@ -5,8 +5,8 @@ Imports MailBooks
 ''' <summary>
 ''' Issue 4: the start of MailBooks (f_000_Main's Load and Shown as the program joins them), the sign-in through
 ''' f_010_Login (LogUser), registration, a refused password, the account change and the exit, against the servers
-''' of stubs/. The program runs as it does from its start (Application.Run of the main form); timers on the same
-''' message loop act as the user on each window once it is on screen.
+''' of stubs/. The program runs as it does from its start (My.Application's OnRun: the main form's Load, then its
+''' message loop); timers act as the user on each window once it is on screen.
 ''' </summary>
 Public Class StartTests
 
@@ -61,7 +61,10 @@ Public Class StartTests
                                   End Sub
         Watchdog.Start()
         Try
-            Application.Run(MailBooks.My.MyProject.Forms.f_000_Main)
+            ' As the program's start (My.Application's OnRun): the form's Load first, then its message loop.
+            Dim Main As f_000_Main = MailBooks.My.MyProject.Forms.f_000_Main
+            Main.Show()
+            If Not Main.IsDisposed Then Application.Run(Main)
         Finally
             Watchdog.Dispose()
         End Try

@@ -24,5 +24,16 @@ Namespace My
         Protected Overrides Sub OnCreateMainForm()
             Me.MainForm = Global.MailBooks.f_000_Main
         End Sub
+
+        ''' <summary>
+        ''' The start form's Load runs the start-up gates and closes the form when one of them stops the start.
+        ''' It runs here, before the message loop: under Mono a form closed during its own Load inside the loop
+        ''' leaves the loop waiting, and the program running without a window.
+        ''' </summary>
+        Protected Overrides Sub OnRun()
+            OnCreateMainForm()
+            Me.MainForm.Show()
+            If Not Me.MainForm.IsDisposed Then MyBase.OnRun()
+        End Sub
     End Class
 End Namespace
