@@ -236,6 +236,39 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub Start_AccountAskingForANewPassword_ChangesItThroughTheInputBox()
+        ' Developer3 (a developer passes the install-folder gate) is asked for a new password; it gets its own back after.
+        SaveLogin(3, "Developer3", "Dev3Pass", "dev3@mailbooks.test")
+        Assert.True(m_Common.OpenDataBase())
+        Assert.Equal(1, m_Common.ExecuteNonQueryCommand("UPDATE Users SET NewPass = 1 WHERE Id = 3"))
+        m_Common.CloseDataBase(m_Common.DB)
+        Dim Rows As Integer = -1
+        Try
+            Using Notice As New OnForm(Of fs_Messages)(Sub(f) f.Close()),
+                  Input As New OnForm(Of fs_InputBox)(Sub(f)
+                                                          f.txtInput.Text = "Fresh3Pass"
+                                                          f.btnOK.RaiseEventClick()
+                                                      End Sub),
+                  Main As New OnForm(Of f_000_Main)(Sub(f)
+                                                        Rows = f.dgvBooks.Rows.Count
+                                                        f.btnExit.RaiseEventClick()
+                                                    End Sub, AddressOf Started)
+                RunProgram()
+                Assert.True(Input.Done)
+            End Using
+            Assert.True(Rows > 0)
+            Dim U As DataRow = Query("SELECT * FROM Users WHERE Id = 3").Rows(0)
+            Assert.Equal("Fresh3Pass", ms_Crypto.DeCryptor(U("UserPass"), Key))
+            Assert.Equal(0, CInt(U("NewPass")))
+            Assert.Equal("Fresh3Pass", ms_Crypto.DeCryptor(GetSetting("MailBooks", "Login", "UserPass", ""), Key))
+        Finally
+            Assert.True(m_Common.OpenDataBase())
+            m_Common.ExecuteNonQueryCommand("UPDATE Users SET NewPass = 0, PASS = '" & ms_Crypto.EnCryptor("Dev3Pass", Key) & "' WHERE Id = 3")
+            m_Common.CloseDataBase(m_Common.DB)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Exit_WithEsc_WritesLogOffClosesTheDatabaseAndEndsTheSatellite()
         SaveLogin(1, "Developer1", "Dev1Pass", "dev1@mailbooks.test")
         SaveSetting("MailBooks", "Stop", "Count", "5")
