@@ -44,9 +44,13 @@ Public Class StartTests
         End Sub
     End Class
 
-    ''' <summary>The main window once the start has shown its list (the rows of the main list in the grid).</summary>
+    ''' <summary>
+    ''' The main window once the start is done: Load has put the user in the title and cleared the count label,
+    ''' which the list's search (Find) then fills, with the rows of the list in the grid.
+    ''' </summary>
     Private Shared Function Started(ByVal F As f_000_Main) As Boolean
-        Return F.dgvBooks.Rows.Count > 0 AndAlso F.dgvBooks.Tag IsNot Nothing AndAlso CInt(F.dgvBooks.Tag) = 0
+        Return F.Text.Contains("[ Χρήστης:") AndAlso F.LN.Text <> "" AndAlso F.dgvBooks.Rows.Count > 0 AndAlso
+               F.dgvBooks.Tag IsNot Nothing AndAlso CInt(F.dgvBooks.Tag) = 0
     End Function
 
     ''' <summary>Runs the program from its start form until the form closes; a watchdog ends a start that hangs.</summary>
