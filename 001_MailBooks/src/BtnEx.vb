@@ -74,7 +74,7 @@ Public Class BtnEx
     Private _maskColorTopRight As Color
     Private _maskColorBottomLeft As Color
     Private _maskColorBottomRight As Color
-    Private _text As String
+    Private _text As String = ""
     Private _textAlign As HorizontalAlignment
     ''' <summary>
     ''' Both coordinates negative means automatic placement; anything else is an explicit position.

@@ -11,11 +11,12 @@ Friend NotInheritable Class CS
     Friend Const GetSel_A As String = "SELECT *, LatName AS AuthorLatName FROM Names WHERE Code = "
     Friend Const GetSel_B_Sua As String = "SELECT * FROM Annotations WHERE BookID = "
     ' The books to move this one to, in the columns of SelectBookForAuthor's grid (BooksList, with the
-    ' author's code in the 6th column and, for GetSimilarAuthors, the author's Latin name as Book).
-    Friend Const GetSel_Main_By_Seria As String = "SELECT AuthorName, Name, SeriaName, PartNumber, Lang, Authors AS Code, Authors FROM BooksList WHERE Seria = '"
-    Friend Const GetSel_Main_By_Seria2 As String = "' AND Seria <> 0 AND Authors <> "
+    ' author's code in the 6th column and, for GetSimilarAuthors, the author's Latin name as Book and the
+    ' column it writes the difference to).
+    Friend Const GetSel_Main_By_Seria As String = "SELECT AuthorName, Name, SeriaName, PartNumber, Lang, Authors AS Code, Authors FROM BooksList WHERE SeriaName = '"
+    Friend Const GetSel_Main_By_Seria2 As String = "' AND SeriaName <> '' AND Authors <> "
     Friend Const GetSel_Main_By_Seria_End As String = " ORDER BY AuthorName, Name"
-    Friend Const GetSel_Main_By_IDA As String = "SELECT AuthorName, Name, SeriaName, PartNumber, Lang, Authors AS Code, Authors, TrngAuthors AS Book FROM BooksList WHERE Authors <> "
+    Friend Const GetSel_Main_By_IDA As String = "SELECT AuthorName, Name, SeriaName, PartNumber, Lang, Authors AS Code, Authors, TrngAuthors AS Book, 0 AS Diffs FROM BooksList WHERE Authors <> "
     Friend Const GetSel_Main_By_IDA_End As String = " ORDER BY AuthorName, Name"
     Friend Const GetSel_Main As String = "SELECT AuthorName, Name, SeriaName, PartNumber, Lang, Authors AS Code, Authors FROM BooksList WHERE Year = '"
     Friend Const GetSel_Main_End As String = "' ORDER BY AuthorName, Name"
@@ -86,7 +87,8 @@ Friend NotInheritable Class CI
     Friend Const B_M_ID_A As String = "Auth"
     Friend Const B_M_ID_Set As String = "Code"
     Friend Const B_M_Name As String = "Name"
-    Friend Const B_M_Seria As String = "Seria"
+    ' The series by its name (Books.SeriaName of Data/77-issue7.sql).
+    Friend Const B_M_Seria As String = "SeriaName"
     Friend Const B_M_Part As String = "PartNumber"
     Friend Const B_M_Year As String = "Year"
     Friend Const B_M_Lang As String = "Lang"

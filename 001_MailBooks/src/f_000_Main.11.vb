@@ -247,14 +247,10 @@ L0:
     End Sub
 
     ''' <summary>
-    ''' After a dialog: the rights the start worked out go to the context menu, the list fonts are set,
+    ''' After a dialog: the list fonts are set,
     ''' the title shows the signed-in user's name and the buttons work again.
     ''' </summary>
     Private Sub SetComponents()
-        MayEdit_Main = EditBooksRight1
-        MayEdit_User = EditBooksRight2
-        MayDelete_Main = DelBooksRight1
-        MayDelete_User = DelBooksRight2
         Fnt_Bold = BoldFont
         Fnt_Red = RegularFont
         ' The start's title ends with the user's name after its last colon.

@@ -102,6 +102,8 @@ Partial Public Class f_000_Main
             DelBooksRight2 = True
             If UserID = 1 OrElse UserID = 3 Then
                 UserType = eUserType.Developer
+                mnuRepAuthors.Visible = True
+                mnuRepBooks.Visible = True
             Else
                 UserType = eUserType.Administrator
             End If

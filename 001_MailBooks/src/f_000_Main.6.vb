@@ -13,10 +13,6 @@ Partial Public Class f_000_Main
     Private DT_Level As DataTable
     Private Fnt_Bold As Font
     Private Fnt_Red As Font
-    Private MayEdit_Main As Boolean
-    Private MayEdit_User As Boolean
-    Private MayDelete_Main As Boolean
-    Private MayDelete_User As Boolean
     Private Enm_RefreshType As enmRefreshType
     Private Enm_MainView As enmMainView
     Private FirstEnter As Boolean
@@ -40,7 +36,7 @@ Partial Public Class f_000_Main
         '----------
     End Sub
 
-    Private Sub dgvBooks_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs)
+    Private Sub dgvBooks_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles dgvBooks.CellMouseDown
 
         ' On Error Resume Next keeps a mouse event from raising; a failing step, such as reading
         ' SelectedRows(0) with nothing selected, is skipped and the handler goes on.
@@ -316,12 +312,12 @@ Partial Public Class f_000_Main
         '----------
     End Sub
 
-    Private Sub CM_Closing(sender As Object, e As ToolStripDropDownClosingEventArgs)
+    Private Sub CM_Closing(sender As Object, e As ToolStripDropDownClosingEventArgs) Handles CM.Closing
         ' Detaching the menu keeps a later right click outside a cell from opening it again.
         dgvBooks.ContextMenuStrip = Nothing
     End Sub
 
-    Private Sub CM_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs)
+    Private Sub CM_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles CM.Opening
 
         On Error Resume Next
         Dim xFileLocations As String = StartPath & g_07e
@@ -339,31 +335,31 @@ Partial Public Class f_000_Main
         End If
         '----------
         If Enm_MainView = enmMainView.MainList Then
-            If Not MayEdit_Main AndAlso Not MayDelete_Main Then
+            If Not EditBooksRight1 AndAlso Not DelBooksRight1 Then
                 Sep3.Visible = False
-            ElseIf MayEdit_Main OrElse MayDelete_Main Then
+            ElseIf EditBooksRight1 OrElse DelBooksRight1 Then
                 Sep3.Visible = True
                 Me.mnuEditBook.Text = g_07g
                 If dgvBooks.Rows.Count = 0 Then
                     Me.mnuEditBook.Enabled = False
                     Me.mnuDelBook.Enabled = False
                 Else
-                    Me.mnuEditBook.Enabled = MayEdit_Main
-                    Me.mnuDelBook.Enabled = MayDelete_Main
+                    Me.mnuEditBook.Enabled = EditBooksRight1
+                    Me.mnuDelBook.Enabled = DelBooksRight1
                 End If
             End If
         ElseIf Enm_MainView = enmMainView.UserList Then
-            If Not MayEdit_User AndAlso Not MayDelete_User Then
+            If Not EditBooksRight2 AndAlso Not DelBooksRight2 Then
                 Sep3.Visible = False
-            ElseIf MayEdit_User OrElse MayDelete_User Then
+            ElseIf EditBooksRight2 OrElse DelBooksRight2 Then
                 Sep3.Visible = True
                 Me.mnuEditBook.Text = g_07i
                 If dgvBooks.Rows.Count = 0 Then
                     Me.mnuEditBook.Enabled = False
                     Me.mnuDelBook.Enabled = False
                 Else
-                    Me.mnuEditBook.Enabled = MayEdit_User
-                    Me.mnuDelBook.Enabled = MayDelete_User
+                    Me.mnuEditBook.Enabled = EditBooksRight2
+                    Me.mnuDelBook.Enabled = DelBooksRight2
                 End If
             End If
         End If
@@ -372,7 +368,7 @@ Partial Public Class f_000_Main
         '----------
     End Sub
 
-    Private Sub mnuDelBook_Click(sender As Object, e As EventArgs)
+    Private Sub mnuDelBook_Click(sender As Object, e As EventArgs) Handles mnuDelBook.Click
 
         Dim Erru As Boolean
         Dim Dltd As Boolean = False
@@ -506,25 +502,25 @@ CloseDB:
         dgvBooks.Focus()
     End Sub
 #Region "Comando..."
-    Private Sub CM_CloseMenu(sender As Object, e As EventArgs)
+    Private Sub CM_CloseMenu(sender As Object, e As EventArgs) Handles mnuExit.Click
         dgvBooks.Focus()
         CM.Close()
         '----------
     End Sub
 
-    Private Sub CM_mnuAsc_ShowComments(sender As Object, e As EventArgs)
+    Private Sub CM_mnuAsc_ShowComments(sender As Object, e As EventArgs) Handles mnuActiveUsers.Click
         ShowOnlineUser()
         dgvBooks.Focus()
         '----------
     End Sub
 
-    Private Sub CM_mnuFlt_ShowBanned(sender As Object, e As EventArgs)
+    Private Sub CM_mnuFlt_ShowBanned(sender As Object, e As EventArgs) Handles mnuBanBooks.Click
         ShowBannedBooks()
         dgvBooks.Focus()
         '----------
     End Sub
 
-    Private Sub CM_mnuLocs_OpenBook(sender As Object, e As EventArgs)
+    Private Sub CM_mnuLocs_OpenBook(sender As Object, e As EventArgs) Handles mnuLocations.Click
         ShowLocations()
         dgvBooks.Focus()
         '----------

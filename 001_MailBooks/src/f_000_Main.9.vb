@@ -838,7 +838,7 @@ ExitSub:
 
 #Region "btnLT2KRL_Click"
 
-    Private Sub btnLT2KRL_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub btnLT2KRL_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuRepAuthors.Click
         RepairLatNames(1)
     End Sub
 
@@ -846,7 +846,7 @@ ExitSub:
 
 #Region "btnLT2RUS_Click"
 
-    Private Sub btnLT2RUS_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub btnLT2RUS_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuRepBooks.Click
         RepairLatNames(2)
     End Sub
 

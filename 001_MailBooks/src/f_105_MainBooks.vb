@@ -237,7 +237,7 @@ L7:
       ' quoted.
       sTmp = CS.GetSel_Main_By_Seria + DR_Mains.Item(CI.B_M_Seria).ToString.Replace("'", "''") + CS.GetSel_Main_By_Seria2 + DR_B(CI.A_ID).ToString + CS.GetSel_Main_By_Seria_End
     ElseIf Similar_Type = 2 Then
-      sTmp = CS.GetSel_Main_By_IDA + DR_Mains.Item(CI.B_M_ID_A) + CS.GetSel_Main_By_IDA_End
+      sTmp = CS.GetSel_Main_By_IDA + DR_Mains.Item(CI.B_M_ID_A).ToString + CS.GetSel_Main_By_IDA_End
     Else
       sTmp = CS.GetSel_Main + DR_Mains.Item(CI.B_M_Year).ToString.Replace("'", "''") + CS.GetSel_Main_End
     End If

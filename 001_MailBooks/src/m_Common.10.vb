@@ -12,22 +12,22 @@ Partial Module m_Common
             Select Case Ch
                 Case "+"
                     If Text.Length > 1 Then
-                        m_Messages.MsgEx("", m_Messages.enmMsgTypes.mWarning, PosX, PosY, "", enmColorTheme.Metalic)
+                        m_Messages.MsgEx("CheckNumber", m_Messages.enmMsgTypes.mWarning, PosX, PosY, "", enmColorTheme.Metalic)
                         Exit Function
                     End If
                 Case ".", ",", "-"
                     If I = 1 OrElse I = Text.Length Then
-                        m_Messages.MsgEx("", m_Messages.enmMsgTypes.mWarning, PosX, PosY, "", enmColorTheme.Metalic)
+                        m_Messages.MsgEx("CheckNumber", m_Messages.enmMsgTypes.mWarning, PosX, PosY, "", enmColorTheme.Metalic)
                         Exit Function
                     End If
                     Signs += 1
                     If Signs > 1 Then
-                        m_Messages.MsgEx("", m_Messages.enmMsgTypes.mWarning, PosX, PosY, "", enmColorTheme.Metalic)
+                        m_Messages.MsgEx("CheckNumber", m_Messages.enmMsgTypes.mWarning, PosX, PosY, "", enmColorTheme.Metalic)
                         Exit Function
                     End If
                 Case Else
                     If Ch = "0" AndAlso I = 1 Then
-                        m_Messages.MsgEx("", m_Messages.enmMsgTypes.mWarning, PosX, PosY, "", enmColorTheme.Metalic)
+                        m_Messages.MsgEx("CheckNumber", m_Messages.enmMsgTypes.mWarning, PosX, PosY, "", enmColorTheme.Metalic)
                         Exit Function
                     End If
             End Select
@@ -49,14 +49,14 @@ L3:
         FirstChar = Left(NewName, 1).ToUpper()
         Diffs = 0
         Dim Row As DataRow
-        Rows = DTA.Select("" & FldName & "" & FirstChar.Replace("'", "''") & "'", "")
+        Rows = DTA.Select("SUBSTRING(" & FldName & ", 1, 1) = '" & FirstChar.Replace("'", "''") & "'", "")
         If Rows.Length <> 0 Then
             For Each Row In Rows
                 Diffs = GetStringsDiff(NewName, CStr(Row(FldName)), MaxDiffs)
                 If Diffs <= MaxDiffs Then
                     NewRow = GetSimilarAuthors.NewRow()
                     NewRow.ItemArray = Row.ItemArray
-                    NewRow("") = CByte(Diffs)
+                    NewRow("Diffs") = CByte(Diffs)
                     GetSimilarAuthors.Rows.Add(NewRow)
                 End If
             Next
@@ -75,15 +75,15 @@ L0:
         Dim NewRow As DataRow = Nothing
         BookLength = NewBook.Length
         Diffs = 0
-        Rows = DTB.Select("" & AuthorID.ToString(), "")
+        Rows = DTB.Select("Authors = " & AuthorID.ToString(), "")
         If Rows.Length <> 0 Then
             Dim Row As DataRow
             For Each Row In Rows
-                Diffs = GetStringsDiff(NewBook, CStr(Row("")), MaxDiffs)
+                Diffs = GetStringsDiff(NewBook, CStr(Row("Name")), MaxDiffs)
                 If Diffs <= MaxDiffs Then
                     NewRow = GetSimilarBooks.NewRow()
                     NewRow.ItemArray = Row.ItemArray
-                    NewRow("") = CByte(Diffs)
+                    NewRow("Diffs") = CByte(Diffs)
                     GetSimilarBooks.Rows.Add(NewRow)
                 End If
             Next
@@ -159,9 +159,9 @@ L0:
                 .Login(MB_Books, FreePassFTP)
                 If .FileExists(RemoteFile) Then
                     DownloadBook = CInt(.GetFileSize(RemoteFile))
-                    SizeText = Format(Math.Round(DownloadBook / 1000000.0, 1), "")
+                    SizeText = Format(Math.Round(DownloadBook / 1000000.0, 1), "0.0")
                     m_Messages.Please(False, "", Nothing, ms_GeneralFunctions.enmCenterTo.CenterToForm, 0.0F, ms_GeneralFunctions.enmColorThemes.Blue, True, True, 5, False, 35, False, False, "", 9.75F, FontStyle.Bold)
-                    m_Messages.Please(True, "" & BookName & "" & SizeText & "", My.Forms.f_000_Main.FCX, My.Forms.f_000_Main.FCY, 0.0F, ms_GeneralFunctions.enmColorThemes.Blue, True, True, 5, False, 35, False, False, "", 9.75F, FontStyle.Bold)
+                    m_Messages.Please(True, "" & BookName & " (" & SizeText & " MB)", My.Forms.f_000_Main.FCX, My.Forms.f_000_Main.FCY, 0.0F, ms_GeneralFunctions.enmColorThemes.Blue, True, True, 5, False, 35, False, False, "", 9.75F, FontStyle.Bold)
                     .Download(RemoteFile, LocalFile)
                     Application.DoEvents()
                     FileExist = True

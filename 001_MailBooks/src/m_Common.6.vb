@@ -17,20 +17,22 @@ Partial Module m_Common
         ' an exception.
         On Error GoTo Err_
 
-        sTmp = "SELECT ID, FullName,L FNames,L LNames,L LNamesMore,L L,L L FROM List_Authors"
+        ' The grid's columns are filled by name, and each of them also needs a column of the table at its
+        ' position; the caller reads the name (1), the code (2) and the other spellings (4, 6, 8).
+        sTmp = "SELECT FullName, ID, L, Name2, L FNames, Name3, L LNames, Name4, L LNamesMore FROM List_Authors"
         ' If the table cannot be opened, the list is never shown and the function returns Nothing.
         If (OpenTable(DT, sTmp, 1, CX, CY) = False) Then GoTo Xit_
         Dim EX = New DGVEx
         EX.AllowUserToResizeColumns = False
-        Call DGV_AddColumn(EX, "", "-", True, 500)
-        Call DGV_AddColumn(EX, cFirstNames, "-", False)
-        Call DGV_AddColumn(EX, "L", "-", False)
-        Call DGV_AddColumn(EX, cSecondName, "-", False)
-        Call DGV_AddColumn(EX, cLastName, "-", False)
-        Call DGV_AddColumn(EX, cNameMore, "-", False)
-        Call DGV_AddColumn(EX, cBooksCount, "-", False)
-        Call DGV_AddColumn(EX, cEpigrafList, "-", False)
-        Call DGV_AddColumn(EX, "", "-", False)
+        Call DGV_AddColumn(EX, "", "FullName", True, 500)
+        Call DGV_AddColumn(EX, cFirstNames, "ID", False)
+        Call DGV_AddColumn(EX, "L", "L", False)
+        Call DGV_AddColumn(EX, cSecondName, "Name2", False)
+        Call DGV_AddColumn(EX, cLastName, "FNames", False)
+        Call DGV_AddColumn(EX, cNameMore, "Name3", False)
+        Call DGV_AddColumn(EX, cBooksCount, "LNames", False)
+        Call DGV_AddColumn(EX, cEpigrafList, "Name4", False)
+        Call DGV_AddColumn(EX, "", "LNamesMore", False)
 
         ' LSTS is shared by every lookup, so it is cleared first; otherwise a prompt or buttons
         ' set by an earlier dialog would carry over into this one.

@@ -1,0 +1,39 @@
+-- What the moderator's editor f_105_MainBooks (issue 7) needs beyond 01_schema.sql and 60-forms.sql.
+
+-- f_105 edits a book's series by its name (txtSeria, the series picker SelectSeria gives a name): Books keeps
+-- the name beside the code. A changed name points the book at that series (a new name adds the series);
+-- a changed code (f_100_Book, f_107_OwnerBook) takes its series' name.
+ALTER TABLE Books ADD SeriaName VARCHAR(200) NULL;
+UPDATE Books b LEFT JOIN Seria s ON s.Code = b.Seria SET b.SeriaName = COALESCE(s.Name, '');
+
+CREATE TRIGGER Books_SeriaName_Ins BEFORE INSERT ON Books FOR EACH ROW FOLLOWS Books_Defaults
+  SET NEW.SeriaName = COALESCE((SELECT s.Name FROM Seria s WHERE s.Code = NEW.Seria), '');
+
+DELIMITER //
+CREATE TRIGGER Books_SeriaName_Upd BEFORE UPDATE ON Books FOR EACH ROW
+BEGIN
+  IF NOT (NEW.SeriaName <=> OLD.SeriaName) THEN
+    SET NEW.Seria = COALESCE((SELECT s.Code FROM Seria s WHERE s.Name = NEW.SeriaName ORDER BY s.Code LIMIT 1), 0);
+    IF NEW.Seria = 0 AND COALESCE(NEW.SeriaName, '') <> '' THEN
+      INSERT INTO Seria (Name, Lng, Auth) VALUES (NEW.SeriaName, NEW.Lang, NEW.Auth);
+      SET NEW.Seria = LAST_INSERT_ID();
+    END IF;
+  ELSEIF NEW.Seria <> OLD.Seria THEN
+    SET NEW.SeriaName = COALESCE((SELECT s.Name FROM Seria s WHERE s.Code = NEW.Seria), '');
+  END IF;
+END//
+DELIMITER ;
+
+-- The genres picked in f_600_Genres are saved as their text ("Classic;Novel") in Books.Genre, as f_105 and
+-- AddNewBook write it; a number written by UpdBooks stays a number.
+ALTER TABLE Books MODIFY Genre VARCHAR(100) NOT NULL DEFAULT '0';
+
+-- f_105 reads the book's annotation row (Annotations) and closes when there is none: every book has one.
+INSERT INTO Annotations (BookID, Annot)
+  SELECT b.BookID, '' FROM Books b WHERE NOT EXISTS (SELECT 1 FROM Annotations a WHERE a.BookID = b.BookID);
+CREATE TRIGGER Books_Annotation_Ins AFTER INSERT ON Books FOR EACH ROW
+  INSERT IGNORE INTO Annotations (BookID, Annot) VALUES (NEW.BookID, '');
+
+-- f_105 clears a book's annotation flag with an empty text ("") and sets it with 1, in the book row and in the
+-- main list's row (DT_Main).
+ALTER TABLE Books MODIFY HasAnnot VARCHAR(10) NOT NULL DEFAULT '0';

@@ -1,0 +1,153 @@
+Imports System.Data
+Imports MailBooks
+
+''' <summary>
+''' Issue 7, the moderator's tools: the main window signed in as a developer (UserID 1, who has every right),
+''' its grid's context menu and the editors f_105_MainBooks, f_107_OwnerBook and f_600_Genres it opens, answered
+''' by <see cref="Dialogs"/> as a user would.
+''' </summary>
+Public Class Issue7Tests
+    Implements IClassFixture(Of Issue7Tests.MainWindow)
+
+    ''' <summary>The main window, shown once for the tests of this class with the saved login of developer 1.</summary>
+    Public NotInheritable Class MainWindow
+        Implements IDisposable
+        Friend ReadOnly M As f_000_Main
+
+        Public Sub New()
+            m_Common.UserID = 1 : m_Common.UserName = "Developer1" : m_Common.UserPass = "Dev1Pass" : m_Common.UserMail = "dev1@mailbooks.test"
+            m_Common.SaveRegData()
+            M = MailBooks.My.MyProject.Forms.f_000_Main
+            M.Show()
+            WaitFor(Function() M.dgvBooks.Rows.Count > 0)
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            M.Close()
+            Application.DoEvents()
+        End Sub
+    End Class
+
+    ''' <summary>
+    ''' Acts on the modal dialogs the code opens, in order: each step acts on the next dialog of its type; a message
+    ''' box that no step waits for is answered with its Yes (else Go) button and its text is kept in Messages.
+    ''' </summary>
+    Private NotInheritable Class Dialogs
+        Implements IDisposable
+        Private ReadOnly Tmr As New Timer With {.Interval = 100}
+        Private ReadOnly Steps As New Queue(Of KeyValuePair(Of Type, Action(Of Form)))
+        Private ReadOnly Done As New HashSet(Of Form)
+        Private Failure As Exception = Nothing
+        Friend ReadOnly Messages As New List(Of String)
+
+        Public Sub New()
+            AddHandler Tmr.Tick, AddressOf Tick
+            Tmr.Start()
+        End Sub
+
+        Public Function Act(Of T As Form)(ByVal Action As Action(Of T)) As Dialogs
+            Steps.Enqueue(New KeyValuePair(Of Type, Action(Of Form))(GetType(T), Sub(f) Action(DirectCast(f, T))))
+            Return Me
+        End Function
+
+        Private Sub Tick(sender As Object, e As EventArgs)
+            Dim F As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(x) x.Visible AndAlso x.Modal AndAlso Not Done.Contains(x))
+            If F Is Nothing Then Return
+            ' The act is posted, not run here: what it opens runs its own message loop, in which this timer
+            ' must tick again.
+            If Steps.Count > 0 AndAlso Steps.Peek.Key Is F.GetType Then
+                Done.Add(F)
+                Dim S As Action(Of Form) = Steps.Dequeue().Value
+                F.BeginInvoke(New MethodInvoker(Sub()
+                                                    Try
+                                                        S(F)
+                                                    Catch ex As Exception
+                                                        If Failure Is Nothing Then Failure = ex
+                                                        F.Close()
+                                                    End Try
+                                                End Sub))
+            ElseIf TypeOf F Is fs_Messages Then
+                Done.Add(F)
+                Dim Box As fs_Messages = DirectCast(F, fs_Messages)
+                Messages.Add(Box.MsgText)
+                F.BeginInvoke(New MethodInvoker(Sub() If Box.btnYes.Visible Then Box.btnYes.RaiseEventClick() Else Box.btnGo.RaiseEventClick()))
+            Else
+                ' A dialog no step waits for is closed after a while, so that a test fails instead of waiting.
+                If F.Tag Is Nothing Then F.Tag = Now
+                If TypeOf F.Tag Is Date AndAlso Now > CDate(F.Tag).AddSeconds(5) Then
+                    Done.Add(F)
+                    Messages.Add("unexpected " & F.GetType.Name)
+                    F.Close()
+                End If
+            End If
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Tmr.Dispose()
+            If Failure IsNot Nothing Then Throw New Exception("A dialog step failed", Failure)
+            Assert.True(Steps.Count = 0, "dialogs not shown; messages: " & String.Join(" | ", Messages))
+        End Sub
+    End Class
+
+    Private ReadOnly M As f_000_Main
+
+    Public Sub New(ByVal W As MainWindow)
+        M = W.M
+    End Sub
+
+    Friend Shared Sub WaitFor(ByVal Condition As Func(Of Boolean), Optional ByVal Seconds As Integer = 20)
+        Dim Until As Date = Now.AddSeconds(Seconds)
+        While Not Condition() AndAlso Now < Until
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+        Assert.True(Condition(), "timed out")
+    End Sub
+
+    ''' <summary>Selects the grid's row of a book (main list) or of an entry (users' list), as a click on it does.</summary>
+    Private Function SelectRow(ByVal Column As String, ByVal Id As Integer) As DataGridViewRow
+        Dim R As DataGridViewRow = M.dgvBooks.Rows.Cast(Of DataGridViewRow)().First(Function(x) CInt(x.Cells(Column).Value) = Id)
+        M.dgvBooks.ClearSelection()
+        M.dgvBooks.CurrentCell = R.Cells(Column)
+        R.Selected = True
+        Return R
+    End Function
+
+    Private Shared Function Query(ByVal Sql As String) As DataTable
+        Dim T As DataTable = Nothing
+        If m_Common.DB Is Nothing OrElse m_Common.DB.State <> ConnectionState.Open Then Assert.True(m_Common.OpenDataBase())
+        Assert.True(m_Common.OpenTable(T, Sql))
+        Return T
+    End Function
+
+    ''' <summary>Picks the row of a list dialog whose column Column holds Value, and accepts it.</summary>
+    Private Shared Sub Pick(ByVal L As fs_ListerEx, ByVal Column As String, ByVal Value As String)
+        Dim R As DataGridViewRow = L.DGV.Rows.Cast(Of DataGridViewRow)().First(Function(x) CStr(x.Cells(Column).Value) = Value)
+        L.DGV.ClearSelection()
+        L.DGV.CurrentCell = R.Cells(Column)
+        R.Selected = True
+        L.btnOK.RaiseEventClick()
+    End Sub
+
+    <Fact>
+    Public Sub EditBook_TitleAndSeriesAreSavedAndShown()
+        M.optMainList.Checked = True
+        SelectRow("BookID", 3)
+        Using D As New Dialogs
+            D.Act(Of f_105_MainBooks)(Sub(f)
+                                           f.txtName.Text = "Три сестры (драма)"
+                                           f.txtSeria.Text = "Пьесы"
+                                           f.btnSave.RaiseEventClick()
+                                       End Sub)
+            M.mnuEditBook.PerformClick()
+            IO.File.WriteAllText("/work/wt/jobs8/.h8dbg", String.Join(vbLf, D.Messages))
+        End Using
+        Dim B As DataTable = Query("SELECT b.Name, b.SeriaName, s.Name AS S FROM Books b JOIN Seria s ON s.Code = b.Seria WHERE b.BookID = 3")
+        Assert.Equal("Три сестры (драма)", B.Rows(0)("Name"))
+        Assert.Equal("Пьесы", B.Rows(0)("S"))
+        Dim R As DataGridViewRow = SelectRow("BookID", 3)
+        Assert.Equal("Три сестры (драма)", R.Cells("Name").Value)
+        Assert.Equal("Пьесы", R.Cells("NameOfSeria").Value)
+    End Sub
+
+End Class
