@@ -140,7 +140,7 @@ Partial Public Class f_000_Main
     ''' Downloads the books the user ticks into BooksDir, one transaction per book, then shows a
     ''' summary and stores how many books are still in the list.
     ''' </summary>
-    Private Sub GetNewBooks(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub GetNewBooks(ByVal sender As Object, ByVal e As EventArgs) Handles btnGet.Click
 
         Dim MaxUserBooksCount As Integer
 
@@ -176,7 +176,7 @@ Partial Public Class f_000_Main
         On Error GoTo ExitSub
 
 
-        ' The checker timer is stopped for the whole run, and this method does not start it again.
+        ' The checker timer is stopped for the whole run and started again at the end.
         tmrChecker.Stop()
 
         PlsEnable(FCX, FCY, True)
@@ -552,6 +552,7 @@ TheEnd:
 
         CloseDataBase(DB)
 
+        tmrChecker.Start()
         dgvBooks.Focus()
         Exit Sub
 
@@ -635,7 +636,7 @@ ExitSub:
 
 #Region "btnMsg_Click"
 
-    Private Sub btnMsg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnMsg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnMsg.Click
         On Error Resume Next
 
         ' aj stays True from here until the refresh after the dialog is done.
@@ -669,7 +670,7 @@ ExitSub:
 
 #Region "btnChat_Click"
 
-    Private Sub btnChat_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub btnChat_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnChat.Click
         Dim sPath As String
 
         On Error Resume Next
@@ -678,7 +679,7 @@ ExitSub:
         ' that file is absent.
         sPath = StartPath & "Chat.exe"
         If FileExists(sPath) = True Then
-            Process.Start(sPath)
+            Process.Start(sPath.Replace("\", IO.Path.DirectorySeparatorChar))
             GoTo TheEnd
         End If
 
@@ -696,7 +697,7 @@ ExitSub:
         End If
 
         If FileExists(sPath) = True Then
-            Process.Start(sPath)
+            Process.Start(sPath.Replace("\", IO.Path.DirectorySeparatorChar))
             GoTo TheEnd
         Else
             MsgEx(c_chatNotFound, _
@@ -723,7 +724,7 @@ TheEnd:
 
 #Region "btnHideBooks_Click"
 
-    Private Sub btnHideBooks_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub btnHideBooks_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnHideBooks.Click
         On Error GoTo ExitSub
 
         If OpenDataBase(FCX, FCY) = False Then GoTo ExitSub

@@ -19,20 +19,7 @@ Public Class DataTests
         End Try
     End Function
 
-    <Fact>
-    Public Sub OpenDataBase_ReadsUsers()
-        Assert.True(m_Common.OpenDataBase())
-        Try
-            Dim T As DataTable = Nothing
-            Assert.True(m_Common.OpenTable(T, "SELECT * FROM Users ORDER BY Id"))
-            Assert.Equal("Developer1", T.Rows(0)("UserName"))
-            Assert.Equal("Dev1Pass", ms_Crypto.DeCryptor(T.Rows(0)("UserPass"), m_Common.CryptoKey))
-            Assert.True(T.Select("Id = 3").Length = 1)
-        Finally
-            m_Common.CloseDataBase(m_Common.DB)
-        End Try
-    End Sub
-
+    ' Issue 3: the data layer reads Users with OpenTable and saves a changed and a new row with UpdateTable.
     <Fact>
     Public Sub UpdateTable_SavesChangedAndNewRow()
         Assert.True(m_Common.OpenDataBase())
