@@ -15,8 +15,13 @@ Public Class Issue7Tests
         Friend ReadOnly M As f_000_Main
 
         Public Sub New()
+            ' The start's satellite gate looks beside the running program (StartPath), here the test runner's folder.
+            Dim Agent As String = IO.Path.Combine(Application.StartupPath, "Agent.exe")
+            If Not IO.File.Exists(Agent) Then IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Agent.exe"), Agent)
             m_Common.UserID = 1 : m_Common.UserName = "Developer1" : m_Common.UserPass = "Dev1Pass" : m_Common.UserMail = "dev1@mailbooks.test"
             m_Common.SaveRegData()
+            m_Common.UserID = 0
+            m_Common.DT_Main = Nothing : m_Common.DT_Full = Nothing
             M = MailBooks.My.MyProject.Forms.f_000_Main
             M.Show()
             WaitFor(Function() M.dgvBooks.Rows.Count > 0)
@@ -124,30 +129,45 @@ Public Class Issue7Tests
     Private Shared Sub Pick(ByVal L As fs_ListerEx, ByVal Column As String, ByVal Value As String)
         Dim R As DataGridViewRow = L.DGV.Rows.Cast(Of DataGridViewRow)().First(Function(x) CStr(x.Cells(Column).Value) = Value)
         L.DGV.ClearSelection()
-        L.DGV.CurrentCell = R.Cells(Column)
+        L.DGV.CurrentCell = R.Cells.Cast(Of DataGridViewCell)().First(Function(c) c.Visible)
         R.Selected = True
         L.btnOK.RaiseEventClick()
     End Sub
 
     <Fact>
-    Public Sub EditBook_TitleAndSeriesAreSavedAndShown()
+    Public Sub EditBook_TitleSeriesAndAuthorAreSavedAndShown()
         M.optMainList.Checked = True
         SelectRow("BookID", 3)
         Using D As New Dialogs
             D.Act(Of f_105_MainBooks)(Sub(f)
-                                           f.txtName.Text = "Три сестры (драма)"
+                                           f.txtName.Text = "Четыре сестры"
                                            f.txtSeria.Text = "Пьесы"
                                            f.btnSave.RaiseEventClick()
                                        End Sub)
             M.mnuEditBook.PerformClick()
-            IO.File.WriteAllText("/work/wt/jobs8/.h8dbg", String.Join(vbLf, D.Messages))
+            Assert.Empty(D.Messages)
         End Using
-        Dim B As DataTable = Query("SELECT b.Name, b.SeriaName, s.Name AS S FROM Books b JOIN Seria s ON s.Code = b.Seria WHERE b.BookID = 3")
-        Assert.Equal("Три сестры (драма)", B.Rows(0)("Name"))
+        Dim B As DataTable = Query("SELECT b.Name, s.Name AS S FROM Books b JOIN Seria s ON s.Code = b.Seria WHERE b.BookID = 3")
+        Assert.Equal("Четыре сестры", B.Rows(0)("Name"))
         Assert.Equal("Пьесы", B.Rows(0)("S"))
         Dim R As DataGridViewRow = SelectRow("BookID", 3)
-        Assert.Equal("Три сестры (драма)", R.Cells("Name").Value)
+        Assert.Equal("Четыре сестры", R.Cells("Name").Value)
         Assert.Equal("Пьесы", R.Cells("NameOfSeria").Value)
+
+        ' The author: picked in the list of authors and renamed.
+        Using D As New Dialogs
+            D.Act(Of f_105_MainBooks)(Sub(f)
+                                           f.optAuthor.Checked = True
+                                           f.optAuthor.RaiseEventClick()
+                                           f.btnAuthor.RaiseEventClick()
+                                           f.txtAuthor.Text = "Антон Павлович Чехов"
+                                           f.btnSave.RaiseEventClick()
+                                       End Sub)
+            D.Act(Of fs_ListerEx)(Sub(L) Pick(L, "ID", "2"))
+            M.mnuEditBook.PerformClick()
+        End Using
+        Assert.Equal("Антон Павлович Чехов", Query("SELECT FullName FROM Names WHERE Code = 2").Rows(0)(0))
+        Assert.Equal("Антон Павлович Чехов", SelectRow("BookID", 3).Cells("Author").Value)
     End Sub
 
 End Class
