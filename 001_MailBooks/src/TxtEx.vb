@@ -625,8 +625,9 @@ Partial Public Class TxtEx : Inherits System.Windows.Forms.Control
             g.Clear(CType(Me.T, System.Windows.Forms.TextBoxBase).BackColor)
         Else
             ' Clearing happens during painting, so a disabled box loses its text and its
-            ' InitialText the next time it repaints.
-            If Me.ClearOnDisable Then
+            ' InitialText the next time it repaints; not while only its form is disabled, as Mono
+            ' disables the other forms while a dialog is shown.
+            If Me.ClearOnDisable AndAlso FindForm() IsNot Nothing AndAlso FindForm().Enabled Then
                 Me.T.Text = ""
                 m_InitialText = ""
             End If

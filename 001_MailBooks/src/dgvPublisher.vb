@@ -4,7 +4,8 @@
 Friend NotInheritable Class dgvPublisher
     Friend Const colCode As String = "Code"
     Friend Const colCodeOfAuthor As String = "CodeOfAuth"
-    Friend Const colCodeOfSeria As String = "CodeOfSeria"
+    ' The entry (Descriptions.DescID) that f_107 re-links, which it keeps under CodeOfSeria.
+    Friend Const colCodeOfSeria As String = "DescID"
     Friend Const colName As String = "Name"
     Friend Const colNameOfAuth As String = "Author"
     Friend Const colNameOfSeria As String = "NameOfSeria"

@@ -59,7 +59,7 @@ Public Class f_107_OwnerBook
             txtFormat.Text = .Item(dgvPublisher.colFormat).Value
         End With
 
-        If Not OpenTable(DT, "SELECT * FROM Names WHERE Code = " & CodeOfSeria.ToString, e_ShowMsg.ShowErrors, FCX, FCY, Nothing) Then GoTo L1
+        If Not OpenTable(DT, "SELECT * FROM Descriptions WHERE DescID = " & CodeOfSeria.ToString, e_ShowMsg.ShowErrors, FCX, FCY, Nothing) Then GoTo L1
 
         If DT.Rows.Count = 0 Then
             MsgEx("Данные серии не найдены!", enmMsgTypes.mStop, FCX, FCY, _
@@ -166,7 +166,7 @@ L1:
         ' Errors up to the commit jump to L1, which rolls back and leaves the form open.
         Tran = DB.BeginTransaction
 
-        If Not OpenTable(DT, "SELECT * FROM Books WHERE Code = " & CodeOfSeria.ToString, e_ShowMsg.ShowErrors, FCX, FCY, Tran) Then
+        If Not OpenTable(DT, "SELECT * FROM Descriptions WHERE DescID = " & CodeOfSeria.ToString, e_ShowMsg.ShowErrors, FCX, FCY, Tran) Then
             GoTo L1
         End If
 
@@ -175,36 +175,36 @@ L1:
                            "Вероятно, база данных повреждена!", enmColorTheme.Metalic)
             GoTo L1
         End If
-        DT.TableName = "Books"
+        DT.TableName = "Descriptions"
 
         DT.AcceptChanges()
         With DT.Rows(0)
             .BeginEdit()
-            .Item("Seria") = CodeOfBook
+            .Item("BookID") = CodeOfBook
             .EndEdit()
         End With
 
         If Not UpdateTable(DT, "", e_ShowMsg.ShowErrors, FCX, FCY, Tran) Then GoTo L1
 
-        If Not OpenTable(DT1, "SELECT * FROM Seria WHERE Code = " & CodeOfBook.ToString, e_ShowMsg.ShowErrors, FCX, FCY, Tran) Then GoTo L1
+        If Not OpenTable(DT1, "SELECT * FROM Books WHERE Code = " & CodeOfBook.ToString, e_ShowMsg.ShowErrors, FCX, FCY, Tran) Then GoTo L1
 
         If DT1.Rows.Count = 0 Then
             MsgEx("Данные серии не найдены!", enmMsgTypes.mStop, FCX, FCY, _
                            "Вероятно, база данных повреждена!", enmColorTheme.Metalic)
             GoTo L1
         End If
-        DT1.TableName = "Seria"
+        DT1.TableName = "Books"
 
         ' The zero-padded fields run from year down to milliseconds, so comparing the strings
         ' orders them the same as the times.
-        ORGSeria = Format(DT.Rows(0).Item("Modified"), "yyyy.MM.dd HH:mm:ss:fff")
+        ORGSeria = Format(DT.Rows(0).Item("FDate"), "yyyy.MM.dd HH:mm:ss:fff")
         TmpMod = Format(DT1.Rows(0).Item("Modified"), "yyyy.MM.dd HH:mm:ss:fff")
-        ' The Auth link is copied only when the Books row is newer than the Seria row.
+        ' The Auth link is copied only when the entry is newer than the book row.
         If ORGSeria > TmpMod Then
             DT1.AcceptChanges()
             With DT1.Rows(0)
                 .BeginEdit()
-                .Item("Auth") = DT.Rows(0).Item("Auth")
+                .Item("Auth") = CodeOfAuth
                 .EndEdit()
             End With
 
@@ -224,7 +224,7 @@ L1:
             Else
                 With SelRows(0)
                     .BeginEdit()
-                    .Item("CodeOfAuth") = DT.Rows(0).Item("OtvetstvEdit")
+                    .Item("CodeOfAuth") = CodeOfAuth
                     .EndEdit()
                 End With
 
@@ -235,14 +235,14 @@ L1:
             End If
         End If
 
-        SelRows = DT_Full.Select("Code = " & CodeOfSeria.ToString)
+        SelRows = DT_Full.Select("DescID = " & CodeOfSeria.ToString)
         If SelRows.Length = 0 Then
             ErrorDuringSelectDataTable = True
         Else
             With SelRows(0)
                 .BeginEdit()
-                .Item("CodeOfSeria") = CodeOfBook
-                .Item("NameOfSeria") = txtName.Text
+                .Item("BookID") = CodeOfBook
+                .Item("Name") = txtName.Text
                 .EndEdit()
             End With
 

@@ -42,6 +42,7 @@ Public Class Issue7Tests
         Private ReadOnly Tmr As New Timer With {.Interval = 100}
         Private ReadOnly Steps As New Queue(Of KeyValuePair(Of Type, Action(Of Form)))
         Private ReadOnly Done As New HashSet(Of Form)
+        Private ReadOnly Seen As New Dictionary(Of Form, Date)
         Private Failure As Exception = Nothing
         Friend ReadOnly Messages As New List(Of String)
 
@@ -61,6 +62,10 @@ Public Class Issue7Tests
             ' The act is posted, not run here: what it opens runs its own message loop, in which this timer
             ' must tick again.
             If Steps.Count > 0 AndAlso Steps.Peek.Key Is F.GetType Then
+                ' The user acts once the dialog is on screen: a box's text set before its first paint does not
+                ' count as typed (TxtEx.Modified).
+                If Not Seen.ContainsKey(F) Then Seen(F) = Now
+                If Now < Seen(F).AddMilliseconds(400) Then Return
                 Done.Add(F)
                 Dim S As Action(Of Form) = Steps.Dequeue().Value
                 F.BeginInvoke(New MethodInvoker(Sub()
@@ -168,6 +173,100 @@ Public Class Issue7Tests
         End Using
         Assert.Equal("Антон Павлович Чехов", Query("SELECT FullName FROM Names WHERE Code = 2").Rows(0)(0))
         Assert.Equal("Антон Павлович Чехов", SelectRow("BookID", 3).Cells("Author").Value)
+    End Sub
+
+    <Fact>
+    Public Sub EditBook_GenresPickedInF600AreSaved()
+        M.optMainList.Checked = True
+        SelectRow("BookID", 7)
+        Using D As New Dialogs
+            D.Act(Of f_105_MainBooks)(Sub(f)
+                                           f.btnGenre.RaiseEventClick()
+                                           f.btnSave.RaiseEventClick()
+                                       End Sub)
+            ' Genres by name: Adventure, Detective (Mystery), Fiction (Classic, Novel); a click on a genre lists its subjects.
+            D.Act(Of f_600_Genres)(Sub(g)
+                                        Dim Genres As DataGridView = CType(g.Controls.Find("dgvG", True)(0), DataGridView)
+                                        For Each i As Integer In {1, 2}
+                                            Genres.ClearSelection()
+                                            Genres.Rows(i).Selected = True
+                                            g.btnAdd.RaiseEventClick()
+                                        Next
+                                        g.btnSave.RaiseEventClick()
+                                    End Sub)
+            M.mnuEditBook.PerformClick()
+        End Using
+        Assert.Equal("Mystery;Classic", Query("SELECT Genre FROM Books WHERE BookID = 7").Rows(0)(0))
+        Assert.Equal("Mystery;Classic", SelectRow("BookID", 7).Cells("Genre").Value)
+    End Sub
+
+    <Fact>
+    Public Sub MoveBook_ToAnotherAuthorIsSaved()
+        ' Book 8 (Jules Verne, 1872) goes to the author of another book of its year.
+        Query("SELECT 1") : m_Common.ExecuteNonQueryCommand("INSERT INTO Names (Code, FullName, LatName) VALUES (60, 'Jules Gabriel Verne', 'JULESGABRIELVERNE')")
+        m_Common.ExecuteNonQueryCommand("INSERT INTO Books (BookID, Auth, Name, LatName, Year, Lang) VALUES (60, 60, 'Le Tour du monde', 'LETOURDUMONDE', 1872, 'FR')")
+        M.optMainList.Checked = True
+        SelectRow("BookID", 8)
+        Using D As New Dialogs
+            D.Act(Of f_105_MainBooks)(Sub(f)
+                                           f.optMove.Checked = True
+                                           f.optMove.RaiseEventClick()
+                                           f.btnAll.RaiseEventClick()
+                                           f.btnSave.RaiseEventClick()
+                                       End Sub)
+            D.Act(Of fs_ListerEx)(Sub(L) Pick(L, "Name", "Le Tour du monde"))
+            D.Act(Of fs_Messages)(Sub(q) q.btnYes.RaiseEventClick())    ' move the book
+            D.Act(Of fs_Messages)(Sub(q) q.btnNo.RaiseEventClick())     ' and keep its row
+            M.mnuEditBook.PerformClick()
+        End Using
+        Assert.Equal(60, CInt(Query("SELECT Auth FROM Books WHERE BookID = 8").Rows(0)(0)))
+        ' The catalogue was read again: the list shows the new author once refreshed.
+        M.btnRefresh.RaiseEventClick()
+        Assert.Equal("Jules Gabriel Verne", SelectRow("BookID", 8).Cells("Author").Value)
+    End Sub
+
+    <Fact>
+    Public Sub SimilarAuthors_ListsTheBooksOfAuthorsWithSimilarNames()
+        ' Agatha Christie's book 4: AGATHACHRISTIE is one letter from AGATHACRISTIE and far from every other name.
+        Query("SELECT 1") : m_Common.ExecuteNonQueryCommand("INSERT INTO Names (Code, FullName, LatName) VALUES (61, 'Agatha Cristie', 'AGATHACRISTIE')")
+        m_Common.ExecuteNonQueryCommand("INSERT INTO Books (BookID, Auth, Name, LatName, Year, Lang) VALUES (61, 61, 'Similar', 'SIMILAR', 1950, 'EN')")
+        M.optMainList.Checked = True
+        SelectRow("BookID", 4)
+        Dim Found As New List(Of String)
+        Using D As New Dialogs
+            D.Act(Of f_105_MainBooks)(Sub(f)
+                                           f.optMove.Checked = True
+                                           f.optMove.RaiseEventClick()
+                                           f.btnSimilar.RaiseEventClick()
+                                           f.btnExit.RaiseEventClick()
+                                       End Sub)
+            D.Act(Of fs_ListerEx)(Sub(L)
+                                      Found.AddRange(L.DGV.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells("AuthorName").Value)))
+                                      L.btnExit.RaiseEventClick()
+                                  End Sub)
+            M.mnuEditBook.PerformClick()
+        End Using
+        Assert.Equal({"Agatha Cristie"}, Found)
+    End Sub
+
+    <Fact>
+    Public Sub OwnerBook_RelinksAnEntryToAnotherBook()
+        ' Entry 6 (Reader4's copy of book 5) is linked to book 4.
+        M.optFullList.Checked = True
+        SelectRow("DescID", 6)
+        Using D As New Dialogs
+            D.Act(Of f_107_OwnerBook)(Sub(f)
+                                           f.btnAll.RaiseEventClick()
+                                           f.btnSave.RaiseEventClick()
+                                       End Sub)
+            D.Act(Of fs_ListerEx)(Sub(L) Pick(L, "Code", "4"))
+            M.mnuEditBook.PerformClick()
+            Assert.Empty(D.Messages)
+        End Using
+        Assert.Equal(4, CInt(Query("SELECT BookID FROM Descriptions WHERE DescID = 6").Rows(0)(0)))
+        Dim R As DataGridViewRow = SelectRow("DescID", 6)
+        Assert.Equal(4, CInt(R.Cells("BookID").Value))
+        Assert.Equal("Murder on the Orient Express", R.Cells("Name").Value)
     End Sub
 
 End Class
