@@ -132,9 +132,9 @@ L1:
             LSTS.FastFind = LSTS_FastFind(True, eLST_FastFindAlign.Right, eLST_HorSeparators.None, 1, 1, 1, 1, ᜁ.cwm)
             LSTS.Buttons = LSTS_Buttons(-1, -1, False, , -1, , -1, , True, ᜁ.cwo, -1, -1, , , False, "", -1, -1, , , True, ᜁ.cwq, -1, -1, , ᜁ.cwr, False, , , , -1, , False, , , -1, , False, , , -1, , False, , , -1, , 6, 6)
             LSTS.Prompt = LSTS_Prompt(55, ᜁ.cwt, 9, 9, ᜁ.cwv, 25, 30, , , ContentAlignment.MiddleRight)
-            ' The file path and the DataSet go to the list. The DataSet is closed at L0 only after
-            ' ListerEx returns.
-            LSTS.XML = LSTS_XML(XMLFile, ᜁ.ៜᜐ, DS)
+            ' The file path, the DataSet and its table go to the list (a delete rewrites the file from the
+            ' table). The DataSet is closed at L0 only after ListerEx returns.
+            LSTS.XML = LSTS_XML(XMLFile, ᜁ.ៜᜐ, DS, DT_XML)
             PlsDisable()
             ms_ListerExCaller.ListerEx(DGV, DT, FCX, FCY, f_000_Main)
         End If

@@ -88,7 +88,7 @@ Out_Pro:
         ' empty FilePath on an existing row deletes that row.
         SaveLocation = False
         On Error GoTo Out_Pro
-        XMLFile = StartPath & "\Data.XML"
+        XMLFile = StartPath & "Data.XML"
         If FileExists(XMLFile) Then
             DS = New DataSet
             DS.ReadXml(XMLFile, XmlReadMode.ReadSchema)
@@ -96,8 +96,8 @@ Out_Pro:
             ' This branch also replaces the module-level DT with the new table.
             DS = New DataSet("dsLocations")
             DT = New DataTable("tblLocations")
-            TBL_AddColumnRepo(DT, "LocationID", "Identificador de Localização", e_ColTypes.Integer_, 20, 100, "", ms_GeneralFunctions.e_Align.Center, True, True, 0, 0, Nothing, False, False, False)
-            TBL_AddColumnRepo(DT, "Location", "Descrição da Localização ", e_ColTypes.String_, 500, 500, "", ms_GeneralFunctions.e_Align.Left, True, True, 0, 0, Nothing, False, False, False)
+            TBL_AddColumnRepo(DT, "Identificador de Localização", "LocationID", e_ColTypes.Integer_, 20, 100, "", ms_GeneralFunctions.e_Align.Center, True, True, 0, 0, Nothing, False, False, False)
+            TBL_AddColumnRepo(DT, "Descrição da Localização ", "Location", e_ColTypes.String_, 500, 500, "", ms_GeneralFunctions.e_Align.Left, True, True, 0, 0, Nothing, False, False, False)
             ' Location is the primary key, so saving a path already stored under another DescID
             ' raises an error and returns False.
             SetPrimaryKeyAndSort(DT, "Location", "")

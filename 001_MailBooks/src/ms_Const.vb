@@ -351,12 +351,13 @@ Public Enum enmStatus As Byte
 End Enum
 
 ''' <summary>
-''' Column names of the lists the distributor deletes from (Captions.X.ToString).
+''' Column names of the lists the distributor deletes from (Captions.X.ToString): the XML-backed list
+''' (ShowLocations) and its file's table share the key LocationID.
 ''' </summary>
 Public NotInheritable Class eMB_Lister
-    Public Enum Captions
-        Pos
-    End Enum
+    Public NotInheritable Class Captions
+        Public Const Pos As String = "LocationID"
+    End Class
 End Class
 
 Public NotInheritable Class eMB_Lister_Query

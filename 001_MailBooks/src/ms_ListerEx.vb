@@ -380,7 +380,8 @@ EXIT_FUNCTION:
             .HeaderText = IIf(CyrName = "", ColName, CyrName)
             .Name = ColName
             .Visible = ColVisible
-            .Width = ColPixels
+            ' Mono refuses a width under the column's minimum (a hidden key column is added with 0).
+            .Width = Math.Max(ColPixels, .MinimumWidth)
             If ColDataType = eDGV_ColType.Check Then
                 DGC = New DataGridViewCheckBoxCell()
                 .CellTemplate = DGC
@@ -1349,9 +1350,10 @@ EXIT_FUNCTION:
                         DT.Columns(x).ExtendedProperties(cnCP_ColSortMode) = False) Then Continue For
                 Else
                     ' Without a check column, every grid index up to the last one is also used as
-                    ' a DT column index, so DT needs at least as many columns as the grid.
-                    If DT.Columns(x).ExtendedProperties.ContainsKey(cnCP_ColVisible) AndAlso
-                        DT.Columns(x).ExtendedProperties(cnCP_ColVisible) = False Then Continue For
+                    ' a DT column index, so DT needs at least as many columns as the grid. A hidden
+                    ' grid column is filled too (the key a list's Delete reads, as in ShowLocations).
+                    If DT.Columns(x).ExtendedProperties.ContainsKey(cnCP_ColInGrid) AndAlso
+                        DT.Columns(x).ExtendedProperties(cnCP_ColInGrid) = False Then Continue For
                 End If
                 ColName = DGV.Columns(x).Name
                 ColProps = CType(DGV.Columns(x).Tag, PropertyCollection)

@@ -269,4 +269,105 @@ Public Class Issue7Tests
         Assert.Equal("Murder on the Orient Express", R.Cells("Name").Value)
     End Sub
 
+    <Fact>
+    Public Sub ContextMenu_OpensOnARightPressWithTheEditItemsOfTheList()
+        M.optMainList.Checked = True
+        Dim R As DataGridViewRow = SelectRow("BookID", 2)
+        M.dgvBooks.GetType.GetMethod("OnCellMouseDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(M.dgvBooks,
+            {New DataGridViewCellMouseEventArgs(1, R.Index, 5, 5, New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0))})
+        Assert.Same(M.CM, M.dgvBooks.ContextMenuStrip)
+        M.CM.Show(M.dgvBooks, 10, 10)
+        Assert.True(M.mnuEditBook.Enabled AndAlso M.mnuDelBook.Enabled AndAlso M.Sep3.Visible)
+        Assert.Equal("g_07g", M.mnuEditBook.Text)
+        M.CM.Close()
+        Application.DoEvents()
+        Assert.Null(M.dgvBooks.ContextMenuStrip)
+    End Sub
+
+    <Fact>
+    Public Sub DeleteBook_RemovesAnUnusedBookAndRefusesAUsedOne()
+        Query("SELECT 1") : m_Common.ExecuteNonQueryCommand("INSERT INTO Books (BookID, Auth, Name, LatName, Year, Lang) VALUES (62, 1, 'Unused', 'UNUSED', 1900, 'BG')")
+        M.optMainList.Checked = True
+        M.btnLoad.RaiseEventClick()
+        SelectRow("BookID", 62)
+        Using D As New Dialogs
+            M.mnuDelBook.PerformClick()
+            Assert.Equal({"g_085"}, D.Messages)
+        End Using
+        Assert.Equal(0, Query("SELECT BookID FROM Books WHERE BookID = 62").Rows.Count)
+        Assert.DoesNotContain(62, M.dgvBooks.Rows.Cast(Of DataGridViewRow)().Select(Function(x) CInt(x.Cells("BookID").Value)))
+
+        ' Book 1 has entries (Descriptions): a warning, and the book stays.
+        SelectRow("BookID", 1)
+        Using D As New Dialogs
+            M.mnuDelBook.PerformClick()
+            Assert.Equal({"g_083"}, D.Messages)
+        End Using
+        Assert.Equal(1, Query("SELECT BookID FROM Books WHERE BookID = 1").Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub BannedBooksAndActiveUsers_OpenWithTheirRows()
+        Dim Banned As New List(Of String), Active As New List(Of String)
+        Using D As New Dialogs
+            D.Act(Of fs_ListerEx)(Sub(L)
+                                      Banned.AddRange(L.DGV.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells("Book").Value)))
+                                      L.btnExit.RaiseEventClick()
+                                  End Sub)
+            M.mnuBanBooks.PerformClick()
+        End Using
+        Assert.Equal({"The A.B.C. Murders", "Пиковая дама"}, Banned)
+        ' The start logged the signed-in developer today.
+        Using D As New Dialogs
+            D.Act(Of fs_ListerEx)(Sub(L)
+                                      Active.AddRange(L.DGV.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells("UserName").Value)))
+                                      L.btnExit.RaiseEventClick()
+                                  End Sub)
+            M.mnuActiveUsers.PerformClick()
+        End Using
+        Assert.Contains("Developer1", Active)
+    End Sub
+
+    <Fact>
+    Public Sub Locations_OpenFromTheirFileAndADeleteRewritesIt()
+        ' Two entries' locations, written by the program's own SaveLocation into StartPath's file.
+        Dim XmlFile As String = m_Common.StartPath & "Data.XML"
+        Try
+            Assert.True(m_Common.SaveLocation(1, "Shelf A"))
+            Assert.True(m_Common.SaveLocation(4, "Shelf B"))
+            Dim Shown As New List(Of String)
+            Using D As New Dialogs
+                D.Act(Of fs_ListerEx)(Sub(L)
+                                          Shown.AddRange(L.DGV.Rows.Cast(Of DataGridViewRow)().Select(Function(x) CStr(x.Cells("Location").Value) & "/" & CStr(x.Cells("Name").Value)))
+                                          Dim Row As DataGridViewRow = L.DGV.Rows.Cast(Of DataGridViewRow)().First(Function(x) CStr(x.Cells("Location").Value) = "Shelf A")
+                                          L.DGV.ClearSelection()
+                                          Row.Selected = True
+                                          L.btnDel.RaiseEventClick()
+                                          L.btnExit.RaiseEventClick()
+                                      End Sub)
+                M.mnuLocations.PerformClick()
+            End Using
+            Assert.Equal({"Shelf A/Под игото", "Shelf B/Три сестры"}, Shown.OrderBy(Function(x) x))
+            Dim DS As New DataSet
+            DS.ReadXml(XmlFile, XmlReadMode.ReadSchema)
+            Assert.Equal({"Shelf B"}, DS.Tables("tblLocations").Rows.Cast(Of DataRow)().Select(Function(x) CStr(x("Location"))))
+        Finally
+            IO.File.Delete(XmlFile)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub RepairNames_RewritesTheLatinNamesOfAuthorsAndBooks()
+        Query("SELECT 1")
+        m_Common.ExecuteNonQueryCommand("UPDATE Names SET LatName = 'WRONG' WHERE Code = 5")
+        m_Common.ExecuteNonQueryCommand("UPDATE Books SET LatName = 'WRONG' WHERE BookID = 6")
+        Using D As New Dialogs
+            M.mnuRepAuthors.PerformClick()
+            M.mnuRepBooks.PerformClick()
+            Assert.Equal(2, D.Messages.Count)
+        End Using
+        Assert.Equal(m_Common.CyrToLat("Jules Verne"), Query("SELECT LatName FROM Names WHERE Code = 5").Rows(0)(0))
+        Assert.Equal(m_Common.CyrToLat("Пиковая дама"), Query("SELECT LatName FROM Books WHERE BookID = 6").Rows(0)(0))
+    End Sub
+
 End Class
