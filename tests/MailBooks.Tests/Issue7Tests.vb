@@ -27,9 +27,18 @@ Public Class Issue7Tests
             WaitFor(Function() M.dgvBooks.Rows.Count > 0)
         End Sub
 
+        ''' <summary>Closes the window and puts back the seed rows the tests changed.</summary>
         Public Sub Dispose() Implements IDisposable.Dispose
             M.Close()
             Application.DoEvents()
+            For Each Sql As String In {"UPDATE Books SET Name = 'Три сестры', LatName = 'TRISESTRY', SeriaName = '' WHERE BookID = 3",
+                                       "DELETE FROM Seria WHERE Name = 'Пьесы'",
+                                       "UPDATE Names SET FullName = 'Антон Чехов', LatName = 'ANTON''EHOV' WHERE Code = 2",
+                                       "UPDATE Books SET Genre = '3' WHERE BookID = 7", "UPDATE Books SET Auth = 5 WHERE BookID = 8",
+                                       "UPDATE Descriptions SET BookID = 5 WHERE DescID = 6",
+                                       "DELETE FROM Books WHERE BookID IN (60, 61)", "DELETE FROM Names WHERE Code IN (60, 61)"}
+                Exec(Sql)
+            Next
         End Sub
     End Class
 
@@ -130,6 +139,11 @@ Public Class Issue7Tests
         Return T
     End Function
 
+    Private Shared Sub Exec(ByVal Sql As String)
+        If m_Common.DB Is Nothing OrElse m_Common.DB.State <> ConnectionState.Open Then Assert.True(m_Common.OpenDataBase())
+        Assert.True(m_Common.ExecuteNonQueryCommand(Sql) >= 0, Sql)
+    End Sub
+
     ''' <summary>Picks the row of a list dialog whose column Column holds Value, and accepts it.</summary>
     Private Shared Sub Pick(ByVal L As fs_ListerEx, ByVal Column As String, ByVal Value As String)
         Dim R As DataGridViewRow = L.DGV.Rows.Cast(Of DataGridViewRow)().First(Function(x) CStr(x.Cells(Column).Value) = Value)
@@ -203,8 +217,8 @@ Public Class Issue7Tests
     <Fact>
     Public Sub MoveBook_ToAnotherAuthorIsSaved()
         ' Book 8 (Jules Verne, 1872) goes to the author of another book of its year.
-        Query("SELECT 1") : m_Common.ExecuteNonQueryCommand("INSERT INTO Names (Code, FullName, LatName) VALUES (60, 'Jules Gabriel Verne', 'JULESGABRIELVERNE')")
-        m_Common.ExecuteNonQueryCommand("INSERT INTO Books (BookID, Auth, Name, LatName, Year, Lang) VALUES (60, 60, 'Le Tour du monde', 'LETOURDUMONDE', 1872, 'FR')")
+        Exec("INSERT INTO Names (Code, FullName, LatName) VALUES (60, 'Jules Gabriel Verne', 'JULESGABRIELVERNE')")
+        Exec("INSERT INTO Books (BookID, Auth, Name, LatName, Year, Lang) VALUES (60, 60, 'Le Tour du monde', 'LETOURDUMONDE', 1872, 'FR')")
         M.optMainList.Checked = True
         SelectRow("BookID", 8)
         Using D As New Dialogs
@@ -228,8 +242,8 @@ Public Class Issue7Tests
     <Fact>
     Public Sub SimilarAuthors_ListsTheBooksOfAuthorsWithSimilarNames()
         ' Agatha Christie's book 4: AGATHACHRISTIE is one letter from AGATHACRISTIE and far from every other name.
-        Query("SELECT 1") : m_Common.ExecuteNonQueryCommand("INSERT INTO Names (Code, FullName, LatName) VALUES (61, 'Agatha Cristie', 'AGATHACRISTIE')")
-        m_Common.ExecuteNonQueryCommand("INSERT INTO Books (BookID, Auth, Name, LatName, Year, Lang) VALUES (61, 61, 'Similar', 'SIMILAR', 1950, 'EN')")
+        Exec("INSERT INTO Names (Code, FullName, LatName) VALUES (61, 'Agatha Cristie', 'AGATHACRISTIE')")
+        Exec("INSERT INTO Books (BookID, Auth, Name, LatName, Year, Lang) VALUES (61, 61, 'Similar', 'SIMILAR', 1950, 'EN')")
         M.optMainList.Checked = True
         SelectRow("BookID", 4)
         Dim Found As New List(Of String)
@@ -286,7 +300,7 @@ Public Class Issue7Tests
 
     <Fact>
     Public Sub DeleteBook_RemovesAnUnusedBookAndRefusesAUsedOne()
-        Query("SELECT 1") : m_Common.ExecuteNonQueryCommand("INSERT INTO Books (BookID, Auth, Name, LatName, Year, Lang) VALUES (62, 1, 'Unused', 'UNUSED', 1900, 'BG')")
+        Exec("INSERT INTO Books (BookID, Auth, Name, LatName, Year, Lang) VALUES (62, 1, 'Unused', 'UNUSED', 1900, 'BG')")
         M.optMainList.Checked = True
         M.btnLoad.RaiseEventClick()
         SelectRow("BookID", 62)
@@ -358,9 +372,8 @@ Public Class Issue7Tests
 
     <Fact>
     Public Sub RepairNames_RewritesTheLatinNamesOfAuthorsAndBooks()
-        Query("SELECT 1")
-        m_Common.ExecuteNonQueryCommand("UPDATE Names SET LatName = 'WRONG' WHERE Code = 5")
-        m_Common.ExecuteNonQueryCommand("UPDATE Books SET LatName = 'WRONG' WHERE BookID = 6")
+        Exec("UPDATE Names SET LatName = 'WRONG' WHERE Code = 5")
+        Exec("UPDATE Books SET LatName = 'WRONG' WHERE BookID = 6")
         Using D As New Dialogs
             M.mnuRepAuthors.PerformClick()
             M.mnuRepBooks.PerformClick()
