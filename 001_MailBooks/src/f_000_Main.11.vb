@@ -290,14 +290,9 @@ L0:
     End Sub
 
     ''' <summary>
-    ''' After a dialog: the rights the start worked out go to the context menu,
-    ''' the title shows the signed-in user's name and the buttons work again.
+    ''' After a dialog: the title shows the signed-in user's name and the buttons work again.
     ''' </summary>
     Private Sub SetComponents()
-        MayEdit_Main = EditBooksRight1
-        MayEdit_User = EditBooksRight2
-        MayDelete_Main = DelBooksRight1
-        MayDelete_User = DelBooksRight2
         ' The start's title ends with the user's name after its last colon.
         If FormTitle <> "" Then FormTitle = FormTitle.Substring(0, FormTitle.LastIndexOf(":") + 1) & UserName & "]"
         Me.Text = FormTitle
