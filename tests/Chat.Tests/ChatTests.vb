@@ -133,6 +133,8 @@ Public Class ChatForm
 	End Function
 
 	Public Sub Dispose() Implements IDisposable.Dispose
+		' The status worker's completion uses the form: it must not find it disposed.
+		Wait(Function() Not Form.WorkerRefreshStatus.IsBusy, 10)
 		Form.Close()
 		Form.Dispose()
 	End Sub
