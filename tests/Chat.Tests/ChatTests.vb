@@ -20,6 +20,12 @@ Public Module Ui
 		Return client
 	End Function
 
+	' A MainForm is disposed only once its status worker is done and its completion (which uses the form) has run.
+	Sub Settle(f As MainForm)
+		Wait(Function() Not f.WorkerRefreshStatus.IsBusy, 10)
+		Wait(Function() False, 1)
+	End Sub
+
 	' Pumps messages until done() or the time is up.
 	Function Wait(done As Func(Of Boolean), Optional seconds As Integer = 20) As Boolean
 		Dim until As Date = Now.AddSeconds(seconds)
@@ -87,6 +93,7 @@ Public Class SignInTests
 			Answering(Sub() f.Show(), name)
 			Assert.True(Registered(name))
 			Assert.Equal(name, AppState.UserName)
+			Settle(f)
 		End Using
 	End Sub
 
@@ -96,6 +103,7 @@ Public Class SignInTests
 			Dim titles = Answering(Sub() f.Show(), "ABCDEFGHIJKLMNOP", "")
 			Assert.Contains(TextValues.ᣎ, titles)
 			Assert.False(Registered("ABCDEFGHIJKLMNOP"))
+			Settle(f)
 		End Using
 	End Sub
 
@@ -104,6 +112,7 @@ Public Class SignInTests
 		Using f As New MainForm
 			Dim titles = Answering(Sub() f.Show(), "Ann*", "")
 			Assert.Contains(TextValues.ᣔ, titles)
+			Settle(f)
 		End Using
 	End Sub
 End Class
@@ -133,8 +142,7 @@ Public Class ChatForm
 	End Function
 
 	Public Sub Dispose() Implements IDisposable.Dispose
-		' The status worker's completion uses the form: it must not find it disposed.
-		Wait(Function() Not Form.WorkerRefreshStatus.IsBusy, 10)
+		Settle(Form)
 		Form.Close()
 		Form.Dispose()
 	End Sub
