@@ -6,36 +6,6 @@ Imports MailBooks
 ''' </summary>
 Public Class ControlTests
 
-    ''' <summary>
-    ''' Starts a timer that, once a form of type T is shown, runs Act on it (which must end the
-    ''' dialog). A failing Act closes the form and its exception is rethrown by the returned scope.
-    ''' </summary>
-    Private Class WhenShown(Of T As Form)
-        Implements IDisposable
-        Private ReadOnly Tmr As New Timer With {.Interval = 100}
-        Private Failure As Exception = Nothing
-
-        Public Sub New(ByVal Act As Action(Of T))
-            AddHandler Tmr.Tick, Sub()
-                                     Dim F As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
-                                     If F Is Nothing Then Return
-                                     Tmr.Stop()
-                                     Try
-                                         Act(F)
-                                     Catch ex As Exception
-                                         Failure = ex
-                                         F.Close()
-                                     End Try
-                                 End Sub
-            Tmr.Start()
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Tmr.Dispose()
-            If Failure IsNot Nothing Then Throw New Exception("Acting on " & GetType(T).Name & " failed", Failure)
-        End Sub
-    End Class
-
     <Fact>
     Public Sub MsgEx_ReturnsTheButtonTheUserClicks()
         Dim Title As String = "", CenterX As Integer = 0

@@ -6,36 +6,6 @@ Imports MailBooks
 ''' </summary>
 Public Class FormsTests
 
-    ''' <summary>
-    ''' Starts a timer that, once a form of type T is shown, runs Act on it (which must end the dialog). A failing
-    ''' Act closes the form and its exception is rethrown by the returned scope.
-    ''' </summary>
-    Private Class WhenShown(Of T As Form)
-        Implements IDisposable
-        Private ReadOnly Tmr As New Timer With {.Interval = 100}
-        Private Failure As Exception = Nothing
-
-        Public Sub New(ByVal Act As Action(Of T))
-            AddHandler Tmr.Tick, Sub()
-                                     Dim F As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
-                                     If F Is Nothing Then Return
-                                     Tmr.Stop()
-                                     Try
-                                         Act(F)
-                                     Catch ex As Exception
-                                         Failure = ex
-                                         F.Close()
-                                     End Try
-                                 End Sub
-            Tmr.Start()
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Tmr.Dispose()
-            If Failure IsNot Nothing Then Throw New Exception("Acting on " & GetType(T).Name & " failed", Failure)
-        End Sub
-    End Class
-
     ''' <summary>Runs a private method of the main window, as its button does.</summary>
     Private Shared Sub RunMain(ByVal Name As String)
         GetType(f_000_Main).GetMethod(Name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(MailBooks.My.MyProject.Forms.f_000_Main, Nothing)

@@ -1,5 +1,3 @@
-Imports System.Data
-Imports System.Reflection
 Imports MailBooks
 
 ''' <summary>

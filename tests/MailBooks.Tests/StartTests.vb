@@ -1,5 +1,3 @@
-Imports System.Data
-Imports System.Reflection
 Imports MailBooks
 
 ''' <summary>
@@ -13,38 +11,6 @@ Public Class StartTests
     Private Const Key As String = "MailBooksKey"
 
     ''' <summary>
-    ''' A timer that, once a visible form of type T is open, runs Act on it once (Act must end what it opened). A
-    ''' failing Act closes the form; the failure is rethrown by Dispose.
-    ''' </summary>
-    Private Class OnForm(Of T As Form)
-        Implements IDisposable
-        Private ReadOnly Tmr As New Timer With {.Interval = 150}
-        Private Failure As Exception = Nothing
-        Public Done As Boolean = False
-
-        Public Sub New(ByVal Act As Action(Of T), Optional ByVal Ready As Func(Of T, Boolean) = Nothing)
-            AddHandler Tmr.Tick, Sub()
-                                     Dim F As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
-                                     If F Is Nothing OrElse (Ready IsNot Nothing AndAlso Not Ready(F)) Then Return
-                                     Tmr.Stop()
-                                     Done = True
-                                     Try
-                                         Act(F)
-                                     Catch ex As Exception
-                                         Failure = ex
-                                         F.Close()
-                                     End Try
-                                 End Sub
-            Tmr.Start()
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Tmr.Dispose()
-            If Failure IsNot Nothing Then Throw New Exception("Acting on " & GetType(T).Name & " failed", Failure)
-        End Sub
-    End Class
-
-    ''' <summary>
     ''' The main window once the start is done: Load has put the user in the title and cleared the count label,
     ''' which the list's search (Find) then fills, with the rows of the list in the grid.
     ''' </summary>
@@ -55,7 +21,8 @@ Public Class StartTests
 
     ''' <summary>Runs the program from its start form until the form closes; a watchdog ends a start that hangs.</summary>
     Private Shared Sub RunProgram()
-        m_Common.UserID = 0
+        ' A new start, as in a new process: nothing signed in, no tables loaded by an earlier test.
+        m_Common.UserID = 0 : m_Common.DT_Main = Nothing : m_Common.DT_Full = Nothing
         Dim Watchdog As New Timer With {.Interval = 60000}
         AddHandler Watchdog.Tick, Sub()
                                       Watchdog.Stop()
@@ -127,8 +94,8 @@ Public Class StartTests
         SaveLogin(1, "Developer1", "Dev1Pass", "dev1@mailbooks.test")
         Dim FirstLog As Integer = LastLogID()
         Dim Rows As Integer = -1, Title As String = "", Version As String = "", Agents As New List(Of Integer)
-        Using Dialog As New OnForm(Of f_010_Login)(Sub(f) f.btnExit.RaiseEventClick()),
-              Main As New OnForm(Of f_000_Main)(Sub(f)
+        Using Dialog As New WhenShown(Of f_010_Login)(Sub(f) f.btnExit.RaiseEventClick()),
+              Main As New WhenShown(Of f_000_Main)(Sub(f)
                                                     Rows = f.dgvBooks.Rows.Count
                                                     Title = f.Text
                                                     Version = f.ProductVersion
@@ -152,8 +119,8 @@ Public Class StartTests
     Public Sub SignIn_DialogWithDeveloperAccount_SavesTheLoginAndStarts()
         ClearLogin()
         Dim Rows As Integer = -1
-        Using Dialog As New OnForm(Of f_010_Login)(Sub(f) FillLogin(f, "Developer3", "Dev3Pass", "dev3@mailbooks.test")),
-              Main As New OnForm(Of f_000_Main)(Sub(f)
+        Using Dialog As New WhenShown(Of f_010_Login)(Sub(f) FillLogin(f, "Developer3", "Dev3Pass", "dev3@mailbooks.test")),
+              Main As New WhenShown(Of f_000_Main)(Sub(f)
                                                     Rows = f.dgvBooks.Rows.Count
                                                     f.btnExit.RaiseEventClick()
                                                 End Sub, AddressOf Started)
@@ -173,8 +140,8 @@ Public Class StartTests
         Dim NextId As Integer = CInt(Query("SELECT MAX(Id) + 1 FROM Users").Rows(0)(0))
         Dim FirstLog As Integer = LastLogID()
         Dim Gate As String = ""
-        Using Dialog As New OnForm(Of f_010_Login)(Sub(f) FillLogin(f, Name, "NewPass7", Name.ToLower & "@mailbooks.test")),
-              Message As New OnForm(Of fs_Messages)(Sub(f)
+        Using Dialog As New WhenShown(Of f_010_Login)(Sub(f) FillLogin(f, Name, "NewPass7", Name.ToLower & "@mailbooks.test")),
+              Message As New WhenShown(Of fs_Messages)(Sub(f)
                                                         Gate = f.MsgText
                                                         f.Close()
                                                     End Sub, Function(f) Dialog.Done)
@@ -194,11 +161,11 @@ Public Class StartTests
     Public Sub SignIn_WrongPassword_IsRefusedAndCancelEndsTheProgram()
         ClearLogin()
         Dim Refused As String = "", StillOpen As Boolean = False
-        Using Message As New OnForm(Of fs_Messages)(Sub(f)
+        Using Message As New WhenShown(Of fs_Messages)(Sub(f)
                                                         Refused = f.MsgText
                                                         f.Close()
                                                     End Sub),
-              Dialog As New OnForm(Of f_010_Login)(Sub(f)
+              Dialog As New WhenShown(Of f_010_Login)(Sub(f)
                                                        FillLogin(f, "Developer1", "Wrong1Pass", "dev1@mailbooks.test")
                                                        StillOpen = f.Visible
                                                        f.btnExit.RaiseEventClick()
@@ -221,7 +188,7 @@ Public Class StartTests
         m_Common.CloseDataBase(m_Common.DB)
         m_Common.UserID = Id : m_Common.UserName = Name : m_Common.UserPass = "OldPass1" : m_Common.UserMail = "old@mailbooks.test"
         Dim Shown As String = ""
-        Using Dialog As New OnForm(Of f_010_Login)(Sub(f)
+        Using Dialog As New WhenShown(Of f_010_Login)(Sub(f)
                                                        Shown = f.txtUserName.Text
                                                        FillLogin(f, Name & "x", "NewPass2", "new@mailbooks.test")
                                                    End Sub)
@@ -248,12 +215,12 @@ Public Class StartTests
         m_Common.CloseDataBase(m_Common.DB)
         Dim Rows As Integer = -1
         Try
-            Using Notice As New OnForm(Of fs_Messages)(Sub(f) f.Close()),
-                  Input As New OnForm(Of fs_InputBox)(Sub(f)
+            Using Notice As New WhenShown(Of fs_Messages)(Sub(f) f.Close()),
+                  Input As New WhenShown(Of fs_InputBox)(Sub(f)
                                                           f.txtInput.Text = "Fresh3Pass"
                                                           f.btnOK.RaiseEventClick()
                                                       End Sub),
-                  Main As New OnForm(Of f_000_Main)(Sub(f)
+                  Main As New WhenShown(Of f_000_Main)(Sub(f)
                                                         Rows = f.dgvBooks.Rows.Count
                                                         f.btnExit.RaiseEventClick()
                                                     End Sub, AddressOf Started)
@@ -278,7 +245,7 @@ Public Class StartTests
         SaveSetting("MailBooks", "Stop", "Count", "5")
         Dim FirstLog As Integer = LastLogID()
         Dim Agents As New List(Of Integer)
-        Using Main As New OnForm(Of f_000_Main)(Sub(f)
+        Using Main As New WhenShown(Of f_000_Main)(Sub(f)
                                                     Agents = Satellites()
                                                     GetType(Control).GetMethod("OnKeyUp", BindingFlags.Instance Or BindingFlags.NonPublic).
                                                         Invoke(f, New Object() {New KeyEventArgs(Keys.Escape)})
