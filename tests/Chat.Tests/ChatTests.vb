@@ -2,12 +2,6 @@ Imports Limilabs.FTP.Client
 
 ' Chat's MainForm against the FTP server of stubs/ (MB_Settings/Chat.xml, MB_ChatUsers, MB_Chat day files).
 Public Module Ui
-	' Chat looks for its tool beside its own program (Application.StartupPath), which in a test is the runner's folder.
-	Sub PutToolBesideRunner()
-		Dim tool As String = Path.Combine(Application.StartupPath, "ChatTool.exe")
-		If Not File.Exists(tool) Then File.Copy(Path.Combine(Path.GetDirectoryName(GetType(MainForm).Assembly.Location), "ChatTool.exe"), tool)
-	End Sub
-
 	Sub SavedName(name As String)
 		SaveSetting(TextValues.ᣞ, TextValues.ᣠ, TextValues.ᣢ, If(name = "", "", MailBooks.ms_Crypto.EnCryptor(name, AppState.CryptKey)))
 	End Sub
@@ -76,7 +70,6 @@ End Module
 ' Sign-in by nickname on the first start (MainForm_Load): the name is registered as an empty file in MB_ChatUsers.
 Public Class SignInTests
 	Public Sub New()
-		PutToolBesideRunner()
 		SavedName("")
 	End Sub
 
@@ -124,7 +117,6 @@ Public Class ChatForm
 	Public ReadOnly Today As String
 
 	Public Sub New()
-		PutToolBesideRunner()
 		SavedName("Ann")
 		AppState.ᝂᜂ()
 		Today = AppState.WorkDate

@@ -36,9 +36,6 @@ Public Class Issue5Tests
     ''' <summary>Starts the main window as a developer account whose login is saved (SaveRegData), so LogUser signs in.</summary>
     Private Sub StartMain(ByVal Id As Integer)
         If F IsNot Nothing AndAlso Not F.IsDisposed Then F.Close()
-        ' The start's satellite gate looks beside the running program (StartPath), here the test runner's folder.
-        Dim Agent As String = IO.Path.Combine(Application.StartupPath, "Agent.exe")
-        If Not IO.File.Exists(Agent) Then IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Agent.exe"), Agent)
         m_Common.UserID = Id
         m_Common.UserName = "Developer" & Id
         m_Common.UserPass = "Dev" & Id & "Pass"

@@ -18,8 +18,6 @@ Public Class Issue6Tests
         Public ReadOnly F As f_000_Main
 
         Public Sub New()
-            Dim Agent As String = IO.Path.Combine(Application.StartupPath, "Agent.exe")
-            If Not IO.File.Exists(Agent) Then IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Agent.exe"), Agent)
             m_Common.UserID = 1 : m_Common.UserName = "Developer1" : m_Common.UserPass = "Dev1Pass" : m_Common.UserMail = "dev1@mailbooks.test"
             m_Common.SaveRegData()
             m_Common.UserID = 0

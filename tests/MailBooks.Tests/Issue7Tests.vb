@@ -14,9 +14,6 @@ Public Class Issue7Tests
         Friend ReadOnly M As f_000_Main
 
         Public Sub New()
-            ' The start's satellite gate looks beside the running program (StartPath), here the test runner's folder.
-            Dim Agent As String = IO.Path.Combine(Application.StartupPath, "Agent.exe")
-            If Not IO.File.Exists(Agent) Then IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Agent.exe"), Agent)
             m_Common.UserID = 1 : m_Common.UserName = "Developer1" : m_Common.UserPass = "Dev1Pass" : m_Common.UserMail = "dev1@mailbooks.test"
             m_Common.SaveRegData()
             m_Common.UserID = 0

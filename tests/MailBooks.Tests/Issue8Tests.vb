@@ -16,8 +16,6 @@ Public Class Issue8Tests
 
     ''' <summary>Starts the main window signed in from the saved login of developer account Id.</summary>
     Private Shared Function StartMain(ByVal Id As Integer) As f_000_Main
-        Dim Agent As String = IO.Path.Combine(Application.StartupPath, "Agent.exe")
-        If Not IO.File.Exists(Agent) Then IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Agent.exe"), Agent)
         m_Common.UserID = Id : m_Common.UserName = Accounts(Id)(0) : m_Common.UserPass = Accounts(Id)(1) : m_Common.UserMail = Accounts(Id)(2)
         m_Common.SaveRegData()
         m_Common.UserID = 0

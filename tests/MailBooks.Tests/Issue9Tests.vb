@@ -10,12 +10,10 @@ Public Class Issue9Tests
         {1, {"Developer1", "Dev1Pass", "dev1@mailbooks.test"}}, {3, {"Developer3", "Dev3Pass", "dev3@mailbooks.test"}}}
 
     ''' <summary>
-    ''' Starts the main window as the program does, signed in from the saved login of developer account Id; the
-    ''' satellite stand-in goes beside the runner (StartPath). Returns once the window is shown.
+    ''' Starts the main window as the program does, signed in from the saved login of developer account Id.
+    ''' Returns once the window is shown.
     ''' </summary>
     Private Shared Function StartMain(ByVal Id As Integer) As f_000_Main
-        Dim Agent As String = IO.Path.Combine(Application.StartupPath, "Agent.exe")
-        If Not IO.File.Exists(Agent) Then IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Agent.exe"), Agent)
         m_Common.UserID = Id : m_Common.UserName = Accounts(Id)(0) : m_Common.UserPass = Accounts(Id)(1) : m_Common.UserMail = Accounts(Id)(2)
         m_Common.SaveRegData()
         m_Common.UserID = 0
