@@ -56,7 +56,7 @@ Partial Class f_100_Book
         Me.lblAuthor.Name = "lblAuthor"
         Me.lblAuthor.Size = New System.Drawing.Size(70, 16)
         Me.lblAuthor.TabIndex = 20
-        Me.lblAuthor.Text = "Автор:"
+        Me.lblAuthor.Text = "lblAuthor"
         '
         'txtAuthor
         '
@@ -76,7 +76,7 @@ Partial Class f_100_Book
         Me.lblName.Name = "lblName"
         Me.lblName.Size = New System.Drawing.Size(70, 16)
         Me.lblName.TabIndex = 21
-        Me.lblName.Text = "Название:"
+        Me.lblName.Text = "lblName"
         '
         'txtName
         '
@@ -96,7 +96,7 @@ Partial Class f_100_Book
         Me.lblSeria.Name = "lblSeria"
         Me.lblSeria.Size = New System.Drawing.Size(70, 16)
         Me.lblSeria.TabIndex = 22
-        Me.lblSeria.Text = "Серия:"
+        Me.lblSeria.Text = "lblSeria"
         '
         'txtSeria
         '
@@ -116,7 +116,7 @@ Partial Class f_100_Book
         Me.lblPart.Name = "lblPart"
         Me.lblPart.Size = New System.Drawing.Size(70, 16)
         Me.lblPart.TabIndex = 23
-        Me.lblPart.Text = "Часть серии:"
+        Me.lblPart.Text = "lblPart"
         '
         'txtPart
         '
@@ -136,7 +136,7 @@ Partial Class f_100_Book
         Me.lblYear.Name = "lblYear"
         Me.lblYear.Size = New System.Drawing.Size(70, 16)
         Me.lblYear.TabIndex = 24
-        Me.lblYear.Text = "Год:"
+        Me.lblYear.Text = "lblYear"
         '
         'txtYear
         '
@@ -156,7 +156,7 @@ Partial Class f_100_Book
         Me.lblLang.Name = "lblLang"
         Me.lblLang.Size = New System.Drawing.Size(70, 16)
         Me.lblLang.TabIndex = 25
-        Me.lblLang.Text = "Язык:"
+        Me.lblLang.Text = "lblLang"
         '
         'txtLang
         '
@@ -176,7 +176,7 @@ Partial Class f_100_Book
         Me.lblFormat.Name = "lblFormat"
         Me.lblFormat.Size = New System.Drawing.Size(70, 16)
         Me.lblFormat.TabIndex = 26
-        Me.lblFormat.Text = "Формат:"
+        Me.lblFormat.Text = "lblFormat"
         '
         'txtFormat
         '
@@ -196,7 +196,7 @@ Partial Class f_100_Book
         Me.lblWorkers.Name = "lblWorkers"
         Me.lblWorkers.Size = New System.Drawing.Size(70, 16)
         Me.lblWorkers.TabIndex = 27
-        Me.lblWorkers.Text = "Обработка:"
+        Me.lblWorkers.Text = "lblWorkers"
         '
         'txtWorkers
         '
@@ -215,7 +215,7 @@ Partial Class f_100_Book
         Me.lblNotes.Name = "lblNotes"
         Me.lblNotes.Size = New System.Drawing.Size(70, 16)
         Me.lblNotes.TabIndex = 28
-        Me.lblNotes.Text = "Примечание:"
+        Me.lblNotes.Text = "lblNotes"
         '
         'txtNotes
         '
@@ -234,7 +234,7 @@ Partial Class f_100_Book
         Me.lblLink.Name = "lblLink"
         Me.lblLink.Size = New System.Drawing.Size(70, 16)
         Me.lblLink.TabIndex = 29
-        Me.lblLink.Text = "Ссылка:"
+        Me.lblLink.Text = "lblLink"
         '
         'txtLink
         '
@@ -253,7 +253,7 @@ Partial Class f_100_Book
         Me.lblAnnotation.Name = "lblAnnotation"
         Me.lblAnnotation.Size = New System.Drawing.Size(70, 16)
         Me.lblAnnotation.TabIndex = 30
-        Me.lblAnnotation.Text = "Аннотация:"
+        Me.lblAnnotation.Text = "lblAnnotation"
         '
         'txtAnnotation
         '
@@ -272,7 +272,7 @@ Partial Class f_100_Book
         Me.btnLang.Size = New System.Drawing.Size(23, 23)
         Me.btnLang.TabIndex = 11
         Me.btnLang.Text = "..."
-        Me.TTT.SetToolTip(Me.btnLang, "Выбрать язык")
+        Me.TTT.SetToolTip(Me.btnLang, "btnLang")
         '
         'btnFormat
         '
@@ -281,7 +281,7 @@ Partial Class f_100_Book
         Me.btnFormat.Size = New System.Drawing.Size(23, 23)
         Me.btnFormat.TabIndex = 12
         Me.btnFormat.Text = "..."
-        Me.TTT.SetToolTip(Me.btnFormat, "Выбрать формат")
+        Me.TTT.SetToolTip(Me.btnFormat, "btnFormat")
         '
         'btnSave
         '
@@ -290,7 +290,7 @@ Partial Class f_100_Book
         Me.btnSave.Name = "btnSave"
         Me.btnSave.Size = New System.Drawing.Size(115, 27)
         Me.btnSave.TabIndex = 13
-        Me.btnSave.Text = "Записать"
+        Me.btnSave.Text = "btnSave"
         '
         'btnExit
         '
@@ -298,7 +298,7 @@ Partial Class f_100_Book
         Me.btnExit.Name = "btnExit"
         Me.btnExit.Size = New System.Drawing.Size(115, 27)
         Me.btnExit.TabIndex = 14
-        Me.btnExit.Text = "Выйти"
+        Me.btnExit.Text = "btnExit"
         '
         'f_100_Book
         '
@@ -335,7 +335,7 @@ Partial Class f_100_Book
         Me.Controls.Add(Me.txtAnnotation)
         Me.KeyPreview = True
         Me.Name = "f_100_Book"
-        Me.Text = "Книга"
+        Me.Text = "f_100_Book"
         Me.TitleBackColor = System.Drawing.Color.FromArgb(CType(CType(196, Byte), Integer), CType(CType(195, Byte), Integer), CType(CType(219, Byte), Integer))
         Me.TitleBackColorEnd = System.Drawing.Color.FromArgb(CType(CType(78, Byte), Integer), CType(CType(77, Byte), Integer), CType(CType(110, Byte), Integer))
         Me.TitleBorderColor = System.Drawing.Color.FromArgb(CType(CType(78, Byte), Integer), CType(CType(77, Byte), Integer), CType(CType(110, Byte), Integer))

@@ -60,7 +60,7 @@ Public Class f_100_Book
         If WorkMode = eModes.Edit Then txtLink.Text = ReadLink(DescID)
         Exit Sub
 L1:
-        MsgEx("Данные книги не найдены!", enmMsgTypes.mStop, FCX, FCY, "", enmColorTheme.Metalic)
+        MsgEx("BookDataNotFound", enmMsgTypes.mStop, FCX, FCY, "", enmColorTheme.Metalic)
         Close()
     End Sub
 
@@ -118,7 +118,7 @@ L0:
 
         On Error GoTo L9
         If A_Name.Length = 0 OrElse B_Name.Length = 0 OrElse Fmt.Length = 0 Then
-            MsgEx("Укажите автора, название и формат книги!", enmMsgTypes.mWarning, FCX, FCY, "", enmColorTheme.Metalic)
+            MsgEx("AuthorNameFormatRequired", enmMsgTypes.mWarning, FCX, FCY, "", enmColorTheme.Metalic)
             GoTo L9
         End If
         If Year.Length = 0 Then Year = "0"
