@@ -378,7 +378,7 @@ Err_:
                     .Item(Tfld_Books_Genres) = Genres
                     .Item(Tfld_Books_Annot) = AnnExists
                     .Item(Tfld_Books_LatName) = LatBook
-                    .Item(Tfld_Books_LastInsert) = Now
+                    .Item(Tfld_Books_LastInsert) = #1/1/1900#
                 End With
 
                 BT.Rows.Add(BR)
