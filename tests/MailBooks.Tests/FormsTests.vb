@@ -28,9 +28,7 @@ Public Class FormsTests
                 RunMain("AskForFindBook")
             End Using
 
-            Assert.True(m_Common.OpenDataBase())
-            Dim T As DataTable = Nothing
-            Assert.True(m_Common.OpenTable(T, "SELECT b.BookID, b.Auth, b.Year, d.UserID, d.Fmt, d.Lang FROM Books b JOIN Descriptions d ON d.BookID = b.BookID WHERE b.Name = '" & Title & "'"))
+            Dim T As DataTable = Query("SELECT b.BookID, b.Auth, b.Year, d.UserID, d.Fmt, d.Lang FROM Books b JOIN Descriptions d ON d.BookID = b.BookID WHERE b.Name = @p0", Title)
             Assert.Equal(1, T.Rows.Count)
             Assert.Equal(3, CInt(T.Rows(0)("Auth")))          ' the author already there (AuthorExists), not a new one
             Assert.Equal(1939, CInt(T.Rows(0)("Year")))
@@ -38,10 +36,8 @@ Public Class FormsTests
             Assert.Equal("PDF", T.Rows(0)("Fmt"))
             Assert.Equal("EN", T.Rows(0)("Lang"))
         Finally
-            m_Common.OpenDataBase()
-            m_Common.ExecuteNonQueryCommand("DELETE FROM Descriptions WHERE BookID IN (SELECT BookID FROM Books WHERE Name = '" & Title & "')")
-            m_Common.ExecuteNonQueryCommand("DELETE FROM Books WHERE Name = '" & Title & "'")
-            m_Common.CloseDataBase(m_Common.DB)
+            Exec("DELETE FROM Descriptions WHERE BookID IN (SELECT BookID FROM Books WHERE Name = @p0)", Title)
+            Exec("DELETE FROM Books WHERE Name = @p0", Title)
         End Try
     End Sub
 

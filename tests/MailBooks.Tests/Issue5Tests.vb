@@ -78,14 +78,7 @@ Public Class Issue5Tests
     End Sub
 
     Private Shared Function Count(ByVal Sql As String) As Integer
-        Dim T As DataTable = Nothing
-        Assert.True(m_Common.OpenDataBase())
-        Try
-            Assert.True(m_Common.OpenTable(T, Sql))
-            Return CInt(T.Rows(0)(0))
-        Finally
-            m_Common.CloseDataBase(m_Common.DB)
-        End Try
+        Return CInt(Query(Sql).Rows(0)(0))
     End Function
 
     <Fact>

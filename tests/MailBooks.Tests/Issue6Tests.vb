@@ -89,33 +89,19 @@ Public Class Issue6Tests
         Return False
     End Function
 
-    Private Shared Function Rows(ByVal Sql As String) As DataTable
-        Dim T As DataTable = Nothing
-        Assert.True(m_Common.OpenDataBase())
-        Assert.True(m_Common.OpenTable(T, Sql))
-        m_Common.CloseDataBase(m_Common.DB)
-        Return T
-    End Function
-
-    Private Shared Sub Exec(ByVal Sql As String)
-        Assert.True(m_Common.OpenDataBase())
-        Assert.True(m_Common.ExecuteNonQueryCommand(Sql) >= 0, Sql)
-        m_Common.CloseDataBase(m_Common.DB)
-    End Sub
-
     ''' <summary>An entry of user User in format Fmt of the book Title by Agatha Christie (added when missing); its DescID.</summary>
     Private Shared Function NewEntry(ByVal Title As String, ByVal User As Integer, ByVal Fmt As String) As Integer
-        If Rows("SELECT BookID FROM Books WHERE Name = '" & Title & "'").Rows.Count = 0 Then
-            Exec("INSERT INTO Books (BookID, Auth, Name, Year, Lang) SELECT MAX(BookID) + 1, 3, '" & Title & "', 1950, 'EN' FROM Books")
+        If Query("SELECT BookID FROM Books WHERE Name = @p0", Title).Rows.Count = 0 Then
+            Exec("INSERT INTO Books (BookID, Auth, Name, Year, Lang) SELECT MAX(BookID) + 1, 3, @p0, 1950, 'EN' FROM Books", Title)
         End If
         Exec("INSERT INTO Descriptions (DescID, BookID, UserID, Fmt, Lang) SELECT MAX(DescID) + 1, " &
-             "(SELECT BookID FROM Books WHERE Name = '" & Title & "'), " & User & ", '" & Fmt & "', 'EN' FROM Descriptions")
-        Return CInt(Rows("SELECT MAX(DescID) AS D FROM Descriptions").Rows(0)("D"))
+             "(SELECT BookID FROM Books WHERE Name = @p0), @p1, @p2, 'EN' FROM Descriptions", Title, User, Fmt)
+        Return CInt(Query("SELECT MAX(DescID) AS D FROM Descriptions").Rows(0)("D"))
     End Function
 
     ''' <summary>The book Title with its entries (none: one row with a null DescID).</summary>
     Private Shared Function Entries(ByVal Title As String) As DataTable
-        Return Rows("SELECT d.DescID, d.UserID, d.Fmt, b.Year FROM Books b LEFT JOIN Descriptions d ON d.BookID = b.BookID WHERE b.Name = '" & Title & "' ORDER BY d.DescID")
+        Return Query("SELECT d.DescID, d.UserID, d.Fmt, b.Year FROM Books b LEFT JOIN Descriptions d ON d.BookID = b.BookID WHERE b.Name = @p0 ORDER BY d.DescID", Title)
     End Function
 
     <Fact>
@@ -129,7 +115,7 @@ Public Class Issue6Tests
                             B.btnSave.RaiseEventClick()
                         End Sub)
         Assert.True(SelectRow("Name", Title), String.Join(" / ", Said))
-        Dim T As DataTable = Rows("SELECT n.FullName, b.Year, d.UserID FROM Books b JOIN Names n ON n.Code = b.Auth JOIN Descriptions d ON d.BookID = b.BookID WHERE b.Name = '" & Title & "'")
+        Dim T As DataTable = Query("SELECT n.FullName, b.Year, d.UserID FROM Books b JOIN Names n ON n.Code = b.Auth JOIN Descriptions d ON d.BookID = b.BookID WHERE b.Name = @p0", Title)
         Assert.Equal(1, T.Rows.Count)
         Assert.Equal(Author, T.Rows(0)("FullName"))                         ' a new author: AuthorExists found none
         Assert.Equal(2001, CInt(T.Rows(0)("Year")))
@@ -196,7 +182,7 @@ Public Class Issue6Tests
         Dim Title As String = "H11 REVIEWED " & Now.Ticks.ToString
         Dim DescID As Integer = NewEntry(Title, 1, "PDF")
         Exec("INSERT INTO Descriptions (DescID, BookID, UserID, Orders, Notes) SELECT MAX(DescID) + 1, " &
-             "(SELECT BookID FROM Books WHERE Name = '" & Title & "'), 1, " & DescID & ", 'review' FROM Descriptions")
+             "(SELECT BookID FROM Books WHERE Name = @p0), 1, @p1, 'review' FROM Descriptions", Title, DescID)
         ShowMyLibrary()
         Assert.True(SelectRow("DescID", DescID))
         Click(F.btnDel)

@@ -128,18 +128,6 @@ Public Class Issue7Tests
         Return R
     End Function
 
-    Private Shared Function Query(ByVal Sql As String) As DataTable
-        Dim T As DataTable = Nothing
-        If m_Common.DB Is Nothing OrElse m_Common.DB.State <> ConnectionState.Open Then Assert.True(m_Common.OpenDataBase())
-        Assert.True(m_Common.OpenTable(T, Sql))
-        Return T
-    End Function
-
-    Private Shared Sub Exec(ByVal Sql As String)
-        If m_Common.DB Is Nothing OrElse m_Common.DB.State <> ConnectionState.Open Then Assert.True(m_Common.OpenDataBase())
-        Assert.True(m_Common.ExecuteNonQueryCommand(Sql) >= 0, Sql)
-    End Sub
-
     ''' <summary>Picks the row of a list dialog whose column Column holds Value, and accepts it.</summary>
     Private Shared Sub Pick(ByVal L As fs_ListerEx, ByVal Column As String, ByVal Value As String)
         Dim R As DataGridViewRow = L.DGV.Rows.Cast(Of DataGridViewRow)().First(Function(x) CStr(x.Cells(Column).Value) = Value)

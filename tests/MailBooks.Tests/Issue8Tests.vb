@@ -73,17 +73,6 @@ Public Class Issue8Tests
         Return m_Common.DS.Tables(Tbl).Select("BookName = '" & Book & "'").Length
     End Function
 
-    Private Shared Function Query(ByVal Sql As String) As DataTable
-        Dim T As DataTable = Nothing
-        Assert.True(m_Common.OpenDataBase())
-        Try
-            Assert.True(m_Common.OpenTable(T, Sql))
-        Finally
-            m_Common.CloseDataBase(m_Common.DB)
-        End Try
-        Return T
-    End Function
-
     ''' <summary>The size of a file in the MB_Books account of the FTP server, -1 if it is not there.</summary>
     Private Shared Function ServerBookSize(ByVal Name As String) As Long
         Using Client As New Ftp
@@ -99,12 +88,7 @@ Public Class Issue8Tests
     ''' the server puts in Developer1's sending list (AllBooks.BookID).
     ''' </summary>
     Private Shared Function Asked(ByVal BookID As Integer) As Integer
-        Assert.True(m_Common.OpenDataBase())
-        Try
-            Assert.Equal(1, m_Common.ExecuteNonQueryCommand("INSERT INTO Requests (FromUser, ToUser, BookID) VALUES (3, 1, " & BookID & ")"))
-        Finally
-            m_Common.CloseDataBase(m_Common.DB)
-        End Try
+        Assert.Equal(1, Exec("INSERT INTO Requests (FromUser, ToUser, BookID) VALUES (3, 1, @p0)", BookID))
         Return CInt(Query("SELECT MAX(BookID) FROM AllBooks WHERE BookOwner = 1 AND ToUser = 3").Rows(0)(0))
     End Function
 
@@ -174,10 +158,10 @@ Public Class Issue8Tests
         Finally
             F.Close()
         End Try
-        Dim Sent As DataRow = Query("SELECT * FROM AllBooks WHERE BookID = " & ID).Rows(0)
+        Dim Sent As DataRow = Query("SELECT * FROM AllBooks WHERE BookID = @p0", ID).Rows(0)
         Assert.Equal(1, CInt(Sent("BookConfirmSend")))
         Assert.Equal(3000, ServerBookSize(Sent("BookSendChkSum")))
-        Assert.Equal(1, Query("SELECT * FROM SentBooks WHERE UserId = 3 AND BookId = " & ID).Rows.Count)
+        Assert.Equal(1, Query("SELECT * FROM SentBooks WHERE UserId = 3 AND BookId = @p0", ID).Rows.Count)
     End Sub
 
     <Fact>
@@ -194,12 +178,7 @@ Public Class Issue8Tests
             Client.Login(HiddenStrings.MB_Books, HiddenStrings.FreePassFTP)
             Client.Upload(Remote, Local)
         End Using
-        Assert.True(m_Common.OpenDataBase())
-        Try
-            m_Common.ExecuteNonQueryCommand("UPDATE AllBooks SET BookSendChkSum = '" & Remote & "' WHERE BookID = " & ID)
-        Finally
-            m_Common.CloseDataBase(m_Common.DB)
-        End Try
+        Exec("UPDATE AllBooks SET BookSendChkSum = @p0 WHERE BookID = @p1", Remote, ID)
 
         Dim F As f_000_Main = StartMain(3)
         Try
@@ -211,7 +190,7 @@ Public Class Issue8Tests
         End Try
         Assert.Equal(1234, New IO.FileInfo(IO.Path.Combine(Application.StartupPath, "Books", Name)).Length)
         Assert.Equal(-1, ServerBookSize(Remote))
-        Assert.Equal(0, Query("SELECT * FROM SentBooks WHERE BookId = " & ID).Rows.Count)
+        Assert.Equal(0, Query("SELECT * FROM SentBooks WHERE BookId = @p0", ID).Rows.Count)
     End Sub
 
     <Fact>
@@ -241,7 +220,7 @@ Public Class Issue8Tests
             IO.File.Delete(Big)
         End Try
         Assert.Contains("gs_MaxSizeIs20gs_Mega", Shown)
-        Dim Row As DataRow = Query("SELECT * FROM AllBooks WHERE BookID = " & ID).Rows(0)
+        Dim Row As DataRow = Query("SELECT * FROM AllBooks WHERE BookID = @p0", ID).Rows(0)
         Assert.Equal("", Row("BookSendChkSum"))
         Assert.Equal(0, CInt(Row("BookConfirmSend")))
     End Sub

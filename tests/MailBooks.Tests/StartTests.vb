@@ -54,17 +54,6 @@ Public Class StartTests
         End Try
     End Sub
 
-    Private Shared Function Query(ByVal Sql As String) As DataTable
-        Dim T As DataTable = Nothing
-        Assert.True(m_Common.OpenDataBase())
-        Try
-            Assert.True(m_Common.OpenTable(T, Sql))
-        Finally
-            m_Common.CloseDataBase(m_Common.DB)
-        End Try
-        Return T
-    End Function
-
     ''' <summary>The highest log row now, so that a test sees only the rows its run writes.</summary>
     Private Shared Function LastLogID() As Integer
         Return CInt(Query("SELECT COALESCE(MAX(LogID), 0) FROM ActionsLogMB").Rows(0)(0))
@@ -109,7 +98,7 @@ Public Class StartTests
         Assert.Equal(CInt(Query("SELECT COUNT(*) FROM MainList").Rows(0)(0)), Rows)
         Assert.EndsWith("[ Χρήστης:Developer1]", Title)
         Assert.NotEmpty(Agents)
-        Dim Log As DataTable = Query("SELECT * FROM ActionsLogMB WHERE LogID > " & FirstLog & " AND UserID = 1 AND Access = 'Δείξε'")
+        Dim Log As DataTable = Query("SELECT * FROM ActionsLogMB WHERE LogID > @p0 AND UserID = 1 AND Access = 'Δείξε'", FirstLog)
         Assert.Equal("0", Log.Rows(0)("RCTS"))
         Assert.Equal(Version, Log.Rows(0)("AppVer"))
         Assert.False(String.IsNullOrEmpty(Log.Rows(0)("TryDate").ToString))
@@ -148,13 +137,13 @@ Public Class StartTests
             RunProgram()
         End Using
         Assert.StartsWith("Το Πρόγραμμα δεν είναι ρυθμισμένο να τρέχει στο Φάκελο", Gate)
-        Dim U As DataRow = Query("SELECT * FROM Users WHERE UpCUserName = '" & Name.ToUpper & "'").Rows(0)
+        Dim U As DataRow = Query("SELECT * FROM Users WHERE UpCUserName = @p0", Name.ToUpper).Rows(0)
         Assert.Equal(NextId, CInt(U("Id")))
         Assert.Equal(NextId, m_Common.UserID)
         Assert.NotEqual("NewPass7", U("UserPass"))
         Assert.Equal("NewPass7", ms_Crypto.DeCryptor(U("UserPass"), Key))
         Assert.Equal(Name.ToLower & "@mailbooks.test", ms_Crypto.DeCryptor(U("UserEMail"), Key))
-        Assert.Equal(0, Query("SELECT * FROM ActionsLogMB WHERE LogID > " & FirstLog & " AND UserID = " & NextId & " AND Access <> 'LogOff'").Rows.Count)
+        Assert.Equal(0, Query("SELECT * FROM ActionsLogMB WHERE LogID > @p0 AND UserID = @p1 AND Access <> 'LogOff'", FirstLog, NextId).Rows.Count)
     End Sub
 
     <Fact>
@@ -182,10 +171,8 @@ Public Class StartTests
         ' A user of its own (MAX(Id)+1), signed in as after LogUser.
         Dim Id As Integer = CInt(Query("SELECT MAX(Id) + 1 FROM Users").Rows(0)(0))
         Dim Name As String = "H5Acc" & Id.ToString
-        Assert.True(m_Common.OpenDataBase())
-        Assert.Equal(1, m_Common.ExecuteNonQueryCommand("INSERT INTO Users (Id, UserName, UserPass, UserEMail) VALUES (" & Id & ", '" & Name &
-                                                        "', '" & ms_Crypto.EnCryptor("OldPass1", Key) & "', '" & ms_Crypto.EnCryptor("old@mailbooks.test", Key) & "')"))
-        m_Common.CloseDataBase(m_Common.DB)
+        Assert.Equal(1, Exec("INSERT INTO Users (Id, UserName, UserPass, UserEMail) VALUES (@p0, @p1, @p2, @p3)", Id, Name,
+                             ms_Crypto.EnCryptor("OldPass1", Key), ms_Crypto.EnCryptor("old@mailbooks.test", Key)))
         m_Common.UserID = Id : m_Common.UserName = Name : m_Common.UserPass = "OldPass1" : m_Common.UserMail = "old@mailbooks.test"
         Dim Shown As String = ""
         Using Dialog As New WhenShown(Of f_010_Login)(Sub(f)
@@ -196,7 +183,7 @@ Public Class StartTests
         End Using
         Assert.Equal(Name, Shown)
         Assert.Equal(Id, m_Common.UserID)
-        Dim U As DataRow = Query("SELECT * FROM Users WHERE Id = " & Id).Rows(0)
+        Dim U As DataRow = Query("SELECT * FROM Users WHERE Id = @p0", Id).Rows(0)
         Assert.Equal(Name & "x", U("UserName"))
         Assert.Equal("NewPass2", ms_Crypto.DeCryptor(U("UserPass"), Key))
         Assert.Equal("new@mailbooks.test", ms_Crypto.DeCryptor(U("UserEMail"), Key))
@@ -233,9 +220,7 @@ Public Class StartTests
             Assert.Equal(0, CInt(U("NewPass")))
             Assert.Equal("Fresh3Pass", ms_Crypto.DeCryptor(GetSetting("MailBooks", "Login", "UserPass", ""), Key))
         Finally
-            Assert.True(m_Common.OpenDataBase())
-            m_Common.ExecuteNonQueryCommand("UPDATE Users SET NewPass = 0, PASS = '" & ms_Crypto.EnCryptor("Dev3Pass", Key) & "' WHERE Id = 3")
-            m_Common.CloseDataBase(m_Common.DB)
+            Exec("UPDATE Users SET NewPass = 0, PASS = @p0 WHERE Id = 3", ms_Crypto.EnCryptor("Dev3Pass", Key))
         End Try
     End Sub
 
@@ -254,7 +239,7 @@ Public Class StartTests
         End Using
         Assert.Equal(ConnectionState.Closed, m_Common.DB.State)
         Assert.Equal("0", GetSetting("MailBooks", "Stop", "Count", ""))
-        Assert.NotEmpty(Query("SELECT * FROM ActionsLogMB WHERE LogID > " & FirstLog & " AND UserID = 1 AND Access = 'LogOff'").Rows)
+        Assert.NotEmpty(Query("SELECT * FROM ActionsLogMB WHERE LogID > @p0 AND UserID = 1 AND Access = 'LogOff'", FirstLog).Rows)
         Assert.NotEmpty(Agents)
         Threading.Thread.Sleep(500)
         Assert.Empty(Satellites().Intersect(Agents))
