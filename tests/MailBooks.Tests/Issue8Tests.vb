@@ -8,23 +8,8 @@ Imports Limilabs.FTP.Client
 ''' </summary>
 Public Class Issue8Tests
 
-    Private Shared ReadOnly Accounts As New Dictionary(Of Integer, String()) From {
-        {1, {"Developer1", "Dev1Pass", "dev1@mailbooks.test"}}, {3, {"Developer3", "Dev3Pass", "dev3@mailbooks.test"}}}
-
     ''' <summary>The texts of the messages (fs_Messages) the program showed while Dialogs ran.</summary>
     Private Shared Shown As New List(Of String)
-
-    ''' <summary>Starts the main window signed in from the saved login of developer account Id.</summary>
-    Private Shared Function StartMain(ByVal Id As Integer) As f_000_Main
-        m_Common.UserID = Id : m_Common.UserName = Accounts(Id)(0) : m_Common.UserPass = Accounts(Id)(1) : m_Common.UserMail = Accounts(Id)(2)
-        m_Common.SaveRegData()
-        m_Common.UserID = 0
-        Dim F As f_000_Main = MailBooks.My.MyProject.Forms.f_000_Main
-        F.Show()
-        For i As Integer = 1 To 20 : Application.DoEvents() : Threading.Thread.Sleep(20) : Next
-        Assert.True(F.Visible AndAlso m_Common.UserID = Id, "the main window did not start")
-        Return F
-    End Function
 
     ''' <summary>
     ''' Runs Work while a timer hands every dialog that opens to Act: a message (fs_Messages) is noted in Shown and
