@@ -9,8 +9,7 @@ Friend NotInheritable Class CS
     ' The book (Books), its author (Names) and its annotation (Annotations).
     Friend Const GetSel_B_A As String = "SELECT * FROM Books WHERE BookID = "
     Friend Const GetSel_A As String = "SELECT *, LatName AS AuthorLatName FROM Names WHERE Code = "
-    ' A book without an annotation row still gets one row (its Annot empty).
-    Friend Const GetSel_B_Sua As String = "SELECT b.BookID, COALESCE(a.Annot, '') AS Annot FROM Books b LEFT JOIN Annotations a ON a.BookID = b.BookID WHERE b.BookID = "
+    Friend Const GetSel_B_Sua As String = "SELECT BookID, COALESCE(Annot, '') AS Annot, NameOfSeria FROM Annotations WHERE BookID = "
     ' The books to move this one to, in the columns of SelectBookForAuthor's grid (BooksList, with the
     ' author's code in the 6th column and, for GetSimilarAuthors, the author's Latin name as Book and the
     ' column it writes the difference to).
@@ -31,7 +30,7 @@ Friend NotInheritable Class CS
     Friend Const GetSel_B_Set_Name2 As String = " AND LatName = '"
     Friend Const GetSel_B_Set_Name3 As String = "' AND PartNumber = '"
     Friend Const GetSel_B_Set_Name4 As String = "' AND Lang = '"
-    Friend Const GetSel_B_Sua_Seria As String = "SELECT * FROM Seria WHERE Name = '"
+    Friend Const GetSel_B_Sua_Seria As String = "SELECT * FROM Annotations WHERE NameOfSeria = '"
     Friend Const Delete_B As String = "DELETE FROM Books WHERE BookID = "
     ' Filters of DT_Main and DT_Full.
     Friend Const Select_B As String = "BookID = "
@@ -107,7 +106,7 @@ Friend NotInheritable Class CI
     Friend Const A_N3Lat As String = "Lat3"
     Friend Const A_N4 As String = "Name4"
     Friend Const A_N4Lat As String = "Lat4"
-    ' The annotation (Annotations) and the rows of DT_Full.
+    ' The annotation row (Annotations, with the book's series name) and the rows of DT_Full.
     Friend Const B_Sua_Ann As String = "Annot"
     Friend Const B_Sua_A_Name As String = "Author"
     Friend Const B_Sua_Name As String = "Name"

@@ -28,7 +28,7 @@ Public Class Issue7Tests
             M.Close()
             Application.DoEvents()
             For Each Sql As String In {"UPDATE Books SET Name = 'Три сестры', LatName = 'TRISESTRY', SeriaName = '' WHERE BookID = 3",
-                                       "DELETE FROM Seria WHERE Name = 'Пьесы'",
+                                       "DELETE FROM Seria WHERE Name IN ('Пьесы', 'Пьесы Чехова')", "UPDATE Annotations SET Annot = '' WHERE BookID = 3",
                                        "UPDATE Names SET FullName = 'Антон Чехов', LatName = 'ANTON''EHOV' WHERE Code = 2",
                                        "UPDATE Books SET Genre = '3' WHERE BookID = 7", "UPDATE Books SET Auth = 5 WHERE BookID = 8",
                                        "UPDATE Descriptions SET BookID = 5 WHERE DescID = 6",
@@ -145,17 +145,34 @@ Public Class Issue7Tests
             D.Act(Of f_105_MainBooks)(Sub(f)
                                            f.txtName.Text = "Четыре сестры"
                                            f.txtSeria.Text = "Пьесы"
+                                           f.txtAnnotation.Text = "Драма"
                                            f.btnSave.RaiseEventClick()
                                        End Sub)
             M.mnuEditBook.PerformClick()
             Assert.Empty(D.Messages)
         End Using
-        Dim B As DataTable = Query("SELECT b.Name, s.Name AS S FROM Books b JOIN Seria s ON s.Code = b.Seria WHERE b.BookID = 3")
+        Dim B As DataTable = Query("SELECT b.Name, s.Name AS S, a.Annot FROM Books b JOIN Seria s ON s.Code = b.Seria JOIN Annotations a ON a.BookID = b.BookID WHERE b.BookID = 3")
         Assert.Equal("Четыре сестры", B.Rows(0)("Name"))
         Assert.Equal("Пьесы", B.Rows(0)("S"))
+        Assert.Equal("Драма", B.Rows(0)("Annot"))
         Dim R As DataGridViewRow = SelectRow("BookID", 3)
         Assert.Equal("Четыре сестры", R.Cells("Name").Value)
         Assert.Equal("Пьесы", R.Cells("NameOfSeria").Value)
+
+        ' The series renamed for all its books.
+        Using D As New Dialogs
+            D.Act(Of f_105_MainBooks)(Sub(f)
+                                           f.optSeria.Checked = True
+                                           f.optSeria.RaiseEventClick()
+                                           f.txtOldSeria.Text = "Пьесы"
+                                           f.txtNewSeria.Text = "Пьесы Чехова"
+                                           f.btnSave.RaiseEventClick()
+                                       End Sub)
+            M.mnuEditBook.PerformClick()
+            Assert.Empty(D.Messages)
+        End Using
+        Assert.Equal("Пьесы Чехова", Query("SELECT s.Name FROM Books b JOIN Seria s ON s.Code = b.Seria WHERE b.BookID = 3").Rows(0)(0))
+        Assert.Equal("Пьесы Чехова", SelectRow("BookID", 3).Cells("NameOfSeria").Value)
 
         ' The author: picked in the list of authors and renamed.
         Using D As New Dialogs

@@ -28,11 +28,30 @@ DELIMITER ;
 -- AddNewBook write it; a number written by UpdBooks stays a number.
 ALTER TABLE Books MODIFY Genre VARCHAR(100) NOT NULL DEFAULT '0';
 
--- f_105 reads the book's annotation row (Annotations) and closes when there is none: every book has one.
-INSERT INTO Annotations (BookID, Annot)
-  SELECT b.BookID, '' FROM Books b WHERE NOT EXISTS (SELECT 1 FROM Annotations a WHERE a.BookID = b.BookID);
+-- f_105 reads the book's annotation row (Annotations, its cTables.B_Sua) and closes when there is none: every
+-- book has one. The row keeps the book's series name (NameOfSeria): f_105 renames a series for all its books
+-- there, and a name written in either table is the other's too.
+ALTER TABLE Annotations ADD NameOfSeria VARCHAR(200) NULL;
+UPDATE Annotations a JOIN Books b ON b.BookID = a.BookID SET a.NameOfSeria = b.SeriaName;
+INSERT INTO Annotations (BookID, Annot, NameOfSeria)
+  SELECT b.BookID, '', b.SeriaName FROM Books b WHERE NOT EXISTS (SELECT 1 FROM Annotations a WHERE a.BookID = b.BookID);
 CREATE TRIGGER Books_Annotation_Ins AFTER INSERT ON Books FOR EACH ROW
-  INSERT IGNORE INTO Annotations (BookID, Annot) VALUES (NEW.BookID, '');
+  INSERT IGNORE INTO Annotations (BookID, Annot, NameOfSeria) VALUES (NEW.BookID, '', NEW.SeriaName);
+
+DELIMITER //
+CREATE TRIGGER Books_Annotation_Seria AFTER UPDATE ON Books FOR EACH ROW
+BEGIN
+  IF EXISTS (SELECT 1 FROM Annotations WHERE BookID = NEW.BookID AND NOT (NameOfSeria <=> NEW.SeriaName)) THEN
+    UPDATE Annotations SET NameOfSeria = NEW.SeriaName WHERE BookID = NEW.BookID;
+  END IF;
+END//
+CREATE TRIGGER Annotations_Seria AFTER UPDATE ON Annotations FOR EACH ROW
+BEGIN
+  IF EXISTS (SELECT 1 FROM Books WHERE BookID = NEW.BookID AND NOT (SeriaName <=> NEW.NameOfSeria)) THEN
+    UPDATE Books SET SeriaName = NEW.NameOfSeria WHERE BookID = NEW.BookID;
+  END IF;
+END//
+DELIMITER ;
 
 -- f_105 clears a book's annotation flag with an empty text ("") and sets it with 1, in the book row and in the
 -- main list's row (DT_Main).
