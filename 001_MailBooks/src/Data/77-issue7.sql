@@ -38,6 +38,8 @@ INSERT INTO Annotations (BookID, Annot, NameOfSeria)
 CREATE TRIGGER Books_Annotation_Ins AFTER INSERT ON Books FOR EACH ROW
   INSERT IGNORE INTO Annotations (BookID, Annot, NameOfSeria) VALUES (NEW.BookID, '', NEW.SeriaName);
 
+-- Each trigger writes only where the other table still differs, so neither runs the other's write back (MariaDB
+-- refuses a trigger that writes the table its own statement is writing).
 DELIMITER //
 CREATE TRIGGER Books_Annotation_Seria AFTER UPDATE ON Books FOR EACH ROW
 BEGIN
