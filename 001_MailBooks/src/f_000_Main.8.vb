@@ -212,7 +212,7 @@ getOldFileName:
                         drr = .Select(gs_BooksBindingXMLTableColBookID & "=" & nBookID.ToString)
                         If drr.Length = 0 Then
                             drrTmp = .NewRow
-                            drrTmp.Item(gs_BooksBindingXMLTableColBookID) = nBookID
+                            drrTmp.Item(gs_BookIDCaption) = nBookID
                             drrTmp.Item(gs_BooksBindingXMLTableColFileSource) = sFile
                             .Rows.Add(drrTmp)
                         Else

@@ -391,6 +391,9 @@ Public Class fs_ListerEx : Inherits RForm
         ' SetPnlHeightNwidth relies on.
         If Not DGV_Fill(DGV, DT, CInt(LSTS.Settings(Str)), CType(LSTS.Settings(Noc), Short), LSTS.Settings(Hid), _
                        SelectedRowIndex, RecCount, TickColIndex, TitleText) Then GoTo LBL_FORM_CANCEL
+        ' The lister toggles the ticks itself (a click, a double-click, Enter): the grid's own check box
+        ' toggle, which Mono makes after the click, would undo it.
+        If TickColIndex >= 0 Then DGV.Columns(TickColIndex).ReadOnly = True
 
         ' Броят на видимите редове не надвишава броя на записите.
         If DT.Rows.Count < LSTS.Settings(Vln) Then LSTS.Settings(Vln) = DT.Rows.Count

@@ -27,7 +27,7 @@ Partial Module m_Common
         ClearLSTS()
         LSTS.Settings = LSTS_Settings(eLST_WorkModes.SelectPlus, 20, "<.75>Izberete knigi<./>")
         LSTS.Checks = LSTS_Checks(True, eLST_ROType.ChecksArray)
-        LSTS.Buttons = LSTS_Buttons()
+        LSTS.Buttons = LSTS_Buttons(, , True, , , , , , True)
         LSTS.Counter = LSTS_Counter()
         LSTS.Prompt = LSTS_Prompt()
 
@@ -62,7 +62,7 @@ E_H:
         ClearLSTS()
         LSTS.Settings = LSTS_Settings(eLST_WorkModes.SelectPlus, 20, "<.75>Izberete knigi<./>")
         LSTS.Checks = LSTS_Checks(True, eLST_ROType.ChecksArray)
-        LSTS.Buttons = LSTS_Buttons()
+        LSTS.Buttons = LSTS_Buttons(, , True, , , , , , True)
         LSTS.Counter = LSTS_Counter()
         LSTS.Prompt = LSTS_Prompt()
 

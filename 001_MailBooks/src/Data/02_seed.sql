@@ -66,9 +66,6 @@ INSERT INTO Descriptions (DescID, BookID, UserID, Orders, Lang, Fmt, Year, Publi
 INSERT INTO Links (DescID, Link) VALUES
  (1, 'https://example.org/vazov'), (3, 'https://example.org/christie');
 
-INSERT INTO Requests (FromUser, ToUser, BookID, ReqText) VALUES
- (4, 1, 1, 'Reader4'), (3, 1, 2, 'Developer3');
-
 INSERT INTO BannedBooks (BookID, Book, Reason, DisUsers, DisType, DisDate) VALUES
  (5, 'The A.B.C. Murders', 'Reason', '1,3', 0, ''),
  (6, 'Пиковая дама', 'Reason', '', 8, '2001-01-01');
