@@ -44,6 +44,7 @@ Public Class DropDown
         On Error GoTo ErrHandler
 
         Set_DoubleBuffered(DGV, True)
+        DGV.RowTemplate.Height = DDS.RowHeight
 
         ' Adds one pixel to the system scroll bar width. It is subtracted from Col1 only when the
         ' grid shows a vertical bar, that is, when there are more rows than MaxRows.
@@ -318,7 +319,8 @@ ErrHandler:
             Me.Close()
         Else
             DGV.Rows(e.RowIndex).Selected = True
-            Select_DGV_Item(True)
+            ' The choice closes the pop-up, so it is made once the grid has finished with the click.
+            BeginInvoke(New Action(Of Boolean)(AddressOf Select_DGV_Item), True)
         End If
     End Sub
 
@@ -692,6 +694,9 @@ ErrHandler:
             If DDS.AutoFind AndAlso InStr("GET_CHR_COLUMN_DATA_TYPE_NAME_COLUMN_DATA_TYPE_NAME_COLUMN_DATA", DDS.Text) = 0 Then Return False
             ' A width of 0 means the pop-up is as wide as the bound control.
             If DDS.Width = 0 Then DDS.Width = DDS.BoundControl.Width
+            ' A row is at least as tall as its text in the grid's font needs: Mono draws no text in a
+            ' row too short for it.
+            DDS.RowHeight = Math.Max(DDS.RowHeight, TextRenderer.MeasureText("Wg", DGV.DefaultCellStyle.Font).Height + 5)
             Me.DDS = DDS
             BoundControl = .BoundControl
             RealChoice = False

@@ -216,7 +216,9 @@ ErrHandler:
         ms_GeneralFunctions.GetRealCenter(CX_Me, CY_Area)
 
         ' A closed form cannot be shown again, so the old overlay is closed and a fresh one built.
-        ' DoEvents lets the close finish first.
+        ' DoEvents lets the close finish first. It is hidden first: Mono ignores the close of a form
+        ' that a modal dialog has disabled.
+        fBusy.Opacity = 0
         fBusy.Close()
         System.Windows.Forms.Application.DoEvents()
         fBusy = New fs_Busy

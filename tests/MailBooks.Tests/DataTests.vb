@@ -83,4 +83,11 @@ Public Class DataTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub SeededRequests_WaitInTheirOwnersSendingLists()
+        ' Each request of the seed has its copy in the owner's sending list, as a request saved by the program gets.
+        Assert.Equal(0, Query("SELECT * FROM Requests r WHERE r.ReqID <= 2 AND NOT EXISTS (SELECT * FROM AllBooks a " &
+                              "JOIN Descriptions d ON d.DescID = a.DescID WHERE d.BookID = r.BookID AND d.UserID = r.ToUser AND a.ToUser = r.FromUser)").Rows.Count)
+    End Sub
+
 End Class

@@ -126,9 +126,28 @@ Public Class Issue5Tests
         Raise(F.txtFormat, "OnValidated", EventArgs.Empty)
         Assert.Equal(Count("SELECT COUNT(*) FROM Descriptions WHERE Fmt = 'PDF'"), F.dgvBooks.Rows.Count)
         Assert.All(Column("Fmt"), Sub(V) Assert.Equal("PDF", V))
-        F.txtLang.Text = "BG"
+        ' The language is picked with a click on its row in the drop-down ("..." beside the box).
+        F.btnLang.RaiseEventClick()
+        Dim Pop As DataGridView = Application.OpenForms.OfType(Of DropDown)().Single().Controls.OfType(Of DataGridView)().Single()
+        ClickCell(Pop, 1, Pop.Rows.Cast(Of DataGridViewRow)().Single(Function(R) R.Cells(1).Value.ToString = "BG").Index)
+        Application.DoEvents()
+        Assert.Equal("BG", F.txtLang.Text)
         Raise(F.txtLang, "OnValidated", EventArgs.Empty)
         Assert.Equal({"Под игото"}, Column("Name"))
+    End Sub
+
+    <Fact>
+    Public Sub GenresPickedAsText_ShowInTheList()
+        ' f_600_Genres and f_105 save a book's genres as their names; a genre saved by number shows its name.
+        Exec("UPDATE Books SET Genre = 'Classic;Novel' WHERE BookID = 8")
+        Try
+            StartMain(1)
+            Dim Genres As List(Of String) = Column("GenreName")
+            Assert.Equal("Classic;Novel", Genres(Column("Name").IndexOf("Around the World in Eighty Days")))
+            Assert.Equal("Adventure", Genres(Column("Name").IndexOf("Twenty Thousand Leagues Under the Seas")))
+        Finally
+            Exec("UPDATE Books SET Genre = '3' WHERE BookID = 8")
+        End Try
     End Sub
 
     <Fact>

@@ -37,14 +37,28 @@ Public Class Issue8Tests
         End Try
     End Sub
 
-    ''' <summary>In a book list (fs_ListerEx), ticks the rows whose cell Col is Value and presses OK.</summary>
+    ''' <summary>
+    ''' In a book list (fs_ListerEx), ticks the rows whose cell Col is Value with a click on their tick cell and presses
+    ''' OK, where the list shows it.
+    ''' </summary>
     Private Shared Function Pick(ByVal D As Form, ByVal Col As String, ByVal Value As String) As Boolean
         Dim L As fs_ListerEx = TryCast(D, fs_ListerEx)
         If L Is Nothing Then Return False
         For Each R As DataGridViewRow In L.DGV.Rows
-            R.Cells(0).Value = R.Cells(Col).Value.ToString = Value
+            If R.Cells(Col).Value.ToString = Value Then ClickCell(L.DGV, 0, R.Index)
         Next
-        L.btnOK.RaiseEventClick()
+        If L.btnOK.Visible Then L.btnOK.RaiseEventClick() Else L.Close()
+        Return True
+    End Function
+
+    ''' <summary>In Mono's file dialog (its form holds the dialog), types File into the file name box and presses Open.</summary>
+    Private Shared Function Choose(ByVal D As Form, ByVal File As String) As Boolean
+        Dim Owner As FieldInfo = D.GetType.GetField("owner", BindingFlags.Instance Or BindingFlags.NonPublic)
+        Dim Dlg As FileDialog = If(Owner Is Nothing, Nothing, TryCast(Owner.GetValue(D), FileDialog))
+        If Dlg Is Nothing Then Return False
+        Dim Part = Function(N As String) GetType(FileDialog).GetField(N, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(Dlg)
+        DirectCast(Part("fileNameComboBox"), ComboBox).Text = File
+        DirectCast(Part("openSaveButton"), Button).PerformClick()
         Return True
     End Function
 
@@ -69,12 +83,14 @@ Public Class Issue8Tests
     End Function
 
     ''' <summary>
-    ''' Developer3 asks Developer1 for book BookID (a Requests row, as the request flow saves it); returns the row
-    ''' the server puts in Developer1's sending list (AllBooks.BookID).
+    ''' User From asks Developer1 for book BookID (a Requests row, as the request flow saves it); returns the row the
+    ''' server puts in Developer1's sending list (AllBooks.BookID), new or the copy's row of an earlier send.
     ''' </summary>
-    Private Shared Function Asked(ByVal BookID As Integer) As Integer
-        Assert.Equal(1, Exec("INSERT INTO Requests (FromUser, ToUser, BookID) VALUES (3, 1, @p0)", BookID))
-        Return CInt(Query("SELECT MAX(BookID) FROM AllBooks WHERE BookOwner = 1 AND ToUser = 3").Rows(0)(0))
+    Private Shared Function Asked(ByVal BookID As Integer, Optional ByVal From As Integer = 3) As Integer
+        Const Waiting As String = "SELECT BookID FROM AllBooks WHERE BookOwner = 1 AND BookConfirmSend = 0"
+        Dim Before As List(Of Integer) = Query(Waiting).Rows.Cast(Of DataRow)().Select(Function(R) CInt(R(0))).ToList()
+        Assert.Equal(1, Exec("INSERT INTO Requests (FromUser, ToUser, BookID) VALUES (@p0, 1, @p1)", From, BookID))
+        Return Query(Waiting).Rows.Cast(Of DataRow)().Select(Function(R) CInt(R(0))).Single(Function(ID) Not Before.Contains(ID))
     End Function
 
     <Fact>
@@ -123,30 +139,41 @@ Public Class Issue8Tests
     End Sub
 
     <Fact>
-    Public Sub Send_Developer1UploadsTheBoundFile()
+    Public Sub Send_Developer1PicksTheFileOnce_ItsNextSendReusesIt()
         Dim ID As Integer = Asked(1)
-        ' The file remembered for the book, where the send flow looks first (StartPath's BooksBinding.xml).
+        ' No file is remembered yet (StartPath's BooksBinding.xml): the flow asks for one.
+        IO.File.Delete(IO.Path.Combine(Application.StartupPath, "BooksBinding.xml"))
         Dim Book As String = IO.Path.Combine(IO.Path.GetTempPath, "Под игото " & ID & ".pdf")
         IO.File.WriteAllBytes(Book, New Byte(2999) {})
-        Dim Binding As New DataSet("BooksBinding")
-        Dim T As DataTable = Binding.Tables.Add("Books")
-        T.Columns.Add("BgBk-BookID", GetType(Integer))
-        T.Columns.Add("BgBk-BookFileName", GetType(String))
-        T.Rows.Add(ID, Book)
-        Binding.WriteXml(IO.Path.Combine(Application.StartupPath, "BooksBinding.xml"), XmlWriteMode.WriteSchema)
-
-        Dim F As f_000_Main = StartMain(1)
-        Try
-            Dim Logs As Integer = Logged("Logoff", "Под игото")
-            Dialogs(Function(D) Pick(D, "BookID", ID.ToString), Sub() F.btnSend.RaiseEventClick())
-            Assert.Equal(Logs + 1, Logged("Logoff", "Под игото"))
-        Finally
-            F.Close()
-        End Try
-        Dim Sent As DataRow = Query("SELECT * FROM AllBooks WHERE BookID = @p0", ID).Rows(0)
-        Assert.Equal(1, CInt(Sent("BookConfirmSend")))
-        Assert.Equal(3000, ServerBookSize(Sent("BookSendChkSum")))
+        Dim Asks As Integer = 0
+        Dim Logs As Integer = Logged("Logoff", "Под игото")
+        Dim Sent = Function() As DataRow
+                       Dim F As f_000_Main = StartMain(1)
+                       Try
+                           Dialogs(Function(D)
+                                       If Pick(D, "BookID", ID.ToString) Then Return True
+                                       If Not Choose(D, Book) Then Return False
+                                       Asks += 1
+                                       Return True
+                                   End Function, Sub() F.btnSend.RaiseEventClick())
+                       Finally
+                           F.Close()
+                       End Try
+                       Return Query("SELECT * FROM AllBooks WHERE BookID = @p0", ID).Rows(0)
+                   End Function
+        Dim First As DataRow = Sent()
+        Assert.Equal(1, CInt(First("BookConfirmSend")))
+        Assert.Equal(3000, ServerBookSize(First("BookSendChkSum")))
         Assert.Equal(1, Query("SELECT * FROM SentBooks WHERE UserId = 3 AND BookId = @p0", ID).Rows.Count)
+
+        ' Moderator5 asks for the same copy: its row comes back to the sending list and the remembered file goes again.
+        Assert.Equal(ID, Asked(1, 5))
+        Dim Second As DataRow = Sent()
+        Assert.Equal(1, Asks)
+        Assert.NotEqual(First("BookSendChkSum"), Second("BookSendChkSum"))
+        Assert.Equal(3000, ServerBookSize(Second("BookSendChkSum")))
+        Assert.Equal(1, Query("SELECT * FROM SentBooks WHERE UserId = 5 AND BookId = @p0", ID).Rows.Count)
+        Assert.Equal(Logs + 2, Logged("Logoff", "Под игото"))
     End Sub
 
     <Fact>
@@ -189,17 +216,7 @@ Public Class Issue8Tests
             S.SetLength(m_Common.MaxBookSize * 1000000 + 1)
         End Using
         Try
-            Dialogs(Function(D)
-                        If Pick(D, "BookID", ID.ToString) Then Return True
-                        ' Mono's file dialog: its form holds the dialog, whose file name box and Open button are used.
-                        Dim Owner As FieldInfo = D.GetType.GetField("owner", BindingFlags.Instance Or BindingFlags.NonPublic)
-                        Dim Dlg As FileDialog = If(Owner Is Nothing, Nothing, TryCast(Owner.GetValue(D), FileDialog))
-                        If Dlg Is Nothing Then Return False
-                        Dim Part = Function(N As String) GetType(FileDialog).GetField(N, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(Dlg)
-                        DirectCast(Part("fileNameComboBox"), ComboBox).Text = Big
-                        DirectCast(Part("openSaveButton"), Button).PerformClick()
-                        Return True
-                    End Function, Sub() F.btnSend.RaiseEventClick())
+            Dialogs(Function(D) Pick(D, "BookID", ID.ToString) OrElse Choose(D, Big), Sub() F.btnSend.RaiseEventClick())
         Finally
             F.Close()
             IO.File.Delete(Big)

@@ -17,4 +17,13 @@ Friend Module MainStart
         Return F
     End Function
 
+    ''' <summary>Clicks cell (Col, Row) of a grid as the mouse does: the grid's own mouse-down, up and clicks at its middle.</summary>
+    Sub ClickCell(ByVal G As DataGridView, ByVal Col As Integer, ByVal Row As Integer)
+        Dim Box As Rectangle = G.GetCellDisplayRectangle(Col, Row, False)
+        Dim At As New MouseEventArgs(MouseButtons.Left, 1, Box.X + Box.Width \ 2, Box.Y + Box.Height \ 2, 0)
+        For Each Name As String In {"OnMouseDown", "OnMouseUp", "OnClick", "OnMouseClick"}
+            GetType(DataGridView).GetMethod(Name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(G, New Object() {At})
+        Next
+    End Sub
+
 End Module
