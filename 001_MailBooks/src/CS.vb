@@ -87,7 +87,7 @@ Friend NotInheritable Class CI
     Friend Const B_M_ID_A As String = "Auth"
     Friend Const B_M_ID_Set As String = "Code"
     Friend Const B_M_Name As String = "Name"
-    ' The series by its name (Books.SeriaName of Data/77-issue7.sql).
+    ' The series by its name (Books.SeriaName of Data/77-moderator-editor.sql).
     Friend Const B_M_Seria As String = "SeriaName"
     Friend Const B_M_Part As String = "PartNumber"
     Friend Const B_M_Year As String = "Year"

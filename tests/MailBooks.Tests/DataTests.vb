@@ -19,7 +19,7 @@ Public Class DataTests
         End Try
     End Function
 
-    ' Issue 3: the data layer reads Users with OpenTable and saves a changed and a new row with UpdateTable.
+    ' The data layer reads Users with OpenTable and saves a changed and a new row with UpdateTable.
     <Fact>
     Public Sub UpdateTable_SavesChangedAndNewRow()
         Assert.True(m_Common.OpenDataBase())

@@ -1,4 +1,4 @@
--- Sign-in (issue 4): the Users columns that f_010_Login names (Id, UserName, UserPass, UserEMail) and those
+-- Sign-in: the Users columns that f_010_Login names (Id, UserName, UserPass, UserEMail) and those
 -- that LogUser and GetNewPas name (UserID, xName, Pass/PASS, Cpass, Mail, Cmail) are one table. These triggers
 -- keep each pair equal, whichever side writes: a registration (INSERT from f_010_Login), an account change
 -- (UPDATE of UserName/UserPass/UserEMail from f_010_Login) or a forced password change (UPDATE of PASS from

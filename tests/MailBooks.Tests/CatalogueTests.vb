@@ -1,10 +1,10 @@
 Imports MailBooks
 
 ''' <summary>
-''' Issue 5, the catalogue in the main window: f_000_Main started signed in through the saved login, its lists, search,
+''' The catalogue in the main window: f_000_Main started signed in through the saved login, its lists, search,
 ''' filters, sort, levels, own-book marks and hide/show, driven through the events the program joins.
 ''' </summary>
-Public Class Issue5Tests
+Public Class CatalogueTests
     Implements IDisposable
 
     ''' <summary>What the answered dialogs showed: "Msg" for a question (answered Yes), the note's text for fs_Busy.</summary>

@@ -2,11 +2,11 @@ Imports MailBooks
 Imports Limilabs.FTP.Client
 
 ''' <summary>
-''' Issue 8: the book exchange. Developer3 asks Developer1 for a book (btnRequests), Developer1 sees the requests
+''' The book exchange. Developer3 asks Developer1 for a book (btnRequests), Developer1 sees the requests
 ''' (btnRequests on the main list) and sends the book over FTP (btnSend), Developer3 receives it (btnGet); the
 ''' transfer log (btnLogs, f_300_Logs). Each test signs in as a developer account and drives f_000_Main.
 ''' </summary>
-Public Class Issue8Tests
+Public Class ExchangeTests
 
     ''' <summary>The texts of the messages (fs_Messages) the program showed while Dialogs ran.</summary>
     Private Shared Shown As New List(Of String)

@@ -1,10 +1,10 @@
 Imports MailBooks
 
 ''' <summary>
-''' Issue 9: messages, the server notices and the main window's timers, About and Settings, each reached from
+''' Messages, the server notices and the main window's timers, About and Settings, each reached from
 ''' f_000_Main as the program joins it, signed in as a developer account.
 ''' </summary>
-Public Class Issue9Tests
+Public Class MessagesAndTimersTests
 
     ''' <summary>Runs a private handler of the main window, as its event does.</summary>
     Private Shared Sub Run(ByVal F As f_000_Main, ByVal Name As String)

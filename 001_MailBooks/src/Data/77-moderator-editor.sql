@@ -1,4 +1,4 @@
--- What the moderator's editor f_105_MainBooks (issue 7) needs beyond 01_schema.sql and 60-forms.sql.
+-- What the moderator's editor f_105_MainBooks needs beyond 01_schema.sql and 60-forms.sql.
 
 -- f_105 edits a book's series by its name (txtSeria, the series picker SelectSeria gives a name): Books keeps
 -- the name beside the code. A changed name points the book at that series (a new name adds the series);

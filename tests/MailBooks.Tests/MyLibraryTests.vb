@@ -1,13 +1,13 @@
 Imports MailBooks
 
 ''' <summary>
-''' Issue 6, my library: the main window, signed in as Developer1, shows My library; its buttons Add, Copy, Edit
+''' My library: the main window, signed in as Developer1, shows My library; its buttons Add, Copy, Edit
 ''' and Del are clicked, a timer acting for the user in the dialogs they open (f_100_Book, the message boxes);
 ''' the results are read back from the database and the grid. (FormsTests' AskForFindBook test covers the book
 ''' of an author who is already there.)
 ''' </summary>
-Public Class Issue6Tests
-    Implements IClassFixture(Of Issue6Tests.MainWindow)
+Public Class MyLibraryTests
+    Implements IClassFixture(Of MyLibraryTests.MainWindow)
 
     ''' <summary>
     ''' The main window, started once for these tests: signed in as Developer1 through the saved login, the way
