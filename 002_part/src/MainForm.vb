@@ -300,6 +300,8 @@ L3:
 	End Sub
 
 	Private Sub MainForm_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Shown
+		' Mono raises Shown even for a form that its Load has closed: nothing is shown then.
+		If Me.IsDisposed Then Exit Sub
 
 		If GetSetting(TextValues.ᥰ, TextValues.ᥲ, TextValues.ᜂᜂ, "") = "1" Then
 			' Была обработка ...

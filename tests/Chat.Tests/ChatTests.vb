@@ -108,6 +108,20 @@ Public Class SignInTests
 			Settle(f)
 		End Using
 	End Sub
+
+	' No nickname: Load closes the window, and the program's message loop (My.Application runs MainForm) ends by
+	' itself, with no day read and no timer started; a watchdog ends a loop that goes on.
+	<Fact>
+	Public Sub EmptyNicknameEndsTheProgram()
+		Dim f As New MainForm
+		Using watchdog As New Timer With {.Interval = 20000}
+			AddHandler watchdog.Tick, Sub() Throw New TimeoutException("Chat goes on without a window")
+			watchdog.Start()
+			Answering(Sub() Application.Run(f), "")
+		End Using
+		Assert.True(f.IsDisposed)
+		Assert.False(f.TimerLoadChat.Enabled)
+	End Sub
 End Class
 
 ' A signed-in MainForm: today's day file (uploaded here for the server's date) and the files of 2025 in Data/ftp.
