@@ -32,7 +32,7 @@ Partial Module m_Common
         '
         For i = 1 To iLen
             CurSymb = Mid(CyrStr, i, 1)
-            iAsc = Asc(CurSymb)
+            iAsc = Text.Encoding.GetEncoding(1251).GetBytes(CurSymb)(0)
             '
             If Not (iAsc < 35 Or iAsc > 35 And iAsc < 47 Or iAsc > 57 And iAsc < 64 Or iAsc > 90 And iAsc < 97 Or iAsc > 122 And iAsc < 192) Then
                 Select Case CurSymb

@@ -371,17 +371,4 @@ Public Class Issue7Tests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub RepairNames_RewritesTheLatinNamesOfAuthorsAndBooks()
-        Exec("UPDATE Names SET LatName = 'WRONG' WHERE Code = 5")
-        Exec("UPDATE Books SET LatName = 'WRONG' WHERE BookID = 6")
-        Using D As New Dialogs
-            M.mnuRepAuthors.PerformClick()
-            M.mnuRepBooks.PerformClick()
-            Assert.Equal(2, D.Messages.Count)
-        End Using
-        Assert.Equal(m_Common.CyrToLat("Jules Verne"), Query("SELECT LatName FROM Names WHERE Code = 5").Rows(0)(0))
-        Assert.Equal(m_Common.CyrToLat("Пиковая дама"), Query("SELECT LatName FROM Books WHERE BookID = 6").Rows(0)(0))
-    End Sub
-
 End Class

@@ -225,6 +225,31 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub Start_NameRepair_RewritesTheLatinNamesOfAuthorsAndBooks()
+        ' The moderator's name repair (shown to developers) under the culture the start sets, Greek, whose code page has
+        ' no Cyrillic letters: Cyrillic names keep their Latin form.
+        SaveLogin(1, "Developer1", "Dev1Pass", "dev1@mailbooks.test")
+        Exec("UPDATE Names SET LatName = 'WRONG' WHERE Code = 5")
+        Exec("UPDATE Books SET LatName = 'WRONG' WHERE BookID = 6")
+        Dim Culture As String = ""
+        Using Authors As New WhenShown(Of fs_Messages)(Sub(f) f.Close()),
+              Books As New WhenShown(Of fs_Messages)(Sub(f) f.Close(), Function(f) Authors.Done),
+              Main As New WhenShown(Of f_000_Main)(Sub(f)
+                                                    Culture = Threading.Thread.CurrentThread.CurrentCulture.Name
+                                                    f.mnuRepAuthors.PerformClick()
+                                                    f.mnuRepBooks.PerformClick()
+                                                    f.btnExit.RaiseEventClick()
+                                                End Sub, AddressOf Started)
+            RunProgram()
+            Assert.True(Books.Done)
+        End Using
+        Assert.Equal("el-GR", Culture)
+        Assert.Equal("JULESVERNE", Query("SELECT LatName FROM Names WHERE Code = 5").Rows(0)(0))
+        Assert.Equal("IVANVAZOV", Query("SELECT LatName FROM Names WHERE Code = @p0", 1).Rows(0)(0))
+        Assert.Equal("PIKOVA'DAMA", Query("SELECT LatName FROM Books WHERE BookID = 6").Rows(0)(0))
+    End Sub
+
+    <Fact>
     Public Sub Exit_WithEsc_WritesLogOffClosesTheDatabaseAndEndsTheSatellite()
         SaveLogin(1, "Developer1", "Dev1Pass", "dev1@mailbooks.test")
         SaveSetting("MailBooks", "Stop", "Count", "5")
