@@ -145,7 +145,6 @@ Public Class BtnEx
         _maskColorBottomRight = _maskColorTopLeft
         InitializeComponent()
         MyBase.Font = New Font("Verdana", 9.75!)
-        Me.TabStop = False
     End Sub
 
 #Region "Kernfunktionen"
@@ -1058,7 +1057,7 @@ Public Class BtnEx
             'Button-Klick-Ereignis ausloesen:
             RaiseClick()
             ' Only Enter raises Click; the space key does not. The control has to hold focus for
-            ' this, which needs TabStop True.
+            ' this.
             RaiseEvent Click(Nothing, Nothing)
         End If
 

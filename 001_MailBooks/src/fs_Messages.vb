@@ -282,6 +282,12 @@ Err_Sub:
         Me.Close()
     End Sub
 
+    Private Sub fs_Messages_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+        ' Where no window manager activates the dialog (Mono under plain X), nothing selects its
+        ' first button, and Enter would reach no button; so it is selected here.
+        Me.SelectNextControl(Nothing, True, True, True, False)
+    End Sub
+
     Private Sub fs_Messages_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
         If Asc(e.KeyChar) = 13 Then
             Me.BtnClicked = Me.FocusedBtn

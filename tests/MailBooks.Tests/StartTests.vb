@@ -193,20 +193,49 @@ Public Class StartTests
         Assert.Equal("NewPass2", ms_Crypto.DeCryptor(GetSetting("MailBooks", "Login", "UserPass", ""), Key))
     End Sub
 
+    ''' <summary>A password typed into the input box and taken with its OK button.</summary>
+    Private Shared Sub Answer(ByVal F As fs_InputBox, ByVal Pass As String)
+        F.txtInput.Text = Pass
+        F.btnOK.RaiseEventClick()
+    End Sub
+
+    ''' <summary>
+    ''' Enter pressed on a message once it is on screen: the key goes to the control that has the focus (its first
+    ''' button), whose KeyPress takes it.
+    ''' </summary>
+    Private Shared Sub PressEnter(ByVal F As fs_Messages)
+        Assert.Same(F.btnGo, F.ActiveControl)
+        GetType(Control).GetMethod("OnKeyPress", BindingFlags.Instance Or BindingFlags.NonPublic).
+            Invoke(F.ActiveControl, New Object() {New KeyPressEventArgs(ChrW(13))})
+    End Sub
+
     <Fact>
     Public Sub Start_AccountAskingForANewPassword_ChangesItThroughTheInputBox()
-        ' Developer3 (a developer passes the install-folder gate) is asked for a new password; it gets its own back after.
+        ' Developer3 (a developer passes the install-folder gate) is asked for a new password; a too short one and its
+        ' current one are each refused with a warning that Enter closes; it gets its own back after.
         SaveLogin(3, "Developer3", "Dev3Pass", "dev3@mailbooks.test")
         Assert.True(m_Common.OpenDataBase())
         Assert.Equal(1, m_Common.ExecuteNonQueryCommand("UPDATE Users SET NewPass = 1 WHERE Id = 3"))
         m_Common.CloseDataBase(m_Common.DB)
-        Dim Rows As Integer = -1
+        Dim Ended As Object = Query("SELECT Date_end FROM Users WHERE Id = @p0", 3).Rows(0)(0)
+        Dim Rows As Integer = -1, Warnings As New List(Of String)
+        Dim Warned As Action(Of fs_Messages) = Sub(f)
+                                                   Warnings.Add(f.MsgText)
+                                                   PressEnter(f)
+                                               End Sub
+        ' On screen: shown (Shown has given a button the focus), or seen for two seconds.
+        Dim Seen As New Dictionary(Of Form, Date)
+        Dim OnScreen As Func(Of Form, Boolean) = Function(f)
+                                                     If Not Seen.ContainsKey(f) Then Seen(f) = Now
+                                                     Return f.ActiveControl IsNot Nothing OrElse Now > Seen(f).AddSeconds(2)
+                                                 End Function
         Try
             Using Notice As New WhenShown(Of fs_Messages)(Sub(f) f.Close()),
-                  Input As New WhenShown(Of fs_InputBox)(Sub(f)
-                                                          f.txtInput.Text = "Fresh3Pass"
-                                                          f.btnOK.RaiseEventClick()
-                                                      End Sub),
+                  TooShort As New WhenShown(Of fs_InputBox)(Sub(f) Answer(f, "abc")),
+                  ShortWarning As New WhenShown(Of fs_Messages)(Warned, Function(f) TooShort.Done AndAlso OnScreen(f)),
+                  Current As New WhenShown(Of fs_InputBox)(Sub(f) Answer(f, "Dev3Pass"), Function(f) ShortWarning.Done),
+                  CurrentWarning As New WhenShown(Of fs_Messages)(Warned, Function(f) Current.Done AndAlso OnScreen(f)),
+                  Input As New WhenShown(Of fs_InputBox)(Sub(f) Answer(f, "Fresh3Pass"), Function(f) CurrentWarning.Done),
                   Main As New WhenShown(Of f_000_Main)(Sub(f)
                                                         Rows = f.dgvBooks.Rows.Count
                                                         f.btnExit.RaiseEventClick()
@@ -214,13 +243,14 @@ Public Class StartTests
                 RunProgram()
                 Assert.True(Input.Done)
             End Using
+            Assert.Equal({"@Пароль короче 6 знаков !", "@Новый пароль не должен совпадать с текущим !"}, Warnings)
             Assert.True(Rows > 0)
             Dim U As DataRow = Query("SELECT * FROM Users WHERE Id = 3").Rows(0)
             Assert.Equal("Fresh3Pass", ms_Crypto.DeCryptor(U("UserPass"), Key))
             Assert.Equal(0, CInt(U("NewPass")))
             Assert.Equal("Fresh3Pass", ms_Crypto.DeCryptor(GetSetting("MailBooks", "Login", "UserPass", ""), Key))
         Finally
-            Exec("UPDATE Users SET NewPass = 0, PASS = @p0 WHERE Id = 3", ms_Crypto.EnCryptor("Dev3Pass", Key))
+            Exec("UPDATE Users SET NewPass = 0, PASS = @p0, Date_end = @p1 WHERE Id = 3", ms_Crypto.EnCryptor("Dev3Pass", Key), Ended)
         End Try
     End Sub
 
