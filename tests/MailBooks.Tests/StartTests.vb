@@ -1,7 +1,7 @@
 Imports MailBooks
 
 ''' <summary>
-''' Issue 4: the start of MailBooks (f_000_Main's Load and Shown as the program joins them), the sign-in through
+''' The start of MailBooks (f_000_Main's Load and Shown as the program joins them), the sign-in through
 ''' f_010_Login (LogUser), registration, a refused password, the account change and the exit, against the servers
 ''' of stubs/. The program runs as it does from its start (My.Application's OnRun: the main form's Load, then its
 ''' message loop); timers act as the user on each window once it is on screen.

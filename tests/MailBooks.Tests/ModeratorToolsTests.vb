@@ -1,12 +1,12 @@
 Imports MailBooks
 
 ''' <summary>
-''' Issue 7, the moderator's tools: the main window signed in as a developer (UserID 1, who has every right),
+''' The moderator's tools: the main window signed in as a developer (UserID 1, who has every right),
 ''' its grid's context menu and the editors f_105_MainBooks, f_107_OwnerBook and f_600_Genres it opens, answered
 ''' by <see cref="Dialogs"/> as a user would.
 ''' </summary>
-Public Class Issue7Tests
-    Implements IClassFixture(Of Issue7Tests.MainWindow)
+Public Class ModeratorToolsTests
+    Implements IClassFixture(Of ModeratorToolsTests.MainWindow)
 
     ''' <summary>The main window, shown once for the tests of this class with the saved login of developer 1.</summary>
     Public NotInheritable Class MainWindow
