@@ -128,10 +128,16 @@ Public Class MyLibraryTests
         Dim DescID As Integer = NewEntry(Title, 1, "PDF")
         ShowMyLibrary()
         Assert.True(SelectRow("DescID", DescID))
-        Click(F.btnCopy, Sub(B)
-                             B.txtFormat.Text = "FB2"
-                             B.btnSave.RaiseEventClick()
-                         End Sub)
+        ' A copy in the entry's own format is refused; one in another format is saved (run after the timer's tick, so
+        ' that it answers the refusal).
+        Click(F.btnCopy, Sub(B) B.BeginInvoke(New MethodInvoker(Sub()
+                                                                    B.btnSave.RaiseEventClick()
+                                                                    B.txtFormat.Text = "FB2"
+                                                                    B.btnSave.RaiseEventClick()
+                                                                End Sub)))
+        Assert.Contains("MsgDetailExists", Said)
+        ' No "please wait" overlay is left on the screen.
+        Assert.False(Application.OpenForms.OfType(Of fs_Busy)().Any(Function(B) B.Visible))
         Dim T As DataTable = Entries(Title)
         Assert.Equal(2, T.Rows.Count)
         Assert.Equal("FB2", T.Rows(1)("Fmt"))
