@@ -139,14 +139,14 @@ Public Class CatalogueTests
     <Fact>
     Public Sub GenresPickedAsText_ShowInTheList()
         ' f_600_Genres and f_105 save a book's genres as their names; a genre saved by number shows its name.
-        Exec("UPDATE Books SET Genre = 'Classic;Novel' WHERE BookID = 8")
+        Exec("UPDATE Books SET Genre = @p0 WHERE BookID = @p1", "Classic;Novel", 8)
         Try
             StartMain(1)
             Dim Genres As List(Of String) = Column("GenreName")
             Assert.Equal("Classic;Novel", Genres(Column("Name").IndexOf("Around the World in Eighty Days")))
             Assert.Equal("Adventure", Genres(Column("Name").IndexOf("Twenty Thousand Leagues Under the Seas")))
         Finally
-            Exec("UPDATE Books SET Genre = '3' WHERE BookID = 8")
+            Exec("UPDATE Books SET Genre = @p0 WHERE BookID = @p1", "3", 8)
         End Try
     End Sub
 

@@ -86,8 +86,8 @@ Public Class DataTests
     <Fact>
     Public Sub SeededRequests_WaitInTheirOwnersSendingLists()
         ' Each request of the seed has its copy in the owner's sending list, as a request saved by the program gets.
-        Assert.Equal(0, Query("SELECT * FROM Requests r WHERE r.ReqID <= 2 AND NOT EXISTS (SELECT * FROM AllBooks a " &
-                              "JOIN Descriptions d ON d.DescID = a.DescID WHERE d.BookID = r.BookID AND d.UserID = r.ToUser AND a.ToUser = r.FromUser)").Rows.Count)
+        Assert.Equal(0, Query("SELECT * FROM Requests r WHERE r.ReqID <= @p0 AND NOT EXISTS (SELECT * FROM AllBooks a " &
+                              "JOIN Descriptions d ON d.DescID = a.DescID WHERE d.BookID = r.BookID AND d.UserID = r.ToUser AND a.ToUser = r.FromUser)", 2).Rows.Count)
     End Sub
 
 End Class

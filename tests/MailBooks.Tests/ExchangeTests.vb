@@ -87,10 +87,10 @@ Public Class ExchangeTests
     ''' server puts in Developer1's sending list (AllBooks.BookID), new or the copy's row of an earlier send.
     ''' </summary>
     Private Shared Function Asked(ByVal BookID As Integer, Optional ByVal From As Integer = 3) As Integer
-        Const Waiting As String = "SELECT BookID FROM AllBooks WHERE BookOwner = 1 AND BookConfirmSend = 0"
-        Dim Before As List(Of Integer) = Query(Waiting).Rows.Cast(Of DataRow)().Select(Function(R) CInt(R(0))).ToList()
-        Assert.Equal(1, Exec("INSERT INTO Requests (FromUser, ToUser, BookID) VALUES (@p0, 1, @p1)", From, BookID))
-        Return Query(Waiting).Rows.Cast(Of DataRow)().Select(Function(R) CInt(R(0))).Single(Function(ID) Not Before.Contains(ID))
+        Const Waiting As String = "SELECT BookID FROM AllBooks WHERE BookOwner = @p0 AND BookConfirmSend = @p1"
+        Dim Before As List(Of Integer) = Query(Waiting, 1, 0).Rows.Cast(Of DataRow)().Select(Function(R) CInt(R(0))).ToList()
+        Assert.Equal(1, Exec("INSERT INTO Requests (FromUser, ToUser, BookID) VALUES (@p0, @p1, @p2)", From, 1, BookID))
+        Return Query(Waiting, 1, 0).Rows.Cast(Of DataRow)().Select(Function(R) CInt(R(0))).Single(Function(ID) Not Before.Contains(ID))
     End Function
 
     <Fact>
@@ -172,7 +172,7 @@ Public Class ExchangeTests
         Assert.Equal(1, Asks)
         Assert.NotEqual(First("BookSendChkSum"), Second("BookSendChkSum"))
         Assert.Equal(3000, ServerBookSize(Second("BookSendChkSum")))
-        Assert.Equal(1, Query("SELECT * FROM SentBooks WHERE UserId = 5 AND BookId = @p0", ID).Rows.Count)
+        Assert.Equal(1, Query("SELECT * FROM SentBooks WHERE UserId = @p0 AND BookId = @p1", 5, ID).Rows.Count)
         Assert.Equal(Logs + 2, Logged("Logoff", "Под игото"))
     End Sub
 

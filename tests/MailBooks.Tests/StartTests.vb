@@ -250,7 +250,7 @@ Public Class StartTests
             Assert.Equal(0, CInt(U("NewPass")))
             Assert.Equal("Fresh3Pass", ms_Crypto.DeCryptor(GetSetting("MailBooks", "Login", "UserPass", ""), Key))
         Finally
-            Exec("UPDATE Users SET NewPass = 0, PASS = @p0, Date_end = @p1 WHERE Id = 3", ms_Crypto.EnCryptor("Dev3Pass", Key), Ended)
+            Exec("UPDATE Users SET NewPass = 0, PASS = @p0, Date_end = @p1 WHERE Id = @p2", ms_Crypto.EnCryptor("Dev3Pass", Key), Ended, 3)
         End Try
     End Sub
 
@@ -259,8 +259,8 @@ Public Class StartTests
         ' The moderator's name repair (shown to developers) under the culture the start sets, Greek, whose code page has
         ' no Cyrillic letters: Cyrillic names keep their Latin form.
         SaveLogin(1, "Developer1", "Dev1Pass", "dev1@mailbooks.test")
-        Exec("UPDATE Names SET LatName = 'WRONG' WHERE Code = 5")
-        Exec("UPDATE Books SET LatName = 'WRONG' WHERE BookID = 6")
+        Exec("UPDATE Names SET LatName = @p0 WHERE Code = @p1", "WRONG", 5)
+        Exec("UPDATE Books SET LatName = @p0 WHERE BookID = @p1", "WRONG", 6)
         Dim Culture As String = ""
         Using Authors As New WhenShown(Of fs_Messages)(Sub(f) f.Close()),
               Books As New WhenShown(Of fs_Messages)(Sub(f) f.Close(), Function(f) Authors.Done),
@@ -274,9 +274,9 @@ Public Class StartTests
             Assert.True(Books.Done)
         End Using
         Assert.Equal("el-GR", Culture)
-        Assert.Equal("JULESVERNE", Query("SELECT LatName FROM Names WHERE Code = 5").Rows(0)(0))
+        Assert.Equal("JULESVERNE", Query("SELECT LatName FROM Names WHERE Code = @p0", 5).Rows(0)(0))
         Assert.Equal("IVANVAZOV", Query("SELECT LatName FROM Names WHERE Code = @p0", 1).Rows(0)(0))
-        Assert.Equal("PIKOVA'DAMA", Query("SELECT LatName FROM Books WHERE BookID = 6").Rows(0)(0))
+        Assert.Equal("PIKOVA'DAMA", Query("SELECT LatName FROM Books WHERE BookID = @p0", 6).Rows(0)(0))
     End Sub
 
     <Fact>
