@@ -404,28 +404,28 @@ Public Class BtnEx
             Gr.DrawLine(Pn, L - 3, Fo - 1, L - 1, Fo - 3)
 
             'Rand-Effekt-Punkte
-            Pn = New Pen(_maskColorTopLeft)
+            Pn.Color = _maskColorTopLeft
             ' Each of the four corner pixels lies outside the diagonal border. OnPaintBackground
             ' paints nothing, so these mask colours are all that fills them.
             Gr.DrawLine(Pn, -1, 0, 0, 0)
 
-            Pn = New Pen(_maskColorTopRight)
+            Pn.Color = _maskColorTopRight
             Gr.DrawLine(Pn, L - 1, 0, L, 0)
-            Pn = New Pen(_maskColorBottomLeft)
+            Pn.Color = _maskColorBottomLeft
             Gr.DrawLine(Pn, -1, Fo - 1, 0, Fo - 1)
-            Pn = New Pen(_maskColorBottomRight)
+            Pn.Color = _maskColorBottomRight
             Gr.DrawLine(Pn, L - 1, Fo - 1, L, Fo - 1)
 
-            Pn = New Pen(Buff(0))
+            Pn.Color = Buff(0)
             Gr.DrawLine(Pn, 0, 1, 1, 0)
             Gr.DrawLine(Pn, L - 2, 0, L - 1, 1)
             Gr.DrawLine(Pn, 0, Fo - 2, 1, Fo - 1)
             Gr.DrawLine(Pn, L - 2, Fo - 1, L - 1, Fo - 2)
 
-            Pn = New Pen(Buff(3))
+            Pn.Color = Buff(3)
             Gr.DrawLine(Pn, 2, 1, L - 3, 1)
 
-            Pn = New Pen(Buff(6))
+            Pn.Color = Buff(6)
             Gr.DrawLine(Pn, 2, Fo - 2, L - 3, Fo - 2)
 
             'Farbverlauffuellung innerhalb der Umrandung:
@@ -435,7 +435,7 @@ Public Class BtnEx
             bcClrArr(Buff(11), Buff(12), CShort(Cnt), ClrArr)
 
             For X1 = 0 To CShort(Cnt - 1)
-                Pn = New Pen(ClrArr(X1))
+                Pn.Color = ClrArr(X1)
                 Gr.DrawLine(Pn, 3, X1 + 3, L - 4, X1 + 3)
             Next X1
 
@@ -449,7 +449,7 @@ Public Class BtnEx
             Cnt = UBound(ClrArr)
 
             For X1 = 0 To CShort(Cnt)
-                Pn = New Pen(ClrArr(X1))
+                Pn.Color = ClrArr(X1)
                 Gr.DrawLine(Pn, 3, X1 + intTopLeft, L - 4, X1 + intTopLeft)
             Next X1
 
@@ -461,7 +461,7 @@ Public Class BtnEx
             Cnt = UBound(ClrArr)
 
             For X1 = 0 To CShort(Cnt)
-                Pn = New Pen(ClrArr(X1))
+                Pn.Color = ClrArr(X1)
                 Gr.DrawLine(Pn, 3, X1 + L2, L - 4, X1 + L2)
             Next X1
 
@@ -472,32 +472,36 @@ Public Class BtnEx
             ' gradients between the border and the body, whose columns run from 3 to L-4.
             Br = New LinearGradientBrush(Rect, Buff(7), Buff(8), LinearGradientMode.Vertical)
             Gr.FillRectangle(Br, Rect)
+            Br.Dispose()
 
             Rect = New Rectangle(L - 2, 2, 1, Fo - 4)
             Br = New LinearGradientBrush(Rect, Buff(7), Buff(8), LinearGradientMode.Vertical)
             Gr.FillRectangle(Br, Rect)
+            Br.Dispose()
 
             Rect = New Rectangle(2, 2, 1, Fo - 4)
             Br = New LinearGradientBrush(Rect, Buff(9), Buff(10), LinearGradientMode.Vertical)
             Gr.FillRectangle(Br, Rect)
+            Br.Dispose()
 
             Rect = New Rectangle(L - 3, 2, 1, Fo - 4)
             Br = New LinearGradientBrush(Rect, Buff(9), Buff(10), LinearGradientMode.Vertical)
             Gr.FillRectangle(Br, Rect)
+            Br.Dispose()
 
             ' The pressed look uses Buff(3) for row 2 instead of Buff(4). Buff(11) to Buff(14) are
             ' already reversed for ClickDown, so the body goes dark to light.
             If Btn = CtlStatus.ClickDown Then
-                Pn = New Pen(Buff(3))
+                Pn.Color = Buff(3)
                 Gr.DrawLine(Pn, 3, 2, L - 3, 2)
 
-                Pn = New Pen(Buff(5))
+                Pn.Color = Buff(5)
                 Gr.DrawLine(Pn, 3, Fo - 3, L - 3, Fo - 3)
             Else
-                Pn = New Pen(Buff(4))
+                Pn.Color = Buff(4)
                 Gr.DrawLine(Pn, 3, 2, L - 3, 2)
 
-                Pn = New Pen(Buff(5))
+                Pn.Color = Buff(5)
                 Gr.DrawLine(Pn, 3, Fo - 3, L - 3, Fo - 3)
 
             End If
@@ -591,6 +595,7 @@ Public Class BtnEx
                         Dim attributes As ImageAttributes = New ImageAttributes()
                         attributes.SetColorMatrix(_colorMatrix)
                         Gr.DrawImage(_image, rcImgPos, 0, 0, _imageWidth, _imageHeight, GraphicsUnit.Pixel, attributes)
+                        attributes.Dispose()
                     Else
                         Gr.DrawImage(_image, rcImgPos)
                     End If
@@ -603,7 +608,10 @@ Public Class BtnEx
                         attributes.SetColorMatrix(_colorMatrix)
                         ' The icon is converted to a bitmap so the colour matrix can be applied.
                         ' Enabled icons are scaled into rcImgPos by DrawIcon.
-                        Gr.DrawImage(_icon.ToBitmap, rcImgPos, 0, 0, _imageWidth, _imageHeight, GraphicsUnit.Pixel, attributes)
+                        Dim icoBmp As Bitmap = _icon.ToBitmap
+                        Gr.DrawImage(icoBmp, rcImgPos, 0, 0, _imageWidth, _imageHeight, GraphicsUnit.Pixel, attributes)
+                        icoBmp.Dispose()
+                        attributes.Dispose()
                     Else
                         Gr.DrawIcon(_icon, rcImgPos)
                     End If
@@ -770,12 +778,20 @@ Public Class BtnEx
                 If Btn = CtlStatus.Disabled Then
                     ' Disabled text has no shadow and is drawn in BackColorDisabled darkened by
                     ' 64.
-                    Gr.DrawString(Me._text, Font, New SolidBrush(bcClr(_backColorDisabled, -64)), ccX, ccY)
+                    Using TxtBr As New SolidBrush(bcClr(_backColorDisabled, -64))
+                        Gr.DrawString(Me._text, Font, TxtBr, ccX, ccY)
+                    End Using
                 Else
                     ' The shadow is drawn first, one pixel down and right, so the main text covers
                     ' it.
-                    If _textShadow = True Then Gr.DrawString(Me._text, Font, New SolidBrush(_textShadowColor), ccX + 1, ccY + 1)
-                    Gr.DrawString(_text, Font, New SolidBrush(Me._foreColor), ccX, ccY)
+                    If _textShadow = True Then
+                        Using ShBr As New SolidBrush(_textShadowColor)
+                            Gr.DrawString(Me._text, Font, ShBr, ccX + 1, ccY + 1)
+                        End Using
+                    End If
+                    Using TxtBr As New SolidBrush(Me._foreColor)
+                        Gr.DrawString(_text, Font, TxtBr, ccX, ccY)
+                    End Using
                 End If
 
             End If
@@ -809,9 +825,9 @@ Public Class BtnEx
 
                 'Pen-Farbe einstellen:
                 If Btn = CtlStatus.Disabled Then
-                    Pn = New Pen(bcClr(_backColorDisabled, -64))
+                    Pn.Color = bcClr(_backColorDisabled, -64)
                 Else
-                    Pn = New Pen(_foreColor)
+                    Pn.Color = _foreColor
                 End If
 
                 Gr.SmoothingMode = SmoothingMode.AntiAlias
@@ -904,6 +920,7 @@ Public Class BtnEx
             End If
 
             'Graphics freigeben
+            Pn.Dispose()
             Gr.Dispose()
 
         End If
@@ -1019,10 +1036,12 @@ Public Class BtnEx
         Invalidate()
 
         'Button-Klick-Ereignis senden:
-        RaiseClick()
-        ' Click is raised on any mouse button's release, even if the pointer has left the control.
-        ' Handlers get Nothing for sender and e.
-        RaiseEvent Click(Nothing, Nothing)
+        If e.Button = MouseButtons.Left AndAlso Me.ClientRectangle.Contains(e.Location) Then
+            RaiseClick()
+            ' Click is raised only on a left-button release over the control.
+            ' Handlers get Nothing for sender and e.
+            RaiseEvent Click(Nothing, Nothing)
+        End If
         MyBase.OnMouseUp(e)
     End Sub
 
