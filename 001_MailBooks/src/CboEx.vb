@@ -66,7 +66,7 @@ Partial Public Class CboEx
 #Region " Variables "
 
     Private _AutoFinding As Boolean
-    Private _AutoFindText As String
+    Private _AutoFindText As String = ""
     Private _KeyScrolling As Boolean
     Private _DropDownFont As Font
     Private _IsDropped As Boolean
@@ -78,7 +78,7 @@ Partial Public Class CboEx
     Private _ButtonWidth As Integer
     Private _TextAreaWidth As Integer
     Private _ButtonRect As Rectangle
-    Private _State As enmState
+    Private _State As enmState = enmState.Out
     Private _MouseDown As Boolean
     Private _HasFocus As Boolean
     Private _ScrollKey As Keys
@@ -122,7 +122,7 @@ Partial Public Class CboEx
     ''' other value turns typed search off and stops the timer.
     ''' </summary>
     Private _AutoFindSeconds As Byte = 0
-    <DefaultValue(CByte(3))> _
+    <DefaultValue(CByte(0))> _
     Public Property AutoFindSeconds() As Byte
         Get
             Return _AutoFindSeconds
@@ -1109,6 +1109,8 @@ Partial Public Class CboEx
             ' Bit 1 of the item state is the selected flag.
             Dim SelState As Integer = CInt(e.State) And 1
             If SelState = 1 Then
+                BrushBack.Dispose()
+                BrushText.Dispose()
                 BrushBack = New SolidBrush(_DropDownSelBackColor)
                 BrushText = New SolidBrush(_DropDownSelForeColor)
             End If
