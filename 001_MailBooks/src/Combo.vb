@@ -126,7 +126,9 @@ Partial Public Class Combo
 
         For Each DR As DataRow In DT.Rows
 
-            If DR(0) = Index Then
+            Dim isMatch As Boolean = False
+            isMatch = (DR(0) = Index)
+            If isMatch Then
                 Tag = Index
                 LBL.Text = DR(1).ToString
                 Exit For
@@ -577,12 +579,14 @@ Partial Public Class Combo
         If _required AndAlso Enabled Then
             Dim SB As New SolidBrush(_requiredColor)
             G.FillRectangle(SB, New Rectangle(MX - 1, BtnRect.Y + 2, 3, 3))
+            SB.Dispose()
         End If
 
         ' AUTOFIND
         If _autoFind AndAlso Enabled AndAlso LBL.Text.Length = 0 Then
             Dim SB As New SolidBrush(_autoFindColor)
             G.FillRectangle(SB, New Rectangle(MX - 1, BtnRect.Bottom - 5, 3, 3))
+            SB.Dispose()
         End If
 
         P.Dispose()
