@@ -23,11 +23,11 @@ Partial Class DGVEx
     Private Sub InitializeComponent()
         'Required by the Windows Form Designer
         components = New System.ComponentModel.Container
-        tmrClick = New System.Windows.Forms.Timer(components)
 
         SuspendLayout()
 
         'tmrClick
+        tmrClick = New System.Windows.Forms.Timer(components)
         tmrClick.Stop()
         tmrClick.Interval = mClickTime
         'DGVEx
