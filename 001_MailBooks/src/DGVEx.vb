@@ -552,6 +552,7 @@ Public Class DGVEx
         ' The rectangle is one pixel short in each direction because DrawRectangle with a 1-pixel
         ' pen covers one pixel beyond the given size. This keeps the outline inside the control.
         e.Graphics.DrawRectangle(outlinePen, 0, 0, ctrlWidth - 1, ctrlHeight - 1)
+        outlinePen.Dispose()
     End Sub
     Protected Overloads Overrides Sub OnPaintBackground(ByVal e As System.Windows.Forms.PaintEventArgs)
         'This will avoid Background paint
@@ -637,12 +638,15 @@ Public Class DGVEx
                 Case Else
                     ColHeadCell_TextX = txtX + e.CellStyle.Padding.Left + 1
             End Select
-            e.Graphics.DrawString(ColHeadCell_Text, ColHeadCell_Font, New SolidBrush(Me.ColHeadCell_ForeColor), ColHeadCell_TextX, e.CellBounds.Y + ColHeadCell_TextY)
+            Dim textBrush As New SolidBrush(Me.ColHeadCell_ForeColor)
+            e.Graphics.DrawString(ColHeadCell_Text, ColHeadCell_Font, textBrush, ColHeadCell_TextX, e.CellBounds.Y + ColHeadCell_TextY)
+            textBrush.Dispose()
         End If
         'DrawTheSortingGlyph
         If mSortGlyph Then
             Dim columnHeader As DataGridViewColumn = Columns(e.ColumnIndex)
             If columnHeader.SortMode = DataGridViewColumnSortMode.Automatic Then
+                bottomPen.Dispose()
                 bottomPen = New Pen(ColHeadCell_ForeColor)
                 ' The arrow is 8 pixels wide, so starting 3 left of centre puts its middle near
                 ' the centre. It sits 2 pixels below the top of the cell.
@@ -807,10 +811,10 @@ Public Class DGVEx
                         ' comparison would put "10" first. A value that cannot be converted
                         ' throws, Handled stays False and the grid falls back to its own
                         ' comparison for that pair.
-                        e.SortResult = If(CType(e.CellValue1, Integer) < CType(e.CellValue2, Integer), -1, 1)
+                        e.SortResult = CType(e.CellValue1, Integer).CompareTo(CType(e.CellValue2, Integer))
                     Else
-                        ' Equal values give 1 in the ascending branch and -1 here, never 0.
-                        e.SortResult = If(CType(e.CellValue1, Integer) > CType(e.CellValue2, Integer), 1, -1)
+                        ' Equal values give 0 in both branches.
+                        e.SortResult = CType(e.CellValue1, Integer).CompareTo(CType(e.CellValue2, Integer))
                     End If
 
                     e.Handled = True
