@@ -242,6 +242,7 @@ ErrHandler:
         End If
 
         G.Dispose()
+        Pn.Dispose()
 
         e.Graphics.DrawImageUnscaled(Img, 0, 0)
 
@@ -268,6 +269,7 @@ ErrHandler:
     End Sub
 
     Protected Overrides Sub OnResize(ByVal e As System.EventArgs)
+        If Img IsNot Nothing Then Img.Dispose()
         Img = Nothing
         Me.Invalidate()
         MyBase.OnResize(e)
@@ -370,8 +372,8 @@ ErrHandler:
         FDSRI = DGV.FirstDisplayedScrollingRowIndex
         If Dif > 0 Then
             ' Scrolls one row when the new row passes the visible block. For example, first row 3
-            ' with 8 displayed scrolls once NewIndex exceeds 11.
-            If NewIndex > (FDSRI + DGV.DisplayedRowCount(False)) Then
+            ' with 8 displayed scrolls once NewIndex reaches 11.
+            If NewIndex >= (FDSRI + DGV.DisplayedRowCount(False)) Then
                 DGV.FirstDisplayedScrollingRowIndex = FDSRI + 1
             End If
         Else
@@ -402,11 +404,11 @@ ErrHandler:
         SafeFrag = Frag.Replace("'", "''")
 
         If DDS.LeftSimbolsCompare Then
-            DRA = DDS.DataTable.Select("Left(" + ColName _
-                                         + ").tolower=('" +
-                                         FragLen.ToString + ")".ToLower + SafeFrag + "'", ColName)
+            DRA = DDS.DataTable.Select("SUBSTRING(" + ColName _
+                                         + ", 1, " +
+                                         FragLen.ToString + ") = '" + SafeFrag + "'", ColName)
         Else
-            DRA = DDS.DataTable.Select(ColName.ToLower + "_like('" + ChrW(160) + SafeFrag + ChrW(160) + "')", ColName)
+            DRA = DDS.DataTable.Select(ColName.ToLower + " LIKE '%" + SafeFrag + "%'", ColName)
         End If
 
         ' RR is reused, so slots 2 to 5 are blanked for each row. Tables with fewer columns then
@@ -509,7 +511,7 @@ ErrHandler:
             ' The row whose TagColumn equals DefTagValue is preselected. MultiSelect is off, so if
             ' several rows match, the last one stays selected. Grid row IDX matches table row IDX
             ' because every table row is added in order.
-            If DDS.DataTable.Rows(IDX)(DDS.TagColumn) = DDS.DefTagValue Then
+            If DDS.TagColumn >= 0 AndAlso DDS.DataTable.Rows(IDX)(DDS.TagColumn) = DDS.DefTagValue Then
                 DGV.Rows(IDX).Selected = True
                 SelIdx = IDX
             End If
@@ -590,7 +592,7 @@ ErrHandler:
             Else
                 ' Separator mode prefixes the Tag text. For example, Tag "12", separator " - " and
                 ' value "Rome" give "12 - Rome"; with an empty Tag no separator is added.
-                Text = BoundControl.Tag.ToString
+                Text = Convert.ToString(BoundControl.Tag)
                 If Text.Length > 0 Then Text &= DDS.ResultSeparator
                 Select Case DDS.ResultColumn
                     Case 0
