@@ -98,6 +98,8 @@ Public Class Line3D
         g.DrawLine(p, p1, p3)
         g.DrawLine(pw, p2, p4)
         g.Dispose()
+        p.Dispose()
+        pw.Dispose()
         If bGradientImage IsNot Nothing Then
             e.Graphics.DrawImageUnscaled(bGradientImage, 0, 0)
         End If
