@@ -637,6 +637,7 @@ Partial Public Class TxtEx : Inherits System.Windows.Forms.Control
 
         p = New Pen(Me.m_BorderColor, 1)
         g.DrawRectangle(p, 0, 0, Width2 - 1, Height2 - 1)
+        p.Dispose()
         '--- End Border Color
 
         '-- Draw Required
@@ -645,6 +646,7 @@ Partial Public Class TxtEx : Inherits System.Windows.Forms.Control
             ' disappears once any text is entered.
             Dim redBrush As New SolidBrush(Me.m_RequiredColor)
             g.FillRectangle(redBrush, New Rectangle(0, 0, 3, 3))
+            redBrush.Dispose()
         End If
         '--- End Draw Required
 
@@ -654,6 +656,7 @@ Partial Public Class TxtEx : Inherits System.Windows.Forms.Control
                 ' start an auto-find.
                 Dim sf As New SolidBrush(Me.AutoFindColor)
                 g.FillRectangle(sf, New Rectangle(0, Height2 - 3, 3, 3))
+                sf.Dispose()
             End If
         End If
 
@@ -843,10 +846,10 @@ Partial Public Class TxtEx : Inherits System.Windows.Forms.Control
             End Select
         End If
         If e.KeyCode = Keys.Decimal Then
-            ' With the key press suppressed, the keypad decimal key always inserts ".". The dot
-            ' also skips the AllowedSimbols and BannedSimbols checks in m_KeyPress.
+            ' With the key press suppressed, the keypad decimal key inserts "." unless the box is
+            ' read-only. The dot also skips the AllowedSimbols and BannedSimbols checks in m_KeyPress.
             e.SuppressKeyPress = True
-            Me.T.SelectedText = "."
+            If Not Me.T.ReadOnly Then Me.T.SelectedText = "."
         End If
 
         RaiseEvent KeyDown(sender, e)
@@ -965,6 +968,7 @@ Partial Public Class TxtEx : Inherits System.Windows.Forms.Control
         If (CType(CInt(Me.AutoSettings), e_Autos) And e_Autos.AutoToolTipText) <> 0 Then
             Dim G As Graphics = Me.CreateGraphics
             Dim TextSize As SizeF = G.MeasureString(Me.T.Text, Me.Font)
+            G.Dispose()
             If TextSize.Width > Me.T.Width Then
                 Me.TTT.SetToolTip(Me.T, Me.T.Text)
             Else
@@ -1339,7 +1343,8 @@ L0:
         If MyText.Length > 0 Then
             With Me
                 For i = 1 To MyText.Length
-                    ChrCode = CShort(Asc(Mid(Me.T.Text, i, 1)))
+                    Dim Code As Integer = Asc(Mid(Me.T.Text, i, 1))
+                    ChrCode = CShort(If(Code > Short.MaxValue, Code - 65536, Code))
                     ChrCodeReturn = .m_ValEnterKey(ChrCode, BlockErrorEvents)
                     If ChrCodeReturn = -1 Then
                         ' Enter becomes -1 when it acts as Tab, so it is turned back into code 13
@@ -1350,7 +1355,7 @@ L0:
                     If ChrCodeReturn = 0 Then
                         AllOk = False
                     Else
-                        NewText = CStr(NewText & Chr(ChrCodeReturn))
+                        NewText = CStr(NewText & Mid(Me.T.Text, i, 1))
                     End If
                 Next
             End With
@@ -1373,7 +1378,7 @@ L0:
 
         ' Text that is not numeric fails with MismatchType before any limit is compared.
         If IsNumeric(Me.T.Text) Then
-            MyValue = Val(Me.T.Text)
+            MyValue = Val(Replace(Me.T.Text, System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator, "."))
         Else
             If BlockErrorEvents Then
                 ' Returning Nothing from a Boolean function yields False, so every failure below
