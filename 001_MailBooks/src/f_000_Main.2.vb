@@ -28,7 +28,7 @@ Partial Public Class f_000_Main
         Culture = Thread.CurrentThread.CurrentCulture
         Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("el-GR")
         System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern = "dd/MM/yyyy"
-        If Debugger.IsAttached Then StartPath = "C:\SolteDor\_Apps_Net_Old\Mail Books"
+        If Debugger.IsAttached Then StartPath = "C:\SolteDor\_Apps_Net_Old\Mail Books\"
         If Not Debugger.IsAttached Then StartPath = Application.StartupPath & "\"
         BooksDir = StartPath & "Books"
         LogFile = StartPath & "Diary.xml"
@@ -66,7 +66,7 @@ Partial Public Class f_000_Main
                 + "......θα πρέπει πρώτα να αλλάξεις το ΨΦΙ της Οθόνης," _
                 + "Συνεχίζεις ......;",
                        enmMsgTypes.mQuestion, 0, 0, "", enmColorTheme.Metalic) = _
-                                               enmMsgResult.mNo Then GoTo Out
+                                               enmMsgResult.mNo Then grfx.Dispose() : GoTo Out
         End If
         grfx.Dispose()
 
@@ -437,6 +437,7 @@ NoModerator:
         '================================================
         Exit Sub
 Out:
+        If Err.Number <> 0 Then MsgEx(Err.Description, enmMsgTypes.mStop, FCX, FCY, "", enmColorTheme.Metalic)
         PlsDisable()
         Me.Close()
     End Sub
