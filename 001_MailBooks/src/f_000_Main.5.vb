@@ -303,26 +303,36 @@ Partial Public Class f_000_Main
                     If CheckV > 0 Then
                         optAutor.Enabled = True
                         If CheckV = 2 Then optAutor.Checked = True
+                    Else
+                        optAutor.Enabled = False
                     End If
                 Case 2
                     If CheckV > 0 Then
                         optName.Enabled = True
                         If CheckV = 2 Then optName.Checked = True
+                    Else
+                        optName.Enabled = False
                     End If
                 Case 3
                     If CheckV > 0 Then
                         optSeria.Enabled = True
                         If CheckV = 2 Then optSeria.Checked = True
+                    Else
+                        optSeria.Enabled = False
                     End If
                 Case 4
                     If CheckV > 0 Then
                         optGenre.Enabled = True
                         If CheckV = 2 Then optGenre.Checked = True
+                    Else
+                        optGenre.Enabled = False
                     End If
                 Case 5
                     If CheckV > 0 Then
                         optOwner.Enabled = True
                         If CheckV = 2 Then optOwner.Checked = True
+                    Else
+                        optOwner.Enabled = False
                     End If
             End Select
         Next
@@ -509,7 +519,7 @@ ErrExit:
         On_chkList = 0
         On Error GoTo ErrExit
         If dgvBooks.Rows.Count = 0 Then Exit Function
-        If dgvBooks.SelectedRows Is Nothing Then Exit Function
+        If dgvBooks.SelectedRows.Count = 0 Then Exit Function
         On_chkList = Val(dgvBooks.SelectedRows(0).Cells(FieldName.CountChecked).Value.ToString)
 ErrExit:
     End Function
