@@ -371,7 +371,7 @@ Partial Public Class f_000_Main
         Dim Dltd As Boolean = False
         '-----
         On Error GoTo CloseDB
-        If dgvBooks.Rows.Count = 0 OrElse dgvBooks.SelectedRows Is Nothing Then
+        If dgvBooks.Rows.Count = 0 OrElse dgvBooks.SelectedRows.Count = 0 Then
             DataActionMsg(enmDataTypes.NoAccessibleData, enmOperTypes.NOP, enmSuccess.NOP, 1, (FCX), (FCY))
         Else
             Erru = False
@@ -467,6 +467,7 @@ CloseDB:
                         .FCY = FCY
                         .DGVR = dgvBooks.SelectedRows(0)
                         .ShowDialog(Me)
+                        PlsDisable()
                         '-----
                         If .ReloadTables Then
                             ' When the dialog reports changed base data, both tables are reloaded
