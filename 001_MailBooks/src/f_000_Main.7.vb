@@ -137,7 +137,7 @@ Partial Public Class f_000_Main
             DataActionMsg(enmDataTypes.NoAccessibleData, enmOperTypes.NOP, enmSuccess.NOP, 1, FCX, FCY)
             Exit Sub
         End If
-        If dgvBooks.SelectedRows Is Nothing Then
+        If dgvBooks.SelectedRows.Count = 0 Then
             DataActionMsg(enmDataTypes.NoAccessibleData, enmOperTypes.NOP, enmSuccess.NOP, 1, FCX, FCY)
             Exit Sub
         End If
