@@ -305,6 +305,7 @@ InternalErr:
                 ' Err is read first because the On Error statement below clears it.
                 sDesc = Err.Description : ErrNum = Err.Number
 
+                On Error GoTo -1
                 On Error Resume Next
                 CloseTable(DT) : If TransS IsNot Nothing Then TransS.Rollback()
                 Call Please(False)
@@ -315,6 +316,7 @@ InternalErr:
                 GoTo FinishWithTheBook
 
 FinishWithTheBook:
+                On Error GoTo -1
 
             Next i
 
