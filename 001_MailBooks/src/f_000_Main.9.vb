@@ -149,7 +149,7 @@ Partial Public Class f_000_Main
 
         Dim DT As DataTable = Nothing
         Dim rcount As Integer = 0
-        Dim booksTotal As Integer = 0
+        Dim booksTotal As Integer = -1
 
         Dim books_downloaded As Integer = 0
         Dim books_falled As Integer = 0
@@ -520,11 +520,13 @@ TheEnd:
 
         On Error Resume Next
 
-        ' The remaining count is stored for next time, e.g. 5 listed and 3 downloaded saves 2.
-        ' UserBooksCount is only reduced when nothing remains.
+        ' Once the list was read, the remaining count is stored for next time, e.g. 5 listed and
+        ' 3 downloaded saves 2. UserBooksCount is only reduced when nothing remains.
         Dim BooksInList As Integer = booksTotal - books_downloaded
 
-        If BooksInList > 0 Then
+        If booksTotal < 0 Then
+            ' The list was never read, so the stored counts stay as they are.
+        ElseIf BooksInList > 0 Then
             SaveSetting(GetBooks_AppName, GetBooks_SectionName, _
                         GetBooks_KeyName, BooksInList.ToString)
 
