@@ -136,7 +136,7 @@ ErrHandler:
         I = 0 ' TMP
         sTmp = "" '...... STILL SHOWING ALL ROWS
         If (sTextFind.Length > 0) Then
-            sTextFind = sTextFind.Replace("'", "''")
+            sTextFind = sTextFind.Replace("'", "''").Replace("*", "[*]").Replace("%", "[%]")
 
             If (optName.Checked) Then _
                 sTmp = c_Logs.dbt_ & sTextFind & c_GeneralKeys.lk_
