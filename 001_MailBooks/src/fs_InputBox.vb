@@ -67,7 +67,7 @@ Public Class fs_InputBox
             If mFormWidth > 0 Then
                 ' Width is raised so that two buttons and three gaps fit; with 100-pixel buttons
                 ' and a gap of 10 the minimum is 230.
-                If mFormWidth < (2 * btnOK.Width + (3 * mVGap)) Then mFormWidth = CInt(2 * btnOK.Width + (3 * mVGap))
+                If mFormWidth < (2 * btnOK.Width + (3 * mHGap)) Then mFormWidth = CInt(2 * btnOK.Width + (3 * mHGap))
             Else
                 mFormWidth = Me.Width
             End If
