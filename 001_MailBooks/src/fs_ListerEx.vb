@@ -1081,8 +1081,8 @@ LBL_FORM_CANCEL:
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub Show_Counter()
-        ' Counts ticked rows when there is a tick column. Otherwise it counts visible rows, but
-        ' only while FastFind is off; with FastFind on, iTicked stays 0. Errors are skipped.
+        ' Counts ticked rows when there is a tick column. Otherwise it counts visible rows.
+        ' Errors are skipped.
         Dim t As String = ""
         Dim iTicked As Integer = 0
 
@@ -1100,15 +1100,13 @@ LBL_FORM_CANCEL:
             End If
         Else
             ' При отсъствие на TICK - показва се броят на видимите редове.
-            If LSTS.FastFind(FFD) = False Then
-                Dim LastRow As Integer = DGV.Rows.Count - 1
-                If LastRow > -1 Then
-                    For i As Integer = 0 To LastRow
-                        If DGV.Rows(i).Visible Then
-                            iTicked += 1
-                        End If
-                    Next i
-                End If
+            Dim LastRow As Integer = DGV.Rows.Count - 1
+            If LastRow > -1 Then
+                For i As Integer = 0 To LastRow
+                    If DGV.Rows(i).Visible Then
+                        iTicked += 1
+                    End If
+                Next i
             End If
         End If
 
@@ -1251,6 +1249,7 @@ LBL_FORM_CANCEL:
         If BreakOpenConflict Then
             MsgEx(PC8, enmMsgTypes.mStop, FCX, FCY, "", enmColorTheme.Metalic)
             Me.Close()
+            Exit Sub
         End If
 
         If lblCounter.Visible Then Show_Counter()
@@ -2025,27 +2024,12 @@ LBL_FAIL:
 
                         Dim lOT As eLST_ROType = CType(LSTS.Checks(TTo), eLST_ROType)
 
-                        ' The scan below can stop early, so cntTicked is not always the full
-                        ' count. It is the length of the run of ticked rows starting at row 0, or
-                        ' 1 when the first ticked row comes after an unticked one, or 0 when no
-                        ' row is ticked. Example: ticks on rows 0, 1 and 3 give 2; ticks on rows 2
-                        ' and 5 give 1.
-                        Dim AltO As Boolean = True
 
 
                         ' БРОЕНЕ НА ТИКНАТИТЕ РЕДОВЕ
                         For i As Integer = 0 To iLast
                             If .Rows(i).Cells(TickColIndex).Value.ToString = BT Then
                                 cntTicked += 1
-                                If Not AltO Then Exit For
-                            Else
-                                AltO = False
-
-                                If cntTicked > 0 Then
-                                    Exit For
-
-                                End If
-
                             End If
                         Next i
 
