@@ -65,8 +65,8 @@ L0:
         Dim sL As String = ""
         ix = 0
         iMc = 0
-        ' iL is the trimmed length of the input, taken before any replacement. The spacing loops
-        ' below only act on marks found before position iL.
+        ' iL starts as the trimmed length of the input, taken before any replacement, and grows by
+        ' one for each inserted space. The spacing loops below only act on marks found before position iL.
         iL = Name.Trim.Length
 
         ' These variant characters must be normalized before the spacing loops run, so the loops
@@ -140,6 +140,7 @@ L0:
             If ix = 0 Then Exit Do
             If ix < iL Then
                 sD = Lefts(sD, ix) & " " & Mid(sD, ix + 1)
+                iL += 1
             Else
                 Exit Do
             End If
@@ -152,6 +153,7 @@ L0:
             If ix = 0 Then Exit Do
             If ix < iL Then
                 sD = Lefts(sD, ix) & " " & Mid(sD, ix + 1)
+                iL += 1
             Else
                 Exit Do
             End If
@@ -163,6 +165,7 @@ L0:
             If ix = 0 Then Exit Do
             If ix < iL Then
                 sD = Lefts(sD, ix) & " " & Mid(sD, ix + 1)
+                iL += 1
             Else
                 Exit Do
             End If
