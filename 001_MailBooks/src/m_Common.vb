@@ -508,6 +508,7 @@ Friend Function SetAutoIncrementColumn(ByRef DT As DataTable, ByVal ColName As S
     Col.AutoIncrementSeed = 1
     Col.AutoIncrementStep = 1
     Col = Nothing
+    Return True
 Er:
 End Function
 
