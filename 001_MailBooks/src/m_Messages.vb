@@ -163,7 +163,7 @@ Public Module m_Messages
             End If
         End If
 
-        If CBool(RestoreWaitCurOFF) = True Then Cursor.Current = Cursors.Default
+        If CBool(RestoreWaitCurOFF) = True Then Cursor.Current = Cursors.WaitCursor
 
         Return a
 
@@ -821,7 +821,7 @@ ErrHandler:
                 If SysDesc.Length = 0 Then
                     Msg = c_EHandler.SystemException & Format(SysErr, "") & "."
                 Else
-                    Msg &= c_EHandler.ButError & SysDesc
+                    Msg = c_EHandler.SystemException & Format(SysErr, "") & c_EHandler.ButError & SysDesc
                 End If
             Else
                 Msg &= c_EHandler.ButIn & Format(SysErr, "") & c_EHandler.ButError & SysDesc
