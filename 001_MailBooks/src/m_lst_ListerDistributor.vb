@@ -11,6 +11,7 @@ Module m_lst_ListerDistributor
                                         Optional ByVal CY As Integer = 0, _
                                         Optional ByRef ParentForm As RForm = Nothing) As eLST_ButtonReactions
         ListerDistributorEx = eLST_ButtonReactions.None
+        Dim drDel As DataRow = Nothing
         ' Any error before the handler switches to Resume Next ends at L2, returning the reaction
         ' assigned so far.
         On Error GoTo L2
@@ -57,6 +58,7 @@ L1:                     If MsgEx(LngSys(5115, "") & _
                         ' The whole table is rewritten with its schema to XMLPath.
                         LSTS.XML(eLST_SettingsProperty.XML_DT).WriteXml(LSTS.XML(eLST_SettingsProperty.XMLPath), XmlWriteMode.WriteSchema)     ' Datei ohne External File
                         If Err.Number <> 0 Then
+                            dra(0).RejectChanges()
                             DT.RejectChanges()
                             DataActionMsg(enmDataTypes.Data, enmOperTypes.DELETE, enmSuccess.NO, 1.7, CX, CY)
                             Exit Function
@@ -93,6 +95,7 @@ L1:                     If MsgEx(LngSys(5115, "") & _
                                 ' Committing before Delete lets RejectChanges restore the row if
                                 ' the record deletion fails.
                                 dra(0).AcceptChanges()
+                                drDel = dra(0)
                                 dra(0).Delete()
                                 ' A positive return from DeleteRecords counts as success. nPos is
                                 ' then reused as the grid row index.
@@ -127,6 +130,12 @@ L1:                     If MsgEx(LngSys(5115, "") & _
                 ListerDistributorEx = eLST_ButtonReactions.CloseForm
         End Select
 ' Errors are cleared so the caller never sees them.
-L2:     If Err.Number <> 0 Then Err.Clear()
+L2:     If Err.Number <> 0 Then
+            If drDel IsNot Nothing AndAlso drDel.RowState = DataRowState.Deleted Then
+                drDel.RejectChanges()
+                DataActionMsg(enmDataTypes.Query, enmOperTypes.DELETE, enmSuccess.NO_SUCCESS, 1, CX, CY)
+            End If
+            Err.Clear()
+        End If
     End Function
 End Module
