@@ -490,7 +490,11 @@ Public Module ms_GeneralFunctions
                                     Exit Do
                                 End If
 
-                                StartAs2 = tmpVal + 1
+                                If Direction = 0 Then
+                                    StartAs2 = tmpVal + 1
+                                Else
+                                    StartAs2 = tmpVal + strings.Len(LocalF) - 2
+                                End If
                             Else
                                 Exit Do
                             End If
@@ -605,7 +609,7 @@ cErr:
 
                     If Not CheckDate Then Return tmpStrVal
 
-                    If tmpStrVal < "0100" Then Return tmpStrVal
+                    If tmpStrVal < "0100" Then Return ""
                     Return tmpStrVal
 
 
@@ -667,8 +671,9 @@ cErr:
             ' year, month, day, while OrigDate keeps the input order.
             OrigDate = tmpDate
 
-            ' When this holds, a day-first value is rearranged into year, month, day order.
-            If Strings.Left(tmpDate, 4) < "00000101" AndAlso Strings.Right(tmpDate, 4) >= "20000101" Then
+            ' Last four digits of 1300 or more can only be a year (a month and day give at most
+            ' 1231), so such a day-first value is rearranged into year, month, day order.
+            If Strings.Right(tmpDate, 4) >= "1300" Then
                 tmpDate = Strings.Right(tmpDate, 4) & Strings.Mid(tmpDate, 3, 2) & Strings.Left(tmpDate, 2)
             End If
 
@@ -989,11 +994,11 @@ cErr:
                     .CellTemplate = cHdr
                     .Name = ci.ColumnName
                     .Visible = CBool(ci.ExtendedProperties("Visible"))
-                    .Width = CInt(ci.ExtendedProperties("InGrid.W"))
+                    If CInt(ci.ExtendedProperties("Pixels")) > 0 Then .Width = CInt(ci.ExtendedProperties("Pixels"))
                     .SortMode = CInt(IIf(CBool(ci.ExtendedProperties("Sorting")), _
                             DataGridViewColumnSortMode.Automatic, DataGridViewColumnSortMode.NotSortable))
                     .DefaultCellStyle.Format = CStr(ci.ExtendedProperties("Format"))
-                    Select Case ci.ExtendedProperties("Sorting")
+                    Select Case ci.ExtendedProperties("Align")
                         Case e_Align.Left
                             .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
                         Case e_Align.Right
@@ -1087,6 +1092,7 @@ cErr:
         On Error GoTo err_0
         If DTR.Columns.Contains(ColName) Then
             With DTR.Columns(ColName)
+                .ExtendedProperties.Add("CyrName", CyrName)
                 .ExtendedProperties.Add("Pixels", ColPixels)
                 .ExtendedProperties.Add("Length", .MaxLength)
                 .ExtendedProperties.Add("Format", ColFormat)
@@ -1155,13 +1161,19 @@ err_0:
 #Region "OTHERS"
 
     ''' <summary>
-    ''' Takes the fourth entry of the host's address list. With fewer than four entries the indexing
-    ''' throws, and nothing here catches it. An address that does not split into four dotted parts,
+    ''' Takes the first IPv4 entry of the host's address list, or an empty string when there is
+    ''' none. An address that does not split into four dotted parts,
     ''' such as an IPv6 address, gives an empty string.
     ''' </summary>
     Function GetIP() As String
         Dim IPList() As IPAddress = Dns.GetHostAddresses(Dns.GetHostName)
-        Dim tmp As String = IPList(3).ToString
+        Dim tmp As String = ""
+        For Each ip As IPAddress In IPList
+            If ip.AddressFamily = System.Net.Sockets.AddressFamily.InterNetwork Then
+                tmp = ip.ToString
+                Exit For
+            End If
+        Next
         Dim bs() As String = Strings.Split(tmp, ".")
 
         If Not bs.Length = 4 Then
