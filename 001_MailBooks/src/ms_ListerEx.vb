@@ -911,8 +911,8 @@ EXIT_FUNCTION:
                 End If
             End If
         End If
-        ' Clear removes every table-level key, cnGRD_AllColumns and cnCP_DGVFilter among them.
-        With DT.ExtendedProperties
+        ' Clear removes every key of the edited column before its settings are stored again.
+        With Col.ExtendedProperties
             .Clear()
             .Add(cnCP_ColLenght, ColLenght)
             .Add(cnCP_ColPixels, ColPixels)
@@ -1346,8 +1346,8 @@ EXIT_FUNCTION:
                     ' columns must share positions. x also reaches SelCols, which is the appended
                     ' marker column with no DT counterpart, and the SelCols - AddedCols bound
                     ' keeps DT.Columns from being indexed there.
-                    If x < SelCols - AddedCols AndAlso (DT.Columns(x).ExtendedProperties.ContainsKey(cnCP_ColSortMode) AndAlso
-                        DT.Columns(x).ExtendedProperties(cnCP_ColSortMode) = False) Then Continue For
+                    If x < SelCols - AddedCols AndAlso (DT.Columns(x).ExtendedProperties.ContainsKey(cnCP_ColVisible) AndAlso
+                        DT.Columns(x).ExtendedProperties(cnCP_ColVisible) = False) Then Continue For
                 Else
                     ' Without a check column, every grid index up to the last one is also used as
                     ' a DT column index, so DT needs at least as many columns as the grid. A hidden
