@@ -9,6 +9,10 @@ Public Module ms_Processes
     '' find window handle API to use with windows that
     '' do not create an instance of Process
     Private Declare Function FindWindow Lib "user32" Alias "FindWindowA" (ByVal lpClassName As String, ByVal lpWindowName As String) As Integer
+    Private Declare Function GetCurrentProcess Lib "kernel32" () As IntPtr
+    Private Declare Function DuplicateHandle Lib "kernel32" (ByVal hSourceProcessHandle As IntPtr, ByVal hSourceHandle As IntPtr, ByVal hTargetProcessHandle As IntPtr, ByRef lpTargetHandle As IntPtr, ByVal dwDesiredAccess As Integer, ByVal bInheritHandle As Boolean, ByVal dwOptions As Integer) As Boolean
+    Private Declare Function GetProcessId Lib "kernel32" (ByVal hProcess As IntPtr) As Integer
+    Private Const DUPLICATE_SAME_ACCESS As Integer = &H2
 #End Region
 
     ''' <summary>
@@ -62,6 +66,7 @@ L0:
         Dim lenTitle As Integer
         Dim p As Process
         Dim MyProcesses As Process()
+        Dim hDup As IntPtr = IntPtr.Zero
         GetProcessHandle = 0
         On Error GoTo L0
         '' convert to upper case
@@ -74,7 +79,10 @@ L0:
             ' empty title matches every process, so the first one found wins.
             If Microsoft.VisualBasic.Right(p.MainWindowTitle.ToUpper, lenTitle) = MainWindowTitle Then
                 '' if their right-most chars match
-                GetProcessHandle = CInt(p.Handle)
+                If DuplicateHandle(GetCurrentProcess(), p.Handle, GetCurrentProcess(), hDup, 0, False, DUPLICATE_SAME_ACCESS) Then
+                    GetProcessHandle = CInt(hDup)
+                End If
+                p.Close()
                 Exit For
             End If
         Next
@@ -93,7 +101,7 @@ L0:
         Dim lenTitle As Integer
         Dim p As Process
         Dim MyProcesses As Process()
-        KillProcessByNameAndTitle = True
+        KillProcessByNameAndTitle = False
         On Error GoTo L0
         lenTitle = MainWindowTitle.Length
         p = Nothing
@@ -104,6 +112,7 @@ L0:
             If Microsoft.VisualBasic.Right(p.MainWindowTitle.ToUpper, lenTitle) = MainWindowTitle.ToUpper Then
                 '' if their right-most chars match
                 p.Kill()
+                KillProcessByNameAndTitle = True
                 Exit For
             End If
         Next
@@ -112,11 +121,12 @@ L0:
 
     Public Function KillProcessByHandle(ByVal nHandle As Integer) As Boolean
         Dim p As Process
-        KillProcessByHandle = True
+        KillProcessByHandle = False
         On Error GoTo L0
-        p = System.Diagnostics.Process.GetProcessById(nHandle)
+        p = System.Diagnostics.Process.GetProcessById(GetProcessId(New IntPtr(nHandle)))
         If p IsNot Nothing Then
             p.Kill()
+            KillProcessByHandle = True
         End If
 L0:
     End Function
