@@ -457,66 +457,70 @@ L3:
 
 	Private Sub WorkerRefreshStatus_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles WorkerRefreshStatus.DoWork
 		On Error Resume Next
-		Dim isTodayFlag As Boolean = False
 		Dim counter As Integer
-		Dim isFileFlag As Boolean
-		Dim isLsFlag As Boolean = False
-		isFileFlag = False
-		needReload = False
-		needNotify = False
 		counter = 0
 		Do While True
 			If ProcessHelper.ᝠᜂ(TextValues.im) OrElse ProcessHelper.ᝠᜂ(TextValues.ip) Then
 				counter += 1
-				If counter > 10 Then Exit Sub
+				If counter > 10 Then e.Cancel = True : Exit Sub
 				System.Threading.Thread.Sleep(1000)
 			Else
 				Exit Do
 			End If
 		Loop
-		If GetSetting(TextValues.ᜀᜂ, TextValues.it, TextValues.iv, "") > "0" Then
-			' Если уже была такая обработка, то делаем упрощенное сообщение
-			needReload = True
-			SaveSetting(TextValues.iw, TextValues.ᜠᜂ, TextValues.ᜢᜂ, "0")
-		Else
-			If GetSetting(TextValues.ᜤᜂ, TextValues.ᜦᜂ, TextValues.ᜨᜂ, "") = "0" Then
-				ButtonToday.Font = fontRegular
-				ButtonToday.ForeColor = Color.Black
-			Else
-				ButtonToday.Font = fontBold
-				ButtonToday.ForeColor = Color.Red
-				isTodayFlag = True
-			End If
-		End If
-		System.Windows.Forms.Application.DoEvents()
-		If Not AppState.WorkingWithLS Then
-			If GetSetting(TextValues.ᜪᜂ, TextValues.ᜬᜂ, TextValues.ᜮᜂ, "") = "0" Then
-				ButtonLs.Font = fontRegular
-				ButtonLs.ForeColor = Color.Black
-			Else
-				ButtonLs.Font = fontBold
-				ButtonLs.ForeColor = Color.Red
-				isLsFlag = True
-			End If
-		End If
-		If GetSetting(TextValues.ᜰᜂ, TextValues.ix, TextValues.ᝂᜂ, "") = "0" Then
-			ButtonOpenFile.Font = fontRegular
-			ButtonOpenFile.ForeColor = Color.Black
-		Else
-			ButtonOpenFile.Font = fontBold
-			ButtonOpenFile.ForeColor = Color.Red
-			isFileFlag = True
-		End If
-		System.Windows.Forms.Application.DoEvents()
-		' Если окно неактивно и есть новые отметки - сигнализировать
-		If Not AppState.IsActivate AndAlso Not AppState.SubForms AndAlso (isTodayFlag OrElse isLsFlag OrElse isFileFlag) Then
-			needNotify = True
-		End If
-
 		On Error GoTo 0
 	End Sub
 
 	Private Sub WorkerRefreshStatus_RunWorkerCompleted(ByVal sender As System.Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles WorkerRefreshStatus.RunWorkerCompleted
+		On Error Resume Next
+		Dim isTodayFlag As Boolean = False
+		Dim isFileFlag As Boolean
+		Dim isLsFlag As Boolean = False
+		' The buttons are marked here, on the form's thread: DoWork only waits for the loading processes.
+		If Not e.Cancelled Then
+			isFileFlag = False
+			needReload = False
+			needNotify = False
+			If GetSetting(TextValues.ᜀᜂ, TextValues.it, TextValues.iv, "") > "0" Then
+				' Если уже была такая обработка, то делаем упрощенное сообщение
+				needReload = True
+				SaveSetting(TextValues.iw, TextValues.ᜠᜂ, TextValues.ᜢᜂ, "0")
+			Else
+				If GetSetting(TextValues.ᜤᜂ, TextValues.ᜦᜂ, TextValues.ᜨᜂ, "") = "0" Then
+					ButtonToday.Font = fontRegular
+					ButtonToday.ForeColor = Color.Black
+				Else
+					ButtonToday.Font = fontBold
+					ButtonToday.ForeColor = Color.Red
+					isTodayFlag = True
+				End If
+			End If
+			System.Windows.Forms.Application.DoEvents()
+			If Not AppState.WorkingWithLS Then
+				If GetSetting(TextValues.ᜪᜂ, TextValues.ᜬᜂ, TextValues.ᜮᜂ, "") = "0" Then
+					ButtonLs.Font = fontRegular
+					ButtonLs.ForeColor = Color.Black
+				Else
+					ButtonLs.Font = fontBold
+					ButtonLs.ForeColor = Color.Red
+					isLsFlag = True
+				End If
+			End If
+			If GetSetting(TextValues.ᜰᜂ, TextValues.ix, TextValues.ᝂᜂ, "") = "0" Then
+				ButtonOpenFile.Font = fontRegular
+				ButtonOpenFile.ForeColor = Color.Black
+			Else
+				ButtonOpenFile.Font = fontBold
+				ButtonOpenFile.ForeColor = Color.Red
+				isFileFlag = True
+			End If
+			System.Windows.Forms.Application.DoEvents()
+			' Если окно неактивно и есть новые отметки - сигнализировать
+			If Not AppState.IsActivate AndAlso Not AppState.SubForms AndAlso (isTodayFlag OrElse isLsFlag OrElse isFileFlag) Then
+				needNotify = True
+			End If
+		End If
+		On Error GoTo 0
 		If needNotify Then
 			If Not isNotified Then
 				AppState.ᜨᜂ(Me.Handle, 999)
@@ -835,6 +839,7 @@ L3:
         Dim TitleDate As String
         Dim iFunc As Boolean = False
 
+        If isListing Then Return True
         TimerRefresh.Stop()					' Остановка таймера
 
         On Error GoTo L0
@@ -848,7 +853,6 @@ L3:
         'Изменение состояния кнопок дней ...
 		AppState.ShowDay = DayX
 
-        If isListing Then Return True
 		isListing = True
 
 		ShowMessage(TextValues.jb, 1)							' Индикация ожидания
