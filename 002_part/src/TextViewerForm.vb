@@ -40,7 +40,7 @@ Public Class TextViewerForm
         End If
         If PromptFont IsNot Nothing Then PromptLabel.Font = PromptFont
         PromptLabel.Text = Prompt
-        PromptLabel.TextAlign = CType(PromptAlign, System.Drawing.ContentAlignment)
+        PromptLabel.TextAlign = If(PromptAlign = HorizontalAlignment.Left, System.Drawing.ContentAlignment.TopLeft, If(PromptAlign = HorizontalAlignment.Right, System.Drawing.ContentAlignment.TopRight, System.Drawing.ContentAlignment.TopCenter))
         If Title.Length > 0 Then Me.Text = Title
         If TextType = MailBooks.e_TxtType.RTF Then
             TextView.Rtf = TextOrFileName
