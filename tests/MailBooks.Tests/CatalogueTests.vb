@@ -134,6 +134,13 @@ Public Class CatalogueTests
         Assert.Equal("BG", F.txtLang.Text)
         Raise(F.txtLang, "OnValidated", EventArgs.Empty)
         Assert.Equal({"Под игото"}, Column("Name"))
+        ' Letters typed in the drop-down's own box leave the rows that start with them.
+        F.btnLang.RaiseEventClick()
+        Dim Drop As DropDown = Application.OpenForms.OfType(Of DropDown)().Single()
+        Drop.Controls.Cast(Of Control)().SelectMany(Function(C) C.Controls.OfType(Of TextBox)()).Single().Text = "b"
+        Pop = Drop.Controls.OfType(Of DataGridView)().Single()
+        Assert.Equal({"BG"}, Pop.Rows.Cast(Of DataGridViewRow)().Select(Function(R) R.Cells(1).Value.ToString))
+        Drop.Close()
     End Sub
 
     <Fact>

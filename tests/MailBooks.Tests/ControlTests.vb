@@ -9,15 +9,21 @@ Public Class ControlTests
     <Fact>
     Public Sub MsgEx_ReturnsTheButtonTheUserClicks()
         Dim Title As String = "", CenterX As Integer = 0
-        Dim Answer As m_Messages.enmMsgResult
+        Dim Answer As m_Messages.enmMsgResult, AfterStray As m_Messages.enmMsgButtons
         Using New WhenShown(Of fs_Messages)(Sub(f)
                                                  Title = f.Text
                                                  CenterX = f.Left + f.Width \ 2
+                                                 ' A right-button release over Yes, and a left one dragged off it, answer nothing.
+                                                 For Each Up As MouseEventArgs In {New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0), New MouseEventArgs(MouseButtons.Left, 1, -50, 5, 0)}
+                                                     GetType(BtnEx).GetMethod("OnMouseUp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f.btnYes, {Up})
+                                                 Next
+                                                 AfterStray = f.BtnClicked
                                                  f.btnNo.RaiseEventClick()
                                              End Sub)
             Answer = m_Messages.MsgEx("Delete the book?", m_Messages.enmMsgTypes.mQuestion, 400, 300, "", enmColorTheme.Metalic)
         End Using
         Assert.Equal(m_Messages.enmMsgResult.mNo, Answer)
+        Assert.NotEqual(m_Messages.enmMsgButtons.mBtnYes, AfterStray)
         Assert.Equal("Resource26", Title)
         Assert.InRange(CenterX, 399, 401)
     End Sub
