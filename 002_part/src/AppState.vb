@@ -40,40 +40,36 @@ Friend Module AppState
 		End Get
 	End Property
 
-	Friend Function ᝆᜂ(FontName As String, FontSize As Single, Bold As Boolean, Italic As Boolean, UnderLine As Boolean, StrikeOut As Boolean) As Font
-		Return MailBooks.m_Common.GetNewFont(FontName, FontSize, Bold, Italic, UnderLine, StrikeOut)
-	End Function
-
 	Friend Function CreateFont(FontName As String, FontSize As Single, Bold As Boolean, Italic As Boolean, UnderLine As Boolean, StrikeOut As Boolean) As Font
 		Return MailBooks.m_Common.GetNewFont(FontName, FontSize, Bold, Italic, UnderLine, StrikeOut)
 	End Function
 
-	Friend Function ᜦᜂ(FilePath As String) As Boolean
+	Friend Function FileExists(FilePath As String) As Boolean
 		Return MailBooks.m_Common.FileExists(FilePath)
 	End Function
 
-	Friend Function ᝂᜂ() As Boolean
+	Friend Function GetDateAndTime() As Boolean
 		Return MailBooks.m_Common.GetDateAndTime()
 	End Function
 
-	Friend Function ᝈᜂ(Text As String, Lenght As Integer) As String
+	Friend Function Lefts(Text As String, Lenght As Integer) As String
 		Return MailBooks.ms_GeneralFunctions.Lefts(Text, Lenght)
 	End Function
 
-	Friend Function ᝊᜂ(Text As String, Lenght As Integer) As String
+	Friend Function Rights(Text As String, Lenght As Integer) As String
 		Return MailBooks.ms_GeneralFunctions.Rights(Text, Lenght)
 	End Function
 
-	Friend Sub ᝌᜂ()
+	Friend Sub ShowHelp()
 		MailBooks.m_Common.ShowHelp(0, 0)
 	End Sub
 
-	Friend Function pl(OldVer As String, AddRelease As Boolean) As String
+	Friend Function FormatVersion(OldVer As String, AddRelease As Boolean) As String
 		Return MailBooks.m_Common.FormatVersion(OldVer, AddRelease)
 	End Function
 
 	' Is the server reachable? An empty host is the server itself
-	Friend Function ᜠᜂ(Host As String, TimeOut As Integer) As Boolean
+	Friend Function Ping(Host As String, TimeOut As Integer) As Boolean
 		If Host = "" Then Host = ServerIP
 		Try
 			Return My.Computer.Network.Ping(Host, TimeOut)
@@ -83,7 +79,7 @@ Friend Module AppState
 	End Function
 
 	' Days in the month
-	Friend Function ᝄᜂ(Year As Integer, Month As Integer) As Integer
+	Friend Function DaysInMonth(Year As Integer, Month As Integer) As Integer
 		Return Date.DaysInMonth(Year, Month)
 	End Function
 
@@ -99,7 +95,7 @@ Friend Module AppState
 
 	' Flashes the window's taskbar button Count times (FLASHW_ALL), or stops it with 0 (FLASHW_STOP).
 	' The signal is only a look: where user32 is missing (Mono) nothing flashes.
-	Friend Sub ᜨᜂ(hWnd As IntPtr, Count As Integer)
+	Friend Sub FlashWindow(hWnd As IntPtr, Count As Integer)
 		Dim fi As New FLASHWINFO
 		fi.cbSize = System.Runtime.InteropServices.Marshal.SizeOf(fi)
 		fi.hwnd = hWnd

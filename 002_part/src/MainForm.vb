@@ -10,8 +10,8 @@ Public Class MainForm
 
 #End Region
 
-    Private fontRegular As Font = AppState.ᝆᜂ(TextValues.ᜎ, 9.75F, False, False, False, False)
-	Private fontBold As Font = AppState.ᝆᜂ(TextValues.ᜐ, 9.75F, True, False, False, False)
+    Private fontRegular As Font = AppState.CreateFont(TextValues.ᜎ, 9.75F, False, False, False, False)
+	Private fontBold As Font = AppState.CreateFont(TextValues.ᜐ, 9.75F, True, False, False, False)
 
     Private isReady As Boolean = False
 
@@ -42,7 +42,7 @@ Public Class MainForm
 
 		Limilabs.FTP.Licensing.LicenseHelper.UseMachineKeyStore(True)
 
-		If Not AppState.ᜠᜂ("", 1000) Then
+		If Not AppState.Ping("", 1000) Then
 			' Недоступность сервера
 			GoTo L3
         End If
@@ -111,7 +111,7 @@ Public Class MainForm
 							RunTime_Last = CType(row(TextValues.ᢞ), Short)
 							LastMonth = CType(row(TextValues.ᢠ), String)
 
-							IsVide = Crypto.ᝐᜂ(CType(row(TextValues.ᢢ), String), AppState.CryptKey)
+							IsVide = Crypto.DeCryptor(CType(row(TextValues.ᢢ), String), AppState.CryptKey)
 							RepDir = CType(row(TextValues.ᢤ), String)
 							websiteUrl = CType(row(TextValues.ᢦ), String)
 							row = Nothing
@@ -129,8 +129,8 @@ Public Class MainForm
 		Dim IsSavePass As Boolean = IIf(GetSetting(TextValues.ᣂ, TextValues.ᣄ, TextValues.ᣆ, "") = "", False, True)
 		Dim InputName As String = ""
 
-		LogName = Crypto.ᝐᜂ(LogName, AppState.CryptKey)
-		If IsSavePass Then savedLogin = Crypto.ᝐᜂ(savedLogin, AppState.CryptKey)
+		LogName = Crypto.DeCryptor(LogName, AppState.CryptKey)
+		If IsSavePass Then savedLogin = Crypto.DeCryptor(savedLogin, AppState.CryptKey)
 
 		' Если пустые переменные (первый запуск)
 		If LogName = "" Then
@@ -181,7 +181,7 @@ Public Class MainForm
 #Region " Заполнить таблицу текущими настройками "
 
 		AppState.UserName = LogName
-		SaveSetting(TextValues.ᣞ, TextValues.ᣠ, TextValues.ᣢ, Crypto.pg(AppState.UserName, AppState.CryptKey))
+		SaveSetting(TextValues.ᣞ, TextValues.ᣠ, TextValues.ᣢ, Crypto.EnCryptor(AppState.UserName, AppState.CryptKey))
 		SaveSetting(TextValues.ᣤ, TextValues.ᣦ, TextValues.ᣨ, AppState.StartPath & TextValues.ᣪ)
 
 #End Region
@@ -203,7 +203,7 @@ Public Class MainForm
 			If GetSetting(TextValues.ᤄ, TextValues.ᤆ, TextValues.ᤈ, "") = "1" Then
 				' Была обработка
 				SaveSetting(TextValues.ᤊ, TextValues.ᤌ, TextValues.ᤎ, "0")
-				If AppState.ᜦᜂ(AppState.StartPath & TextValues.ᤐ) Then
+				If AppState.FileExists(AppState.StartPath & TextValues.ᤐ) Then
 					Process.Start(AppState.StartPath & TextValues.ᤒ)
 				End If
             Else
@@ -212,11 +212,11 @@ Public Class MainForm
 		End If
 
 		Dim sVer1 As String = GetSetting(TextValues.ᤔ, TextValues.ᤖ, TextValues.ᤀ, "")
-		Dim sVer1_last As String = AppState.pl(sVer1, False)
-		Dim NewYear_conv As String = AppState.pl(NewYear, False)
+		Dim sVer1_last As String = AppState.FormatVersion(sVer1, False)
+		Dim NewYear_conv As String = AppState.FormatVersion(NewYear, False)
 		Dim sVer2 As String = Me.ProductVersion
-		Dim sVer2_conv As String = AppState.pl(sVer2, False)
-		Dim BegYear_conv As String = AppState.pl(BegYear, False)
+		Dim sVer2_conv As String = AppState.FormatVersion(sVer2, False)
+		Dim BegYear_conv As String = AppState.FormatVersion(BegYear, False)
 
 		If sVer2_conv < BegYear_conv Then
 			MsgBox(TextValues.ᤚ & Mid(BegYear, 3) & TextValues.ᤜ & sVer2 & ".", MsgBoxStyle.Information, TextValues.ᤞ)
@@ -229,7 +229,7 @@ Public Class MainForm
 		If GetSetting(TextValues.he, TextValues.hg, TextValues.hi, "") = "1" Then
 			' Была обработка ...
 			SaveSetting(TextValues.hk, TextValues.hm, TextValues.ho, "0")
-			If AppState.ᜦᜂ(AppState.StartPath & TextValues.hq) Then
+			If AppState.FileExists(AppState.StartPath & TextValues.hq) Then
 				Process.Start(AppState.StartPath & TextValues.hs)
 			End If
         Else
@@ -238,10 +238,10 @@ Public Class MainForm
 
 		toolFileName = AppState.StartPath & TextValues.hu
 		Dim ToolVer_old As String = ""
-		If AppState.ᜦᜂ(toolFileName) Then
+		If AppState.FileExists(toolFileName) Then
 			ToolVer_old = FileVersionInfo.GetVersionInfo(toolFileName).FileVersion
-			Dim ToolVer_old_conv As String = AppState.pl(ToolVer_old, False)
-			Dim CurrentYear_conv As String = AppState.pl(CurrentYear, False)
+			Dim ToolVer_old_conv As String = AppState.FormatVersion(ToolVer_old, False)
+			Dim CurrentYear_conv As String = AppState.FormatVersion(CurrentYear, False)
 
 			If ToolVer_old_conv < CurrentYear_conv Then
 				MsgBox(TextValues.hw & ToolVer_old & TextValues.hy & Mid(CurrentYear, 3) & TextValues.ia, MsgBoxStyle.Information, TextValues.ic)
@@ -276,7 +276,7 @@ Public Class MainForm
         Me.Text = TextValues.ᥜ & Me.ProductVersion & TextValues.ᥞ & AppState.UserName & "]"
 
         'Ждем когда закончатся процессы загрузки
-		Do While ProcessHelper.ᝠᜂ(TextValues.ᥠ)
+		Do While ProcessHelper.ProcessExists(TextValues.ᥠ)
 			System.Threading.Thread.Sleep(500)
         Loop
 
@@ -285,7 +285,7 @@ Public Class MainForm
 		updateRunTime = CInt(Val(GetSetting(TextValues.ᥢ, TextValues.ᥤ, TextValues.ᥦ, "")))
 		If updateRunTime > 0 Then
 			updateFileName = AppState.StartPath & TextValues.ᥨ
-			If Not AppState.ᜦᜂ(updateFileName) Then updateFileName = ""
+			If Not AppState.FileExists(updateFileName) Then updateFileName = ""
         End If
 
         WorkerLaunchUpdate.WorkerSupportsCancellation = True
@@ -326,7 +326,7 @@ L3:
 #End Region
 
 	Private Sub MainForm_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
-		If e.KeyCode = Keys.F1 Then AppState.ᝌᜂ()
+		If e.KeyCode = Keys.F1 Then AppState.ShowHelp()
 	End Sub
 
 	Private Sub MainForm_Activated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Activated
@@ -335,7 +335,7 @@ L3:
 		AppState.IsActivate = True
 
 		isNotified = False
-		AppState.ᜨᜂ(Me.Handle, 0)
+		AppState.FlashWindow(Me.Handle, 0)
 		System.Windows.Forms.Application.DoEvents()
 
 		On Error GoTo 0
@@ -406,13 +406,13 @@ L3:
 
 	Private Sub WorkerLaunchTool_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles WorkerLaunchTool.DoWork
 		On Error Resume Next
-		If Not ProcessHelper.ᝠᜂ(TextValues.ᜎᜂ) Then
+		If Not ProcessHelper.ProcessExists(TextValues.ᜎᜂ) Then
 			If updateRunTime > 0 Then
 				If updateFileName.Length > 0 Then
-					If AppState.ᜦᜂ(updateFileName) Then
+					If AppState.FileExists(updateFileName) Then
 						Dim counter As Integer = 0
 						Do While True
-							If ProcessHelper.ᝠᜂ(TextValues.ᜐᜂ) Then
+							If ProcessHelper.ProcessExists(TextValues.ᜐᜂ) Then
 								counter += 1
                                 If counter > 10 Then Exit Do
                                 System.Threading.Thread.Sleep(1000)
@@ -437,7 +437,7 @@ L3:
 		If toolFileName.Length > 0 Then
 			Dim counter As Integer = 0
 			Do While True
-				If ProcessHelper.ᝠᜂ(TextValues.ik) Then
+				If ProcessHelper.ProcessExists(TextValues.ik) Then
 					counter += 1
                     If counter > 10 Then Exit Do
                     System.Threading.Thread.Sleep(1000)
@@ -460,7 +460,7 @@ L3:
 		Dim counter As Integer
 		counter = 0
 		Do While True
-			If ProcessHelper.ᝠᜂ(TextValues.im) OrElse ProcessHelper.ᝠᜂ(TextValues.ip) Then
+			If ProcessHelper.ProcessExists(TextValues.im) OrElse ProcessHelper.ProcessExists(TextValues.ip) Then
 				counter += 1
 				If counter > 10 Then e.Cancel = True : Exit Sub
 				System.Threading.Thread.Sleep(1000)
@@ -523,12 +523,12 @@ L3:
 		On Error GoTo 0
 		If needNotify Then
 			If Not isNotified Then
-				AppState.ᜨᜂ(Me.Handle, 999)
+				AppState.FlashWindow(Me.Handle, 999)
 				System.Windows.Forms.Application.DoEvents()
 				isNotified = True
 			End If
 		ElseIf isNotified Then
-			AppState.ᜨᜂ(Me.Handle, 0)
+			AppState.FlashWindow(Me.Handle, 0)
 		End If
 		If needReload Then
 			ShowListing(0, True)
@@ -602,7 +602,7 @@ L3:
 		If isReady = False Then Exit Sub
 		Oil = CInt(Val(Mid(LabelTitle.Text, 4, 2)))
 		If ComboMonth.SelectedIndex + 1 < Oil Then
-			Dim nday As Integer = AppState.ᝄᜂ(CInt(Val(ComboYear.Text)), ComboMonth.SelectedIndex + 1)
+			Dim nday As Integer = AppState.DaysInMonth(CInt(Val(ComboYear.Text)), ComboMonth.SelectedIndex + 1)
 			ShowListing(CByte(nday))
 		ElseIf ComboMonth.SelectedIndex + 1 > Oil Then
 			ShowListing(1)
@@ -751,10 +751,10 @@ L3:
 	Private Sub ButtonToday_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonToday.Click
 		On Error Resume Next
 		Dim FullDate As String = Format(Now, TextValues.ᝈᜂ)
-        Dim WorkYear As String = AppState.ᝈᜂ(FullDate, 4)
+        Dim WorkYear As String = AppState.Lefts(FullDate, 4)
 		Dim found, Oil, Vid As Integer
 		Vid = CInt(Val(Mid(FullDate, 5, 2)) - 1)
-		Oil = CInt(Val(AppState.ᝊᜂ(FullDate, 2)))
+		Oil = CInt(Val(AppState.Rights(FullDate, 2)))
 
 		isReady = False
 		found = ComboYear.FindString(WorkYear)
@@ -806,7 +806,7 @@ L3:
 	End Sub
 
     Private Sub ButtonHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonHelp.Click
-        Call AppState.ᝌᜂ()
+        Call AppState.ShowHelp()
     End Sub
 
 
@@ -814,10 +814,10 @@ L3:
     Private Sub ButtonOpenFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOpenFile.Click
 		On Error Resume Next
 		Dim localFile As String = AppState.StartPath & TextValues.iz
-		If AppState.ᜦᜂ(localFile) Then
+		If AppState.FileExists(localFile) Then
 			Process.Start(localFile)
             If ButtonLs.ForeColor = Color.Black AndAlso ButtonToday.ForeColor = Color.Black Then
-				AppState.ᜨᜂ(Me.Handle, 0)
+				AppState.FlashWindow(Me.Handle, 0)
             End If
         End If
 		ButtonOpenFile.Font = fontRegular
@@ -856,15 +856,15 @@ L3:
 		isListing = True
 
 		ShowMessage(TextValues.jb, 1)							' Индикация ожидания
-		AppState.ᝂᜂ()
+		AppState.GetDateAndTime()
 
 		Dim WorkYearNum As Integer
 		Dim WorkMonNum As Integer
 		Dim YearNum As Integer
 
         If DayX = 0 Then
-			FullDate = AppState.ᝈᜂ(AppState.WorkDate, 6)
-			WorkYearNum = CInt(Val(AppState.ᝈᜂ(FullDate, 4)))
+			FullDate = AppState.Lefts(AppState.WorkDate, 6)
+			WorkYearNum = CInt(Val(AppState.Lefts(FullDate, 4)))
 			With ComboYear
 				.Items.Clear()
 				For YearNum = AppState.BegYear To WorkYearNum
@@ -872,9 +872,9 @@ L3:
 				Next YearNum
 				.SelectedIndex = .Items.Count - 1
 			End With
-			WorkMonNum = CInt(Val(AppState.ᝊᜂ(FullDate, 2)) - 1)
+			WorkMonNum = CInt(Val(AppState.Rights(FullDate, 2)) - 1)
 			ComboMonth.SelectedIndex = WorkMonNum
-			DayX = CByte(Val(AppState.ᝊᜂ(AppState.WorkDate, 2)))
+			DayX = CByte(Val(AppState.Rights(AppState.WorkDate, 2)))
 		End If
 
 		' Заполнить ShowDate
@@ -886,7 +886,7 @@ L3:
 
 		sMonth = AppState.ShowYear & Format(AppState.ShowMonth, TextValues.jd)
 		sDate = sMonth & Format(DayX, TextValues.ᝀᜂ)
-		TitleDate = AppState.ᝊᜂ(sDate, 2) & "." & Mid(sDate, 5, 2) & "." & AppState.ShowYear & TextValues.jg
+		TitleDate = AppState.Rights(sDate, 2) & "." & Mid(sDate, 5, 2) & "." & AppState.ShowYear & TextValues.jg
 		sFileName = sDate & TextValues.ji
 
 		If sDate = AppState.WorkDate Then ButtonTools.Enabled = True
@@ -968,7 +968,7 @@ L0:
 			ShowMessage(TextValues.ᝮᜂ)
 			Err.Clear()
 		Else
-			If AppState.ᝈᜂ(TextContent.Text.TrimStart().ToUpper(), 4) = TextValues.ᝰᜂ Then ShowMessage()
+			If AppState.Lefts(TextContent.Text.TrimStart().ToUpper(), 4) = TextValues.ᝰᜂ Then ShowMessage()
 		End If
 		If Not Me.Enabled Then Me.Enabled = True
 		TimerLoadUpdates.Start()
@@ -1020,7 +1020,7 @@ L0:
         counter = 0
         ' Проверки запущены ?
         Do While True
-            If ProcessHelper.ᝠᜂ(TextValues.ឆᜂ) OrElse ProcessHelper.ᝠᜂ(TextValues.ឈᜂ) Then
+            If ProcessHelper.ProcessExists(TextValues.ឆᜂ) OrElse ProcessHelper.ProcessExists(TextValues.ឈᜂ) Then
                 counter += 1
                 If counter > 10 Then
                     Exit Sub
@@ -1077,12 +1077,12 @@ L0:
 		' Совместим состояния
 		If needNotify Then
 			If Not isNotified Then
-				AppState.ᜨᜂ(Me.Handle, 999)
+				AppState.FlashWindow(Me.Handle, 999)
 				System.Windows.Forms.Application.DoEvents()
 				isNotified = True
 			End If
 		ElseIf isNotified Then
-			AppState.ᜨᜂ(Me.Handle, 0)
+			AppState.FlashWindow(Me.Handle, 0)
 		End If
 		If needReload Then
 			ShowListing(0, True)
@@ -1138,7 +1138,7 @@ L1:
         ' Проверка кнопок и переключение дней ...
         '--------------------------------------------------------------------------------------------------------
 		On Error GoTo L0
-		Dim LastDay As Integer = AppState.ᝄᜂ(WorkYear, WorkMon)
+		Dim LastDay As Integer = AppState.DaysInMonth(WorkYear, WorkMon)
 		If WorkDay > LastDay Then WorkDay = LastDay
 
 		Dim dayButton As Button          ' Переменная для проверки кнопок дней ...
@@ -1170,10 +1170,10 @@ L0:
 		Dim iFunc As Boolean = False
 		On Error Resume Next
 
-		If ProcessHelper.ᝠᜂ(TextValues.ឲᜂ) Then
+		If ProcessHelper.ProcessExists(TextValues.ឲᜂ) Then
 			MsgBox(TextValues.jq, MsgBoxStyle.Information, TextValues.js)
-			If ProcessHelper.ᝠᜂ(TextValues.ju) Then
-				ProcessHelper.ph(TextValues.jw)
+			If ProcessHelper.ProcessExists(TextValues.ju) Then
+				ProcessHelper.KillProcessByName(TextValues.jw)
 			End If
 		End If
 
@@ -1284,7 +1284,7 @@ L0:
 		'-----------------------------------------------------------------------------------------------
 		On Error Resume Next
 
-		If AppState.ᝈᜂ(Version, 1).ToUpper() = "I" Then
+		If AppState.Lefts(Version, 1).ToUpper() = "I" Then
 			Version = Mid(Version, 2)
 
 			Dim RunTime_LastNew As String
@@ -1313,7 +1313,7 @@ L0:
 					.Download(bzFile, fPZ)
 					If Err.Number <> 0 Then Exit Sub
 
-					If AppState.ᜦᜂ(fPZ) Then
+					If AppState.FileExists(fPZ) Then
 						'... Запомнить новую версию
 						SaveSetting(TextValues.lq, TextValues.ls, TextValues.lu, Version)
 						System.Diagnostics.Process.Start(fPZ)
@@ -1326,7 +1326,7 @@ L0:
 			Dim fLoc As String = AppState.StartPath & TextValues.ly & fName
 
 			If Not IsPlainFileName(fName) Then Exit Sub
-			If AppState.ᜦᜂ(fLoc) Then Exit Sub
+			If AppState.FileExists(fLoc) Then Exit Sub
 
 			Using client As New Ftp
 				With client

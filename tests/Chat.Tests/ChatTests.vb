@@ -132,7 +132,7 @@ Public Class ChatForm
 
 	Public Sub New()
 		SavedName("Ann")
-		AppState.ᝂᜂ()
+		AppState.GetDateAndTime()
 		Today = AppState.WorkDate
 		Using client As New FluentFTP.FtpClient(AppState.ServerIP, AppState.MB_Chat, AppState.PassFTP)
 			client.Connect()
