@@ -33,7 +33,7 @@ Partial Public Class f_000_Main
 #End Region
 
 #Region "Form"
-    Private Sub ᜃᜓ(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dgvBooks.Resize
+    Private Sub dgvBooks_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dgvBooks.Resize
         ' The main list has 9 columns and the full list has 11. If the bound table has fewer
         ' columns, each failing width assignment is skipped and the rest still run.
         On Error Resume Next
@@ -83,7 +83,7 @@ Partial Public Class f_000_Main
         If e.Control Then ba = True
     End Sub
 
-    Private Sub ᜅᜓ(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
+    Private Sub f_000_Main_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
         ba = False
         If e.KeyCode = Keys.F1 Then
             ShowHelp(FCX, FCY)
@@ -92,7 +92,7 @@ Partial Public Class f_000_Main
         End If
     End Sub
 
-    Private Sub ᜆᜓ(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub f_000_Main_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         On Error Resume Next
         If bb Then bp()
         ' Only a logged-in user with an ID above 0 is written to the database on close.
@@ -146,22 +146,22 @@ Partial Public Class f_000_Main
 #End Region
 
 #Region "Buttons"
-    Private Sub ᜊᜓ(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrChecker.Tick
-        ᜑᜓ()
+    Private Sub tmrChecker_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrChecker.Tick
+        PaintFlaggedButtons()
     End Sub
 
-    Private Sub ᜋᜓ(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrSYS.Tick
+    Private Sub tmrSYS_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrSYS.Tick
         bf()
     End Sub
 
-    Private Sub ᜌᜓ(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrStop.Tick
+    Private Sub tmrStop_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrStop.Tick
         If UserType < 101 Then bg()
     End Sub
 
     ''' <summary>
-    ''' Setting al and am lets ᜑᜓ turn btnChat and btnMsg red from the next tick onward.
+    ''' Setting al and am lets PaintFlaggedButtons turn btnChat and btnMsg red from the next tick onward.
     ''' </summary>
-    Private Sub ᜍᜓ(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrChatAndLS.Tick
+    Private Sub tmrChatAndLS_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrChatAndLS.Tick
         tmrChatAndLS.Stop()
         al = True
         am = True
@@ -169,7 +169,7 @@ Partial Public Class f_000_Main
 #End Region
 
 #Region "Timers"
-    Private Sub ᜎᜓ(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrAgent.Tick
+    Private Sub tmrAgent_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrAgent.Tick
         On Error Resume Next
         ' The timer is paused while processes start and restarted afterwards. Because errors are
         ' skipped, a failed start still reaches the restart.
@@ -184,7 +184,7 @@ Partial Public Class f_000_Main
         On Error GoTo 0
     End Sub
 
-    Private Sub ᜏᜓ(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrIP.Tick
+    Private Sub tmrIP_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrIP.Tick
         On Error Resume Next
         ' The timer is stopped before the worker starts, so ticks cannot queue further runs while
         ' it is busy. The worker restarts the timer only when it needs to retry.
@@ -193,7 +193,7 @@ Partial Public Class f_000_Main
         On Error GoTo 0
     End Sub
 
-    Private Sub ᜐᜓ(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrFocus.Tick
+    Private Sub tmrFocus_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrFocus.Tick
         tmrFocus.Stop()
         txtFind.Focus()
     End Sub
@@ -204,7 +204,7 @@ Partial Public Class f_000_Main
     ''' The timer is stopped while the flags are read and restarted at the end, so each tick
     ''' refreshes every button once.
     ''' </summary>
-    Private Sub ᜑᜓ()
+    Private Sub PaintFlaggedButtons()
         On Error Resume Next
         tmrChecker.Stop()
 

@@ -8,7 +8,7 @@ Partial Public Class f_000_Main
     ''' הכנסת ספרים לאנגין
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub tmrChecker_Tick(sender As System.Object, e As System.EventArgs) Handles btnSend.Click
+    Private Sub btnSend_Click(sender As System.Object, e As System.EventArgs) Handles btnSend.Click
 
         'יצירת משתנים שישמשו את הפונקציה
         Dim TransS As SqlTransaction = Nothing

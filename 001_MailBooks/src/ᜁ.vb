@@ -185,7 +185,7 @@ Friend NotInheritable Class ᜁ
     Friend Const ayo As String = "UPDATE Users SET IP1 = '"
     Friend Const ayq As String = "', IP2 = '"
     Friend Const ays As String = "' WHERE Id = "
-    ' The grid's columns come first, in the order the widths (ᜃᜓ) and the own-book column (8) count them.
+    ' The grid's columns come first, in the order the widths (dgvBooks_Resize) and the own-book column (8) count them.
     Friend Const ayu As String = "SELECT m.Author, m.Name, m.NameOfSeria, m.PartNumber, m.Lang, m.Year, COALESCE(g.Genre, IF(m.Genre REGEXP '^[0-9]*$', '', m.Genre)) AS GenreName, m.Fdate, CAST('' AS CHAR(10)) AS Own, m.BookID, m.Code, m.CodeOfAuth, m.CodeOfSeria, m.Genre, m.HasAnnot, m.Rating, m.RatingNum, n.Name2 AS Author2, n.LatName AS LatAuthor, (SELECT b.LatName FROM Books b WHERE b.BookID = m.BookID) AS LatName FROM MainList m JOIN Names n ON n.Code = m.CodeOfAuth LEFT JOIN Genres g ON g.GenreID = m.Genre ORDER BY m.Author, m.Name"
     Friend Const ayw As String = "SortColumn"
     Friend Const ayy As String = "SortOrder"

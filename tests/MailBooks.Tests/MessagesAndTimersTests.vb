@@ -96,10 +96,10 @@ Public Class MessagesAndTimersTests
         Dim F As f_000_Main = StartMain(1)
         Try
             SaveSetting("MailBooks", "Flags", "Requests", "0")
-            Run(F, "ᜊᜓ")
+            Run(F, "tmrChecker_Tick")
             Assert.Equal(Color.Black, F.btnRequests.ForeColor)
             SaveSetting("MailBooks", "Flags", "Requests", "1")
-            Run(F, "ᜊᜓ")
+            Run(F, "tmrChecker_Tick")
             Assert.Equal(Color.Red, F.btnRequests.ForeColor)
             Assert.StartsWith("Ο Αρχειοθέτης", F.Text)
             Assert.Contains("Developer1", F.Text)
@@ -128,10 +128,10 @@ Public Class MessagesAndTimersTests
             SaveSetting("MailBooks", "Sys", "AgentInfo", Stem)
             SaveSetting("MailBooks", "Sys", "Info", "1")
             Closer.Start()
-            Run(F, "ᜊᜓ")
+            Run(F, "tmrChecker_Tick")
             Assert.True(F.tmrSYS.Enabled)
-            Run(F, "ᜋᜓ")
-            Run(F, "ᜋᜓ")
+            Run(F, "tmrSYS_Tick")
+            Run(F, "tmrSYS_Tick")
         Finally
             Closer.Dispose()
             SaveSetting("MailBooks", "Sys", "AgentInfo", "")
@@ -152,13 +152,13 @@ Public Class MessagesAndTimersTests
             ' The screen stops ordinary users (developers are exempt): the session runs as one.
             m_Common.UserType = m_Common.eUserType.User
             SaveSetting("MailBooks", "Stop", "Count", "1")
-            Run(F, "ᜊᜓ")
+            Run(F, "tmrChecker_Tick")
             Assert.True(F.tmrStop.Enabled)
             Using New WhenShown(Of f_999_StopWork)(Sub(s)
                                                        Shown = True
                                                        s.tmrExit.Stop() : s.tmrExit.Interval = 300 : s.tmrExit.Start() ' its 90 seconds, shortened
                                                    End Sub)
-                Run(F, "ᜌᜓ")
+                Run(F, "tmrStop_Tick")
             End Using
         Finally
             m_Common.UserType = UserType
