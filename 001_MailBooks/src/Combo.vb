@@ -723,9 +723,9 @@ Partial Public Class Combo
 
         If e.X >= CW - BW Then MState = STATE.HoverButton Else MState = STATE.Out
 
-        ' Releasing the mouse anywhere on the control raises Click, whatever CommonClick is set
-        ' to.
-        RaiseEventClick(LBL.Text, False)
+        ' Releasing the left button anywhere on the control raises Click, whatever CommonClick is
+        ' set to.
+        If e.Button = MouseButtons.Left AndAlso ClientRectangle.Contains(e.Location) Then RaiseEventClick(LBL.Text, False)
         Invalidate()
         MyBase.OnMouseUp(e)
 
