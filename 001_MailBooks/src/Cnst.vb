@@ -1,4 +1,4 @@
-' The strings of m_Common.7.vb, which reads them as Cnst.member.
+' The strings of m_Common.LogAndNames.vb, which reads them as Cnst.member.
 ' A value the code computes with (SQL that fits the schema in Data/*.sql, a column, table or registry name,
 ' a character that RepairName or FormatToFileName replaces) holds the plainest value that makes its callers
 ' work; a text that is only shown to a user holds its own member name.

@@ -1,4 +1,4 @@
-' The bare names that m_Common's pieces (M_Common.2.vb, m_Common.3.vb, m_Common.6.vb) read as strings.
+' The bare names that m_Common's pieces (m_Common.Records.vb, m_Common.UpdatesAndSignIn.vb, m_Common.Lookups.vb) read as strings.
 ' A value the code computes with (SQL that fits the schema in Data/*.sql, a table, column or key name, a
 ' registry App/Section/Key) holds the plainest value that makes its callers work; a text only shown to a user
 ' (a caption, a button's text or tooltip) holds its own member name.
@@ -6,7 +6,7 @@
 ' f_100_Book also reads are Friend.
 Partial Module m_Common
 
-#Region "M_Common.2.vb"
+#Region "m_Common.Records.vb"
     ' TBL_AddColumnRepo: the keys of a column's ExtendedProperties ("Length" is also read by f_000_Main's Load).
     Private Const c_ColPixels As String = "Pixels"
     Private Const c_ColLenght As String = "Length"
@@ -109,14 +109,14 @@ Partial Module m_Common
     Private Const YearPar As String = "Year = @1 "
 #End Region
 
-#Region "m_Common.3.vb"
+#Region "m_Common.UpdatesAndSignIn.vb"
     ' DeleteDesc: the cells of a row of my list (DT_Full): the entry, its book and its date.
     Friend Const _SourceID As String = "DescID"
     Friend Const _DescID As String = "BookID"
     Friend Const _ToDate As String = "ToDate"
 #End Region
 
-#Region "m_Common.6.vb"
+#Region "m_Common.Lookups.vb"
     ' The pickers' captions and buttons.
     Private Const cFirstNames As String = "cFirstNames"
     Private Const cSecondName As String = "cSecondName"

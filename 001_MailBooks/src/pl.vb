@@ -1,4 +1,4 @@
-' The strings of m_Common.8.vb, which reads them as pl.member (RepairLatNames: SQL, tables and columns) and
+' The strings of m_Common.Text.vb, which reads them as pl.member (RepairLatNames: SQL, tables and columns) and
 ' StringSC.member (BookTitleIsCorrect: the markers it looks for in a title).
 ' A value the code computes with holds the plainest value that makes its callers work (SQL, table and column
 ' names that fit the schema in Data/*.sql).

@@ -1,4 +1,4 @@
-' The column captions of the book lists in m_Common.5.vb, which reads them as qq.member.
+' The column captions of the book lists in m_Common.BookPickers.vb, which reads them as qq.member.
 ' Texts only shown to a user: each holds its own member name.
 ' A class of constants, not a Module, so that its short member names stay out of the project's namespace.
 Friend NotInheritable Class qq

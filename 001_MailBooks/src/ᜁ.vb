@@ -1,4 +1,4 @@
-' The strings of f_000_Main.3.vb, f_000_Main.4.vb and m_Common.4.vb, which read them as ᜁ.member.
+' The strings of f_000_Main.FormAndTimers.vb, f_000_Main.Find.vb and m_Common.Lists.vb, which read them as ᜁ.member.
 ' A value the code computes with (SQL that fits the schema in Data/*.sql, a DataTable filter, a column,
 ' table or file name, a registry App/Section/Key, a process name, a format) holds the plainest value that
 ' makes its callers work; a text that is only shown to a user holds its own member name.

@@ -1,6 +1,6 @@
 ' Stands in for the satellite program that MailBooks starts beside itself at start-up: the server settings' LastExeFile
-' (Agent.exe in 001_MailBooks/src/Data/ftp/MB_Settings/LastEXE.xml), started with the user's ID (f_000_Main.2.vb) and
-' ended by its process name on exit (f_000_Main.3.vb, KillProcessByName). It only stays running: until it is ended,
+' (Agent.exe in 001_MailBooks/src/Data/ftp/MB_Settings/LastEXE.xml), started with the user's ID (f_000_Main.Start.vb) and
+' ended by its process name on exit (f_000_Main.FormAndTimers.vb, KillProcessByName). It only stays running: until it is ended,
 ' or until the program that started it is gone. The build bundles it with mkbundle (mono-complete) into a native
 ' Agent.exe (see Agent.vbproj), which runs under its own process name as the satellite does; a Mono program would
 ' otherwise be named "mono-sgen" and could not be found or ended by name.

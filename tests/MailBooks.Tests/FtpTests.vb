@@ -1,7 +1,7 @@
 Imports Limilabs.FTP.Client
 
 Public Class FtpTests
-    ' The start-up settings file (f_000_Main.2.vb) downloaded as MB_Settings with the program's settings
+    ' The start-up settings file (f_000_Main.Start.vb) downloaded as MB_Settings with the program's settings
     ' reads into a DataTable with all its columns.
     <Fact>
     Public Sub StartupSettingsFileReadsIntoDataTable()

@@ -1,7 +1,7 @@
 -- MailBooks database: tables, views, procedures and the GETDATE() function.
 -- Loaded by stubs/start-servers.sh into a fresh MariaDB database (sql_mode MSSQL, lower_case_table_names=1).
 -- Column order matters where the code reads by position: DT_UserData returns Users' columns, of which
--- column 11 (NewPass), 17 (Deleted) and 18 (HideBooks) are read by number (f_000_Main.2.vb).
+-- column 11 (NewPass), 17 (Deleted) and 18 (HideBooks) are read by number (f_000_Main.Start.vb).
 -- Ids the client makes as MAX+1 (Users.Id, Books.BookID, Descriptions.DescID) are not AUTO_INCREMENT.
 
 CREATE FUNCTION GETDATE() RETURNS DATETIME(3) NOT DETERMINISTIC RETURN NOW(3);
@@ -38,7 +38,7 @@ CREATE TABLE UserRights (
   TaskID INT NOT NULL
 );
 
--- Start-up activity log (f_000_Main.2.vb).
+-- Start-up activity log (f_000_Main.Start.vb).
 CREATE TABLE ActionsLogMB (
   LogID INT NOT NULL AUTO_INCREMENT PRIMARY KEY,
   RCTS VARCHAR(10) NULL,
@@ -173,7 +173,7 @@ CREATE TABLE Links (
   Link VARCHAR(500) NOT NULL DEFAULT ''
 );
 
--- Books a user offers for sending (f_000_Main.8.vb).
+-- Books a user offers for sending (f_000_Main.SendBooks.vb).
 CREATE TABLE AllBooks (
   BookID INT NOT NULL AUTO_INCREMENT PRIMARY KEY,
   BookInternID VARCHAR(100) NOT NULL DEFAULT '',
@@ -187,7 +187,7 @@ CREATE TABLE AllBooks (
   ToUser INT NOT NULL DEFAULT 0
 );
 
--- Requests for a book from one user to its owner (f_000_Main.7.vb).
+-- Requests for a book from one user to its owner (f_000_Main.Buttons.vb).
 CREATE TABLE Requests (
   ReqID INT NOT NULL AUTO_INCREMENT PRIMARY KEY,
   FromUser INT NOT NULL,
@@ -198,7 +198,7 @@ CREATE TABLE Requests (
   Status INT NOT NULL DEFAULT 0
 );
 
--- Books sent and waiting on the FTP server for their recipient (f_000_Main.9.vb).
+-- Books sent and waiting on the FTP server for their recipient (f_000_Main.GetBooksAndRequests.vb).
 CREATE TABLE SentBooks (
   SentID INT NOT NULL AUTO_INCREMENT PRIMARY KEY,
   BookId INT NOT NULL,
@@ -213,7 +213,7 @@ CREATE TABLE SentBooks (
   SentDate DATETIME(3) NOT NULL DEFAULT CURRENT_TIMESTAMP(3)
 );
 
--- Books that may not be listed or sent, with the users exempted (m_Common.4.vb, m_Common.7.vb).
+-- Books that may not be listed or sent, with the users exempted (m_Common.Lists.vb, m_Common.LogAndNames.vb).
 CREATE TABLE BannedBooks (
   BanID INT NOT NULL AUTO_INCREMENT PRIMARY KEY,
   BookID INT NOT NULL,
@@ -224,7 +224,7 @@ CREATE TABLE BannedBooks (
   DisDate VARCHAR(30) NOT NULL DEFAULT ''
 );
 
--- Numbered information texts (f_000_Main.5.vb): the text and a file or link to open.
+-- Numbered information texts (f_000_Main.ListsAndFilters.vb): the text and a file or link to open.
 CREATE TABLE InfoTexts (
   Num INT NOT NULL PRIMARY KEY,
   InfoText VARCHAR(2000) NOT NULL DEFAULT '',

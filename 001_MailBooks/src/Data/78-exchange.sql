@@ -1,4 +1,4 @@
--- The book exchange (f_000_Main.7/.8/.9: request a book, send it, receive it), beyond 01_schema.sql.
+-- The book exchange (f_000_Main.Buttons, .SendBooks, .GetBooksAndRequests: request a book, send it, receive it), beyond 01_schema.sql.
 -- The program writes a request (Requests), sends what stands in its sending list (AllBooks) and receives what
 -- stands in its list of sent books (SentBooks); the server joins the three.
 

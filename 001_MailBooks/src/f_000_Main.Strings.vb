@@ -6,7 +6,7 @@ Partial Public Class f_000_Main
     ' App/Section/Key, a format) holds the plainest value that makes its callers work; a text that is
     ' only shown to a user holds its own name.
 
-#Region "Start (f_000_Main.2)"
+#Region "Start (f_000_Main.Start)"
     Private Const gsAppName As String = "MailBooks"
     Private Const gsDesktopRegSec As String = "Desktop"
     Private Const gsX As String = "X"
@@ -50,7 +50,7 @@ Partial Public Class f_000_Main
     End Class
 #End Region
 
-#Region "Levels, updates, info texts (f_000_Main.5)"
+#Region "Levels, updates, info texts (f_000_Main.ListsAndFilters)"
     ' RemeberFormSizes writes the keys the start reads the window position from.
     Private Const MySettingsName As String = gsAppName
     Private Const cISOptionSection As String = gsDesktopRegSec
@@ -106,7 +106,7 @@ Partial Public Class f_000_Main
     End Class
 #End Region
 
-#Region "Grid and menu (f_000_Main.6)"
+#Region "Grid and menu (f_000_Main.GridAndMenu)"
     Private Const g_00b As String = "BookID"
     Private Const g_00d As String = "DescID"
     Private Const g_01b As String = "BookID"
@@ -157,7 +157,7 @@ Partial Public Class f_000_Main
     Private Const g_0a7 As String = "^{END}"
 #End Region
 
-#Region "Buttons (f_000_Main.7)"
+#Region "Buttons (f_000_Main.Buttons)"
     ''' <summary>The strings of the button handlers, by number.</summary>
     Private Function x8(ByVal n As Integer) As String
         Select Case n
@@ -193,7 +193,7 @@ Partial Public Class f_000_Main
     End Function
 #End Region
 
-#Region "Send books (f_000_Main.8)"
+#Region "Send books (f_000_Main.SendBooks)"
     Private Const gs_BooksBindingXMLfileName As String = "BooksBinding.xml"
     Private Const gs_BooksBindingXMLtblName As String = "BooksBinding"
     Private Const gs_BooksBindingXMLTable As String = "Books"
@@ -259,7 +259,7 @@ Partial Public Class f_000_Main
     Private Const gs_Err2 As String = "gs_Err2"
 #End Region
 
-#Region "Get books, requests, messages, chat, hide (f_000_Main.9)"
+#Region "Get books, requests, messages, chat, hide (f_000_Main.GetBooksAndRequests)"
     Private Const AppName As String = "MailBooks"
     Private Const GetBooks_AppName As String = "MailBooks"
     Private Const GetBooks_SectionName As String = "Flags"
