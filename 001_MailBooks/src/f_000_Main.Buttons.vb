@@ -6,8 +6,8 @@ Imports MailBooks.ms_GeneralFunctions
 Partial Public Class f_000_Main
     Inherits MailBooks.RForm
 
-    Private ag As DataTable
-    Private ah As DataTable
+    Private dtLanguages As DataTable
+    Private dtFormats As DataTable
 
 #Region "Главное меню"
     Private Sub btnLogs_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLogs.Click
@@ -90,7 +90,7 @@ Partial Public Class f_000_Main
 
         Dim DDEx As New DropDown
         Dim DDS As m_DropDownSettings.s_DropDownSettings
-        DDS = DropDownSettings(Me, DDEx, ah, False, txtFormat, txtFind, 1, "", ah.Rows.Count, txtFormat.Left, txtFormat.Bottom + 1, txtFormat.Width + 24, 0, 0, 1, 0, Nothing, Nothing, Nothing, True, 20, False, 1, 20, 1, True, Nothing, Nothing, Nothing, Nothing, 5, 1, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, True, Nothing, Nothing, False, "")
+        DDS = DropDownSettings(Me, DDEx, dtFormats, False, txtFormat, txtFind, 1, "", dtFormats.Rows.Count, txtFormat.Left, txtFormat.Bottom + 1, txtFormat.Width + 24, 0, 0, 1, 0, Nothing, Nothing, Nothing, True, 20, False, 1, 20, 1, True, Nothing, Nothing, Nothing, Nothing, 5, 1, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, True, Nothing, Nothing, False, "")
         If DDEx.SetDropDownSettings(DDS) Then NDD.ShowDropDown(DDS)
     End Sub
 
@@ -99,7 +99,7 @@ Partial Public Class f_000_Main
         Dim DDEx As New DropDown
         Dim DDS As m_DropDownSettings.s_DropDownSettings
         Dim xColumns As String = ""
-        DDS = DropDownSettings(Me, DDEx, ag, False, txtLang, txtFind, 1, xColumns, ag.Rows.Count, txtLang.Left, txtLang.Bottom + 1, txtLang.Width + 24, 0, 0, 1, 0, New HorizontalAlignment() {HorizontalAlignment.Left, HorizontalAlignment.Center, HorizontalAlignment.Left, HorizontalAlignment.Left, HorizontalAlignment.Left, HorizontalAlignment.Left}, New Integer() {0, txtLang.Width + 21, 0, 0, 0, 0}, Nothing, True, 20, False, 1, 20, 1, True, Nothing, Nothing, Nothing, Nothing, 5, 1, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, True, Nothing, Nothing, False, "")
+        DDS = DropDownSettings(Me, DDEx, dtLanguages, False, txtLang, txtFind, 1, xColumns, dtLanguages.Rows.Count, txtLang.Left, txtLang.Bottom + 1, txtLang.Width + 24, 0, 0, 1, 0, New HorizontalAlignment() {HorizontalAlignment.Left, HorizontalAlignment.Center, HorizontalAlignment.Left, HorizontalAlignment.Left, HorizontalAlignment.Left, HorizontalAlignment.Left}, New Integer() {0, txtLang.Width + 21, 0, 0, 0, 0}, Nothing, True, 20, False, 1, 20, 1, True, Nothing, Nothing, Nothing, Nothing, 5, 1, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, True, Nothing, Nothing, False, "")
         If DDEx.SetDropDownSettings(DDS) Then NDD.ShowDropDown(DDS)
     End Sub
 

@@ -2,7 +2,7 @@ Partial Public Class f_000_Main
     Inherits RForm
 
     Private f As TxtEx
-    Private ay As enmListType
+    Private FindListType As enmListType
 
     Private Sub Find(Optional filterId As Integer = 0, Optional selectRow As Integer = -1, Optional firstRow As Integer = -1)
 
@@ -226,7 +226,7 @@ IIf(sortOrder = ᜁ.ᜬᜈ, Windows.Forms.SortOrder.Descending, Windows.Forms.So
             QueryScrollFormat(DSB.Tables(ᜁ.bap), formatText)
             ' QueryScroll runs on the full list only for FullList and MyList. Format filtering via
             ' QueryScrollFormat always runs.
-            If ay = enmListType.FullList OrElse ay = enmListType.MyList Then
+            If FindListType = enmListType.FullList OrElse FindListType = enmListType.MyList Then
                 QueryScroll(DSB.Tables(ᜁ.bar), langText)
             End If
             dgvBooks.DataSource = DSB

@@ -15,18 +15,18 @@ Partial Public Class f_000_Main
 #Region "Vars"
     Private d As RadioBtn
     Private u As Line3D
-    Private ៜᜓ As Boolean
-    Private ai As Boolean
-    Private aj As Boolean
+    Private InfoShowing As Boolean
+    Private StopWorkShowing As Boolean
+    Private MessagesShowing As Boolean
     Private ak As String
-    Private al As Boolean
-    Private am As Boolean
+    Private CheckChat As Boolean
+    Private CheckMessages As Boolean
     Private an As String
     Private ap As String
     Private aq As String
     Private az As eWhich
-    Private ba As Boolean
-    Private bb As Boolean
+    Private CtrlHeld As Boolean
+    Private SaveSizesOnClose As Boolean
 #End Region
 
 #Region "Controls"
@@ -78,23 +78,23 @@ Partial Public Class f_000_Main
         On Error GoTo 0
     End Sub
 
-    Private Sub ᜄᜓ(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs)
-        ' ba is true only between a key press with Ctrl held and the next key release.
-        If e.Control Then ba = True
+    Private Sub f_000_Main_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+        ' CtrlHeld is true only between a key press with Ctrl held and the next key release.
+        If e.Control Then CtrlHeld = True
     End Sub
 
     Private Sub f_000_Main_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
-        ba = False
+        CtrlHeld = False
         If e.KeyCode = Keys.F1 Then
             ShowHelp(FCX, FCY)
         ElseIf e.KeyCode = Keys.Escape Then
-            Call bt(Nothing, New System.EventArgs)
+            Call ExitByEsc(Nothing, New System.EventArgs)
         End If
     End Sub
 
     Private Sub f_000_Main_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         On Error Resume Next
-        If bb Then bp()
+        If SaveSizesOnClose Then SaveFormSizes()
         ' Only a logged-in user with an ID above 0 is written to the database on close.
         If UserID > 0 Then
             If OpenDataBase(FCX, FCY) Then
@@ -151,20 +151,20 @@ Partial Public Class f_000_Main
     End Sub
 
     Private Sub tmrSYS_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrSYS.Tick
-        bf()
+        ShowSystemInfo()
     End Sub
 
     Private Sub tmrStop_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrStop.Tick
-        If UserType < 101 Then bg()
+        If UserType < 101 Then ShowStopWork()
     End Sub
 
     ''' <summary>
-    ''' Setting al and am lets PaintFlaggedButtons turn btnChat and btnMsg red from the next tick onward.
+    ''' Setting CheckChat and CheckMessages lets PaintFlaggedButtons turn btnChat and btnMsg red from the next tick onward.
     ''' </summary>
     Private Sub tmrChatAndLS_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrChatAndLS.Tick
         tmrChatAndLS.Stop()
-        al = True
-        am = True
+        CheckChat = True
+        CheckMessages = True
     End Sub
 #End Region
 
@@ -208,7 +208,7 @@ Partial Public Class f_000_Main
         On Error Resume Next
         tmrChecker.Stop()
 
-        If aj OrElse Not am Then
+        If MessagesShowing OrElse Not CheckMessages Then
             btnMsg.ForeColor = Color.Black
         Else
             If GetSetting(ᜁ.aur, ᜁ.aut, ᜁ.auv, "") = "0" Then
@@ -236,7 +236,7 @@ Partial Public Class f_000_Main
             btnSend.ForeColor = Color.Red
         End If
 
-        If al Then
+        If CheckChat Then
             ' These are string comparisons, so an empty or missing setting never counts as greater
             ' than "0".
             If GetSetting(ᜁ.ៜᜇ, ᜁ.avp, ᜁ.avr, "") > "0" OrElse GetSetting(ᜁ.avt, ᜁ.avv, ᜁ.avx, "") > "0" Then
@@ -251,16 +251,16 @@ Partial Public Class f_000_Main
         If GetSetting(ᜁ.avz, ᜁ.awb, ᜁ.awd, "") > "0" _
        OrElse GetSetting(ᜁ.awf, ᜁ.awh, ᜁ.awj, "") > "0" _
        OrElse GetSetting(ᜁ.awl, ᜁ.awn, ᜁ.awp, "") > "0" Then
-            ' ៜᜓ is true while bf is showing its dialogs, which keeps the timer from starting it
+            ' InfoShowing is true while ShowSystemInfo is showing its dialogs, which keeps the timer from starting it
             ' again on top of itself.
-            If Not ៜᜓ Then tmrSYS.Start()
+            If Not InfoShowing Then tmrSYS.Start()
         End If
 
         If GetSetting(ᜁ.awr, ᜁ.awt, ᜁ.awv, "") > "0" _
            OrElse GetSetting(ᜁ.awx, ᜁ.awz, ᜁ.axb, "") > "0" _
            OrElse GetSetting(ᜁ.axd, ᜁ.axf, ᜁ.axg, "") > "0" Then
-            ' ai plays the same role for bg and tmrStop.
-            If Not ai Then tmrStop.Start()
+            ' StopWorkShowing plays the same role for ShowStopWork and tmrStop.
+            If Not StopWorkShowing Then tmrStop.Start()
         End If
 
         Dim LUsers As String = GetSetting(ᜁ.axi, ᜁ.axk, ᜁ.axm, "")
@@ -296,8 +296,8 @@ Partial Public Class f_000_Main
         On Error GoTo 0
     End Sub
 
-    Private Sub bf()
-        ៜᜓ = True
+    Private Sub ShowSystemInfo()
+        InfoShowing = True
         tmrSYS.Stop()
         On Error GoTo Herr
 
@@ -364,16 +364,16 @@ Partial Public Class f_000_Main
             Me.Close()
         End If
 
-' Any error jumps here and skips the remaining files. ៜᜓ is still cleared so later ticks can run
-' bf again.
+' Any error jumps here and skips the remaining files. InfoShowing is still cleared so later ticks can run
+' ShowSystemInfo again.
 Herr:
         CloseForm(f_810_Information)
-        ៜᜓ = False
+        InfoShowing = False
     End Sub
 
-    Private Sub bg()
+    Private Sub ShowStopWork()
         tmrStop.Stop()
-        ai = True
+        StopWorkShowing = True
         On Error Resume Next
         Dim sTmp As String = ""
         Dim sTmp2 As String = ""
@@ -418,12 +418,12 @@ Herr:
             Me.Close()
         End If
 
-        ' ai is cleared even after Me.Close, so the flag is not left set on any path.
+        ' StopWorkShowing is cleared even after Me.Close, so the flag is not left set on any path.
         CloseForm(f_999_StopWork)
-        ai = False
+        StopWorkShowing = False
     End Sub
 
-    Private Sub bh(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BW_IP.DoWork
+    Private Sub BW_IP_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BW_IP.DoWork
         Dim bClose As Boolean = False
         Dim sTmp As String
         Dim bShowID As Boolean

@@ -641,8 +641,8 @@ ExitSub:
     Private Sub btnMsg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnMsg.Click
         On Error Resume Next
 
-        ' aj stays True from here until the refresh after the dialog is done.
-        aj = True
+        ' MessagesShowing stays True from here until the refresh after the dialog is done.
+        MessagesShowing = True
 
         Dim f As f_200_Messages = My.Forms.f_200_Messages
         btnMsg.ForeColor = Color.Black
@@ -658,11 +658,11 @@ ExitSub:
         SaveSetting(fc_Client.AppSender, fc_Client.SectionIsReadME, fc_Client.MsgIsReaded, "0")
         Application.DoEvents()
 
-        am = False
+        CheckMessages = False
         tmrChatAndLS.Start()
 
         ReSetMyBooksCount()
-        aj = False
+        MessagesShowing = False
         dgvBooks.Focus()
         On Error GoTo 0
 
@@ -712,11 +712,11 @@ ExitSub:
         End If
 
 
-' Every path ends here, so the button colour, al and the timer are reset even when nothing was
+' Every path ends here, so the button colour, CheckChat and the timer are reset even when nothing was
 ' started.
 TheEnd:
         btnChat.ForeColor = Color.Black
-        al = False
+        CheckChat = False
         tmrChatAndLS.Start()
         dgvBooks.Focus()
         On Error GoTo 0

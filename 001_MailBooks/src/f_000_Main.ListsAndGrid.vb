@@ -64,7 +64,7 @@ Partial Public Class f_000_Main
     ''' </summary>
     Private Sub SET_BooksNeedRead(ByVal OwnerListID As Integer, ByVal RowCur As Integer, ByVal RowScroll As Integer)
         az = _TypeNewList
-        ay = _TypeList
+        FindListType = _TypeList
         Enm_MainView = _TypeNewList
         MarkOwnBooks()
         Find(OwnerListID, RowCur, RowScroll)
@@ -113,18 +113,18 @@ Partial Public Class f_000_Main
         DT_Level = _tblBooksForView
     End Sub
 
-    ''' <summary>The languages of the rows found, for the language drop-down (btnLang reads ag).</summary>
+    ''' <summary>The languages of the rows found, for the language drop-down (btnLang reads dtLanguages).</summary>
     Private Sub QueryScroll(ByVal Books As DataTable, ByVal Lang As String)
         If _tblLanguages Is Nothing Then _tblLanguages = NewDropDownTable("Languages")
         FillLanguagesListTo(Books, Lang)
-        ag = _tblLanguages
+        dtLanguages = _tblLanguages
     End Sub
 
-    ''' <summary>The formats of the rows found, for the format drop-down (btnFormat reads ah).</summary>
+    ''' <summary>The formats of the rows found, for the format drop-down (btnFormat reads dtFormats).</summary>
     Private Sub QueryScrollFormat(ByVal Books As DataTable, ByVal Fmt As String)
         If _tblFormats Is Nothing Then _tblFormats = NewDropDownTable("Formats")
         FillFormatsListTo(Books, Fmt)
-        ah = _tblFormats
+        dtFormats = _tblFormats
     End Sub
 
     Private Function NewDropDownTable(ByVal Name As String) As DataTable
@@ -300,12 +300,12 @@ L0:
     End Sub
 
     ''' <summary>Esc: the same as the Exit button.</summary>
-    Private Sub bt(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ExitByEsc(ByVal sender As System.Object, ByVal e As System.EventArgs)
         btnExit_Click(sender, e)
     End Sub
 
     ''' <summary>Before closing: the window's place and size are kept for the next start.</summary>
-    Private Sub bp()
+    Private Sub SaveFormSizes()
         RemeberFormSizes()
     End Sub
 #End Region
