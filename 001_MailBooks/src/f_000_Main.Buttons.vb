@@ -180,7 +180,7 @@ ExitProc:
     Private Sub f_000_Main_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnRequests.Click
         ' On the main list, whose books have no owner, the button shows the requests made to this
         ' user. Otherwise it runs the request flow for the selected book.
-        If az = eListType.MainList Then
+        If NewListType = eListType.MainList Then
             ViewRequests(sender, e)
         Else
             ' Every exit from here on, the success path included, runs through ErrHandler. That

@@ -53,7 +53,7 @@ Partial Public Class f_000_Main
                 GoTo EndSub
             End If
         End If
-        If az = enmListSource.MainList Then
+        If NewListType = enmListSource.MainList Then
             sTmp = ᜁ.azc 'query beginning
             ' Empty search text adds no text condition, so only the language filter narrows the
             ' main list.

@@ -24,7 +24,7 @@ Partial Public Class f_000_Main
     Private an As String
     Private ap As String
     Private aq As String
-    Private az As eWhich
+    Private NewListType As eWhich
     Private CtrlHeld As Boolean
     Private SaveSizesOnClose As Boolean
 #End Region
@@ -46,7 +46,7 @@ Partial Public Class f_000_Main
 
         ' The main list's proportional shares add up to 1.0. For example, a grid width of 1000
         ' leaves 689, so column 0 gets about 141 and column 1 about 234.
-        If az = f_000_Main.eWhich.MainList Then
+        If NewListType = f_000_Main.eWhich.MainList Then
             sGr = sGr - 290
             With dgvBooks.Columns
                 .Item(0).Width = sGr * 0.205

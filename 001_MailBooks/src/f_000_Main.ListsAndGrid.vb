@@ -63,7 +63,7 @@ Partial Public Class f_000_Main
     ''' in the main list); the chosen list decides the language list.
     ''' </summary>
     Private Sub SET_BooksNeedRead(ByVal OwnerListID As Integer, ByVal RowCur As Integer, ByVal RowScroll As Integer)
-        az = _TypeNewList
+        NewListType = _TypeNewList
         FindListType = _TypeList
         Enm_MainView = _TypeNewList
         MarkOwnBooks()

@@ -598,13 +598,13 @@ L3:
 	End Sub
     ' Переключение месяца на листинге
 	Private Sub ComboMonth_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboMonth.SelectedIndexChanged
-		Dim Oil As Integer
+		Dim TitleMonth As Integer
 		If isReady = False Then Exit Sub
-		Oil = CInt(Val(Mid(LabelTitle.Text, 4, 2)))
-		If ComboMonth.SelectedIndex + 1 < Oil Then
+		TitleMonth = CInt(Val(Mid(LabelTitle.Text, 4, 2)))
+		If ComboMonth.SelectedIndex + 1 < TitleMonth Then
 			Dim nday As Integer = AppState.DaysInMonth(CInt(Val(ComboYear.Text)), ComboMonth.SelectedIndex + 1)
 			ShowListing(CByte(nday))
-		ElseIf ComboMonth.SelectedIndex + 1 > Oil Then
+		ElseIf ComboMonth.SelectedIndex + 1 > TitleMonth Then
 			ShowListing(1)
 		End If
     End Sub
@@ -752,17 +752,17 @@ L3:
 		On Error Resume Next
 		Dim FullDate As String = Format(Now, TextValues.ᝈᜂ)
         Dim WorkYear As String = AppState.Lefts(FullDate, 4)
-		Dim found, Oil, Vid As Integer
-		Vid = CInt(Val(Mid(FullDate, 5, 2)) - 1)
-		Oil = CInt(Val(AppState.Rights(FullDate, 2)))
+		Dim found, TodayDay, TodayMonthIndex As Integer
+		TodayMonthIndex = CInt(Val(Mid(FullDate, 5, 2)) - 1)
+		TodayDay = CInt(Val(AppState.Rights(FullDate, 2)))
 
 		isReady = False
 		found = ComboYear.FindString(WorkYear)
 		ComboYear.SelectedIndex = found
-		ComboMonth.SelectedIndex = Vid
+		ComboMonth.SelectedIndex = TodayMonthIndex
 		isReady = True
 
-		ShowListing(CByte(Oil), True)
+		ShowListing(CByte(TodayDay), True)
 
 		On Error GoTo 0
 	End Sub
