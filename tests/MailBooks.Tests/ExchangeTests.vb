@@ -67,9 +67,13 @@ Public Class ExchangeTests
         GetType(f_000_Main).GetMethod(Name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(F, New Object() {F, EventArgs.Empty})
     End Sub
 
-    ''' <summary>How many entries of table Tbl of the transfer log (Diary.xml, read into m_Common.DS) name Book.</summary>
+    ''' <summary>How many entries of table Tbl of the transfer log name Book: Diary.xml in the start folder, as SaveLog
+    ''' writes it after each entry (none before the program's first start).</summary>
     Private Shared Function Logged(ByVal Tbl As String, ByVal Book As String) As Integer
-        Return m_Common.DS.Tables(Tbl).Select("BookName = '" & Book & "'").Length
+        Dim Log As New DataSet, LogFile As String = Path.Combine(Application.StartupPath, "Diary.xml")
+        If Not File.Exists(LogFile) Then Return 0
+        Log.ReadXml(LogFile, XmlReadMode.ReadSchema)
+        Return Log.Tables(Tbl).Select("BookName = '" & Book & "'").Length
     End Function
 
     ''' <summary>The size of a file in the MB_Books account of the FTP server, -1 if it is not there.</summary>
