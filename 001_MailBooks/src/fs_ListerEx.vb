@@ -2024,8 +2024,6 @@ LBL_FAIL:
 
                         Dim lOT As eLST_ROType = CType(LSTS.Checks(TTo), eLST_ROType)
 
-
-
                         ' БРОЕНЕ НА ТИКНАТИТЕ РЕДОВЕ
                         For i As Integer = 0 To iLast
                             If .Rows(i).Cells(TickColIndex).Value.ToString = BT Then
