@@ -683,7 +683,7 @@ ErrHandler:
 
     ''' <summary>
     ''' Returns False without storing anything when there is no bound control, no table, fewer than
-    ''' two columns or no rows. AutoFind also requires DDS.Text to occur within the fixed string.
+    ''' two columns or no rows. AutoFind also requires a text column to search (the SUBSTRING of Filter_DDG).
     ''' </summary>
     Public Function SetDropDownSettings(ByRef DDS As s_DropDownSettings) _
                                                                          As Boolean
@@ -693,7 +693,7 @@ ErrHandler:
             If DDS.DataTable Is Nothing Then Return False
             If DDS.DataTable.Columns.Count < 2 Then Return False
             If DDS.DataTable.Rows.Count = 0 Then Return False
-            If DDS.AutoFind AndAlso InStr("GET_CHR_COLUMN_DATA_TYPE_NAME_COLUMN_DATA_TYPE_NAME_COLUMN_DATA", DDS.Text) = 0 Then Return False
+            If DDS.AutoFind AndAlso DDS.DataTable.Columns(DDS.AutoFindColumn).DataType IsNot GetType(String) Then Return False
             ' A width of 0 means the pop-up is as wide as the bound control.
             If DDS.Width = 0 Then DDS.Width = DDS.BoundControl.Width
             ' A row is at least as tall as its text in the grid's font needs: Mono draws no text in a

@@ -92,6 +92,62 @@ Public Class MessagesAndTimersTests
     End Sub
 
     <Fact>
+    Public Sub Messages_FromAUserWithNoName_StopsNoLaterOne()
+        ' Two messages to Developer3: the one the server lists first is from a user with no name; the other is shown
+        ' too.
+        Dim Id As Integer = CInt(Query("SELECT MAX(Id) + 1 FROM Users").Rows(0)(0))
+        Dim Text As String = "H22 message " & Now.Ticks.ToString
+        Dim Box As String = IO.Path.Combine(If(Environment.GetEnvironmentVariable("MB_FTP_ROOT"), "/tmp/mailbooks-ftp"), "data", "MB_Messages")
+        Dim Files As String() = {Id, Id + 1}.Select(Function(U) Format(U, "0000000000") & "_0000000003_20261217100000.txt").ToArray()
+        Exec("INSERT INTO Users (Id, UserName, UserPass, UserEMail) VALUES (@p0, @p1, '', ''), (@p2, @p3, '', '')", Id, "H22 " & Id, Id + 1, "H22 " & (Id + 1))
+        For Each Name As String In Files
+            IO.File.WriteAllText(IO.Path.Combine(Box, Name), Text)
+        Next
+        Dim Listed As List(Of String) = ServerMessages()
+        Dim Bad As Integer = If(Listed.IndexOf(Files(0)) < Listed.IndexOf(Files(1)), Id, Id + 1)
+        Exec("UPDATE Users SET UserName = NULL WHERE Id = @p0", Bad)
+        Dim Conversation As String = ""
+        Dim F As f_000_Main = StartMain(3)
+        Try
+            Using New WhenShown(Of f_200_Messages)(Sub(m)
+                                                       Conversation = m.RTB.Text
+                                                       m.btnExit.RaiseEventClick()
+                                                   End Sub)
+                F.btnMsg.RaiseEventClick()
+            End Using
+        Finally
+            F.Close()
+            For Each Name As String In Files
+                IO.File.Delete(IO.Path.Combine(Box, Name))
+            Next
+            Exec("DELETE FROM Users WHERE Id >= @p0", Id)
+        End Try
+        Assert.Contains("Από: H22 " & (Id + Id + 1 - Bad), Conversation)
+    End Sub
+
+    <Fact>
+    Public Sub Messages_AddresseeIsFoundByTheLetterTyped()
+        Dim Found As New List(Of String)
+        Dim F As f_000_Main = StartMain(1)
+        Try
+            Using New WhenShown(Of f_200_Messages)(Sub(m)
+                                                       Dim Box As TextBox = m.txtUser.Controls.OfType(Of TextBox)().Single()
+                                                       GetType(Control).GetMethod("OnKeyPress", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Box, New Object() {New KeyPressEventArgs("d"c)})
+                                                       Dim Drop As DropDown = Application.OpenForms.OfType(Of DropDown)().Single()
+                                                       Found.AddRange(Drop.Controls.OfType(Of DataGridView)().Single().Rows.Cast(Of DataGridViewRow)().Select(Function(R) R.Cells(1).Value.ToString))
+                                                       Drop.Close()
+                                                       m.btnExit.RaiseEventClick()
+                                                   End Sub)
+                F.btnMsg.RaiseEventClick()
+            End Using
+        Finally
+            F.Close()
+        End Try
+        Assert.Contains("Developer3", Found)
+        Assert.All(Found, Sub(N) Assert.StartsWith("d", N.ToLower))
+    End Sub
+
+    <Fact>
     Public Sub Checker_PaintsTheFlaggedButtonRed()
         Dim F As f_000_Main = StartMain(1)
         Try
