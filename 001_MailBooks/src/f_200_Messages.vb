@@ -442,7 +442,7 @@ Exception:
                         RowSelected = DT.Select(DataFields.UserId & " = " & MailFrom_ID.ToString)
 
                         If RowSelected.Length <> 0 Then
-                            ToUserName = RowSelected(0).Item(DataFields.UserName)
+                            ToUserName = RowSelected(0).Item(DataFields.UserName).ToString
                             FileToDownLoad = FilesPath & MailDateAndTime & "_[" & ToUserName & "].txt"
                             'Αποθηκεύεται ώρα σε μορφή τύπου: 08:00
                             MailTime = Mid(sTmp, 9, 2) & ":" & Mid(sTmp, 11, 2)
