@@ -98,7 +98,8 @@ L0:
                 If Not UpdateTable(DTLinks,,,,, T) Then GoTo L1
             Else
                 If Link = "" Then ' Delete
-                    DTLinks.Rows.RemoveAt(0)
+                    DTLinks.Rows(0).Delete()
+                    If Not UpdateTable(DTLinks,,,,, T) Then GoTo L1
                 Else
                     With DTLinks.Rows(0)
                         If .Item("Link") = Link Then
@@ -332,8 +333,10 @@ L2:
                 '...............................................................................................................
             End If
         End If
-        SaveSetting("Mailbooks", "Users", "UserMail", Mail)
-        SaveSetting("Mailbooks", "Users", "UserPass", Pass)
+        If Pass <> "" Then
+            SaveSetting("Mailbooks", "Users", "UserMail", Mail)
+            SaveSetting("Mailbooks", "Users", "UserPass", Pass)
+        End If
         Res = True
 L3:
         CloseTable(DT)

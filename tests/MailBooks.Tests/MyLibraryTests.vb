@@ -146,20 +146,23 @@ Public Class MyLibraryTests
     End Sub
 
     <Fact>
-    Public Sub BtnEdit_ChangesTheStoredTitleAndYear()
+    Public Sub BtnEdit_ChangesTheStoredTitleYearAndLink()
         Dim Title As String = "H11 EDIT " & Now.Ticks.ToString
         Dim DescID As Integer = NewEntry(Title, 1, "PDF")
+        Exec("INSERT INTO Links (DescID, Link) VALUES (@p0, 'http://h22.test/')", DescID)
         ShowMyLibrary()
         Assert.True(SelectRow("DescID", DescID))
         Click(F.btnEdit, Sub(B)
                              B.txtName.Text = Title & " NEW"
                              B.txtYear.Text = "1977"
+                             B.txtLink.Text = ""
                              B.btnSave.RaiseEventClick()
                          End Sub)
         Dim T As DataTable = Entries(Title & " NEW")
         Assert.Equal(1, T.Rows.Count)
         Assert.Equal(DescID, CInt(T.Rows(0)("DescID")))
         Assert.Equal(1977, CInt(T.Rows(0)("Year")))
+        Assert.Equal(0, Query("SELECT * FROM Links WHERE DescID = @p0", DescID).Rows.Count)   ' the cleared link is gone
         Assert.True(SelectRow("Name", Title & " NEW"))
     End Sub
 
