@@ -21,6 +21,23 @@ Public Class MessagesAndTimersTests
         End Using
     End Function
 
+    ''' <summary>The conversation that Messages shows to user Id, in a main window started for it and closed after.</summary>
+    Private Shared Function Conversation(ByVal Id As Integer) As String
+        Dim Text As String = ""
+        Dim F As f_000_Main = StartMain(Id)
+        Try
+            Using New WhenShown(Of f_200_Messages)(Sub(m)
+                                                       Text = m.RTB.Text
+                                                       m.btnExit.RaiseEventClick()
+                                                   End Sub)
+                F.btnMsg.RaiseEventClick()
+            End Using
+        Finally
+            F.Close()
+        End Try
+        Return Text
+    End Function
+
     <Fact>
     Public Sub Message_FromDeveloper1_ReachesDeveloper3()
         Dim Text As String = "H10 message " & Now.Ticks.ToString
@@ -45,19 +62,7 @@ Public Class MessagesAndTimersTests
         End Try
         Assert.Contains(ServerMessages(), Function(n) n.StartsWith("0000000001_0000000003_"))
 
-        Dim Conversation As String = ""
-        F = StartMain(3)
-        Try
-            Using New WhenShown(Of f_200_Messages)(Sub(m)
-                                                       Conversation = m.RTB.Text
-                                                       m.btnExit.RaiseEventClick()
-                                                   End Sub)
-                F.btnMsg.RaiseEventClick()
-            End Using
-        Finally
-            F.Close()
-        End Try
-        Assert.Contains(Text, Conversation)
+        Assert.Contains(Text, Conversation(3))
         ' The day's file is named by the server's date (yyyy.MM.dd.rtf): the one written last.
         Dim DayName As String = IO.Directory.GetFiles(m_Common.StartPath & "Messages", "????.??.??.rtf").OrderBy(Function(n) IO.File.GetLastWriteTime(n)).Last()
         Dim DayFile As New RichTextBox With {.Rtf = IO.File.ReadAllText(DayName)}
@@ -104,25 +109,19 @@ Public Class MessagesAndTimersTests
             IO.File.WriteAllText(IO.Path.Combine(Box, Name), Text)
         Next
         Dim Listed As List(Of String) = ServerMessages()
-        Dim Bad As Integer = If(Listed.IndexOf(Files(0)) < Listed.IndexOf(Files(1)), Id, Id + 1)
+        Dim FirstIsId As Boolean = Listed.IndexOf(Files(0)) < Listed.IndexOf(Files(1))
+        Dim Bad As Integer = If(FirstIsId, Id, Id + 1), Good As Integer = If(FirstIsId, Id + 1, Id)
         Exec("UPDATE Users SET UserName = NULL WHERE Id = @p0", Bad)
-        Dim Conversation As String = ""
-        Dim F As f_000_Main = StartMain(3)
+        Dim Shown As String = ""
         Try
-            Using New WhenShown(Of f_200_Messages)(Sub(m)
-                                                       Conversation = m.RTB.Text
-                                                       m.btnExit.RaiseEventClick()
-                                                   End Sub)
-                F.btnMsg.RaiseEventClick()
-            End Using
+            Shown = Conversation(3)
         Finally
-            F.Close()
             For Each Name As String In Files
                 IO.File.Delete(IO.Path.Combine(Box, Name))
             Next
             Exec("DELETE FROM Users WHERE Id >= @p0", Id)
         End Try
-        Assert.Contains("Από: H22 " & (Id + Id + 1 - Bad), Conversation)
+        Assert.Contains("Από: H22 " & Good, Shown)
     End Sub
 
     <Fact>
